@@ -1,0 +1,90 @@
+/*
+ * Presents an Outlook Folders collection as an ICollection of Folder wrappers. Count reads the
+ * live COM count. Enumeration walks the collection with GetFirst and GetNext and wraps each
+ * returned folder in a new Folder.
+ */
+using System;
+using System.Collections;
+using OLIS=Microsoft.Office.Interop.Outlook;
+
+namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
+{
+    /// <summary />
+    public class FolderList : COMObject, ICollection
+    {
+        private OLIS.Folders olFolders => (OLIS.Folders)comobj;
+
+        /// <summary />
+        public FolderList(OLIS.Folders olFolders) : base(olFolders)
+        {
+        }
+        /// <summary />
+        public void CopyTo(Array array, int index)
+        {
+            // Folders fill consecutive slots starting at index, so the array needs room for Count
+            // elements from there.
+            foreach (Folder folder in this)
+                array.SetValue(folder, index++);
+        }
+        /// <summary />
+        public int Count => olFolders.Count;
+
+        /// <summary />
+        public bool IsSynchronized => false;
+        /// <summary />
+        public object SyncRoot => olFolders;
+
+        /// <summary />
+        public IEnumerator GetEnumerator()
+        {
+            return new Enumerator(this);
+        }
+        /// <summary />
+        public override string ToString()
+        {
+            return $"FolderList({Count} items)";
+        }
+
+        class Enumerator : IEnumerator
+        {
+            private object current;
+            private FolderList outer;
+
+            public Enumerator(FolderList outer)
+            {
+                this.outer = outer;
+                Reset();
+            }
+
+            public object Current => current;
+
+            /// <summary>
+            /// A null current means the walk has not started, so GetFirst is called; later calls
+            /// use GetNext until it returns null. The position lives on the shared Folders object,
+            /// so two enumerations of one list move the same cursor.
+            /// </summary>
+            public bool MoveNext()
+            {
+                object olfolder;
+                if (current == null)
+                    olfolder = ((OLIS._Folders)outer.olFolders).GetFirst();
+                else
+                    olfolder = ((OLIS._Folders)outer.olFolders).GetNext();
+
+                if (olfolder == null)
+                    return false;
+
+                current = new Folder((OLIS.MAPIFolder)olfolder);
+                return true;
+            }
+
+            /// <summary>
+            /// Clearing current makes the next MoveNext start again from GetFirst.
+            /// </summary>
+            public void Reset()
+            {
+                current = null;
+            }
+        }
+    }
+}

@@ -1,0 +1,9 @@
+Public Class TutorialShowReleaseDebriefReport
+
+    ''' <summary>
+    ''' Runs on a click or on Enter, because btnOK is this form's AcceptButton.
+    ''' </summary>
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        Me.Close()
+    End Sub
+End Class

@@ -1,0 +1,5 @@
+Namespace CalveRex
+Partial Class MySettings
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace GalreZa
+Partial Public Class BaseShowForm
+
+End Class
+End Namespace

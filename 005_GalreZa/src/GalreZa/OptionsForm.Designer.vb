@@ -1,0 +1,75 @@
+Namespace GalreZa
+Partial Class OptionsForm
+    Inherits CYVETO.Framework.WindowsUI.BaseForm
+
+    Friend WithEvents lblFieldsToUpdate As System.Windows.Forms.Label
+    Friend WithEvents lblWorkItem As System.Windows.Forms.Label
+    Friend WithEvents cboPriority As System.Windows.Forms.ComboBox
+    Friend WithEvents lblExtremeEmails As System.Windows.Forms.Label
+    Friend WithEvents cboState As System.Windows.Forms.ComboBox
+    Friend WithEvents lblTitle As System.Windows.Forms.Label
+    Friend WithEvents cboIteration As System.Windows.Forms.ComboBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents cboDescription As System.Windows.Forms.ComboBox
+    Friend WithEvents lblIteration As System.Windows.Forms.Label
+    Friend WithEvents cboTitle As System.Windows.Forms.ComboBox
+    Friend WithEvents lblState As System.Windows.Forms.Label
+    Friend WithEvents lblPriority As System.Windows.Forms.Label
+    Friend WithEvents lblResetToolbarHeading As System.Windows.Forms.Label
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnResetToolbar As System.Windows.Forms.Button
+    Friend WithEvents FlowLayoutPanel6 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents lblResetToolbarText As System.Windows.Forms.Label
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblOutlookCacheHeading As System.Windows.Forms.Label
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnClearFiles As System.Windows.Forms.Button
+    Friend WithEvents FlowLayoutPanel7 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents lblOutlookCacheText As System.Windows.Forms.Label
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblDefaultSettingsHeading As System.Windows.Forms.Label
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnSettings As System.Windows.Forms.Button
+    Friend WithEvents FlowLayoutPanel8 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents lblDefaultSettingsText As System.Windows.Forms.Label
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
+    Friend WithEvents chkUsageLogging As System.Windows.Forms.CheckBox
+    Friend WithEvents chkEnableDebugLogging As System.Windows.Forms.CheckBox
+    Friend WithEvents chkEnableLogging As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents lblEnableLogging As System.Windows.Forms.Label
+    Friend WithEvents PictureBox8 As System.Windows.Forms.PictureBox
+    Friend WithEvents pnlEnableLogging As System.Windows.Forms.Panel
+    Friend WithEvents lblFileName As System.Windows.Forms.Label
+    Friend WithEvents txtFileName As System.Windows.Forms.TextBox
+    Friend WithEvents btnFileNameFind As System.Windows.Forms.Button
+    Friend WithEvents btnView As System.Windows.Forms.Button
+    Friend WithEvents chkApplyViewWhenSavingIncident As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents chkFeedbackSound As System.Windows.Forms.CheckBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents pnlTimerOpacity As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents numTimerOpacity As System.Windows.Forms.NumericUpDown
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents lnkeXtremeEmailsView As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkzsCompleted As System.Windows.Forms.LinkLabel
+    Friend WithEvents chkZsCompleted As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuRegister As System.Windows.Forms.MenuItem
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents rbtnNumber As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnDash As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnNull As System.Windows.Forms.RadioButton
+    Friend WithEvents lblShowZeros As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents btnTimerLogFolder As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtTimerLogPath As System.Windows.Forms.TextBox
+    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+End Class
+End Namespace
