@@ -12,49 +12,6 @@ Namespace GalreZa
 Partial Class IncidentForm
     Inherits CYVETO.Framework.WindowsUI.BaseForm
 
-    ''' <summary>
-    ''' Connection used by the project refresh to fill cboProjects. It can still be Nothing when the
-    ''' refresh runs, and it is passed to PopulateTeamSystemProjectsCombo as it stands.
-    ''' </summary>
-    Public TFSConnection As CYVETO.Framework.TeamSystem.ProjectCollection
-    ''' <summary>
-    ''' Names of the controls whose current value differs from mIncident. UpdateArray keeps each
-    ''' name at most once, and the OK button is enabled exactly when this list is non-empty.
-    ''' </summary>
-    Public gOriginalState As List(Of String)
-    ''' <summary>
-    ''' The incident being edited. Its stored values are the baseline for every change check, and
-    ''' its Reply and ReplyAll build the estimate-increase draft.
-    ''' </summary>
-    Private mIncident As Incident
-
-    Friend WithEvents cboProjects As System.Windows.Forms.ComboBox
-    Public WithEvents chkUseTeamSystem As System.Windows.Forms.CheckBox
-    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
-    Friend WithEvents txtVersionNumber As System.Windows.Forms.TextBox
-    Friend WithEvents btnConfigureTFS As System.Windows.Forms.Button
-    Friend WithEvents lblConfigureTFS As System.Windows.Forms.Label
-    Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
-    Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents updPriorityNo As EdwardForgacs.Components.WindowsUI.ThemedNumericUpDown
-    Friend WithEvents cboPriority As System.Windows.Forms.ComboBox
-    Public WithEvents chkAdditionalItem As System.Windows.Forms.CheckBox
-    Friend WithEvents cboEstimatedTime As System.Windows.Forms.ComboBox
-    Friend WithEvents txtEmailSubject As System.Windows.Forms.TextBox
-    Friend WithEvents LnkToCYVETO As System.Windows.Forms.LinkLabel
-    Friend WithEvents btnRefreshProj As Button
-    Friend WithEvents mErrorProvider As ErrorProvider
-    Friend WithEvents txtRequestedBy As TextBox
-    Friend WithEvents txtAllocatedTo As TextBox
-    Public WithEvents txtDestinationFolder As TextBox
-    Public WithEvents chkSendReply As CheckBox
-    Public WithEvents btnOK As Button
-    Friend WithEvents cboActualTime As ComboBox
-    Friend WithEvents cboStatus As ComboBox
-    Friend WithEvents editBalloonToolTip As EdwardForgacs.Components.WindowsUI.EditBalloonToolTip
-    Friend WithEvents TabPageTeamSystem As TabPage
-    Friend WithEvents pnlTFS As Panel
-
 #Region " Enums "
     ''' <summary>
     ''' Tells UpdateArray whether to record a control as changed (Add) or clear it (Remove).

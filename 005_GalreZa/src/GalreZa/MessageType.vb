@@ -1,4 +1,4 @@
-Namespace CalveRex
+Namespace GalreZa
     ''' <summary>
     ''' Numbers are set explicitly rather than by position, so reordering members keeps them.
     ''' </summary>

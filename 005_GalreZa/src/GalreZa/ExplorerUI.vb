@@ -1,7 +1,7 @@
 Imports Microsoft.Office.Interop
 Imports Office = Microsoft.Office.Core
 
-Namespace CalveRex
+Namespace GalreZa
 Public Class ExplorerUI
 
 #Region "Constructors, Initialisers and Class Desturcters"

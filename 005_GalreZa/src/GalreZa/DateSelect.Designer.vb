@@ -1,4 +1,4 @@
-Namespace CalveRex
+Namespace GalreZa
 Partial Class DateSelect
     Inherits System.Windows.Forms.Form
 

@@ -1,4 +1,4 @@
-Namespace CalveRex
+Namespace GalreZa
 Public Class DateSelect
 
     ''' <summary>

@@ -1,25 +1,25 @@
-Namespace CalveRex
+Namespace GalreZa
 ''' <summary>
-''' This class is used to expose objects defined in ThisAddIn to global code in modules
+''' This class is used to expose objects defined in ThisApplication to global code in modules
 ''' </summary>
 <DebuggerNonUserCode()> _
 Friend NotInheritable Class Globals
 
-    ' ThisAddIn property to access object(s) defined in ThisAddIn
-    Private Shared _ThisAddIn As ThisAddIn
+    ' ThisApplication property to access object(s) defined in ThisApplication
+    Private Shared _ThisApplication As ThisApplication
 
     ''' <summary>
     ''' Write-once property. The first assignment stores the add-in, and any later assignment throws
     ''' NotSupportedException, even with the same instance. A read before the first assignment
     ''' returns Nothing.
     ''' </summary>
-    Friend Shared Property ThisAddIn() As ThisAddIn
+    Friend Shared Property ThisApplication() As ThisApplication
         Get
-            Return _ThisAddIn
+            Return _ThisApplication
         End Get
-        Set(ByVal value As ThisAddIn)
-            If _ThisAddIn Is Nothing Then
-                _ThisAddIn = value
+        Set(ByVal value As ThisApplication)
+            If _ThisApplication Is Nothing Then
+                _ThisApplication = value
             Else
                 Throw New NotSupportedException()
             End If

@@ -3,7 +3,7 @@ Imports Microsoft.Office.Interop
 Imports System.Text.RegularExpressions
 Imports CYVETO.Framework.VSTO.Outlook.Objects
 
-Namespace CalveRex
+Namespace GalreZa
   Public Class OutlookFolder
     Inherits Folder
 
