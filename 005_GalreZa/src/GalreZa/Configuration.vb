@@ -502,6 +502,34 @@ Namespace GalreZa
             End Set
         End Property
 
+        Public Shared Property ShouldUseExchange2007() As Boolean
+            Get
+                Try
+                    Return My.Settings.ShouldUseExchange2007
+                Catch ex As NullReferenceException
+                    Return False
+                End Try
+            End Get
+            Set(ByVal Value As Boolean)
+                My.Settings.ShouldUseExchange2007 = Value
+                My.Settings.Save()
+            End Set
+        End Property
+
+        Public Shared Property ShouldUseSSLConnection() As Boolean
+            Get
+                Try
+                    Return My.Settings.ShouldUseSSLConnection
+                Catch ex As NullReferenceException
+                    Return False
+                End Try
+            End Get
+            Set(ByVal Value As Boolean)
+                My.Settings.ShouldUseSSLConnection = Value
+                My.Settings.Save()
+            End Set
+        End Property
+
         '''--------------------------------------------------------------------------------
         ''' <summary>
         '''     Get or Set name of Exchange Server
@@ -785,6 +813,27 @@ Namespace GalreZa
                 My.Settings.Save()
             End Set
         End Property
+
+        ''' <summary>
+        ''' The function builds a fixed subfolder under the current user's roaming application-data
+        ''' folder. It creates that folder only when doCreate is True and it does not already exist. With
+        ''' doCreate False, the returned DirectoryInfo may point to a folder that does not exist, so
+        ''' callers should check Exists.
+        ''' </summary>
+        Public Shared Function GetApplicationDataPath(ByVal doCreate As Boolean) As IO.DirectoryInfo
+            Dim d As New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "CYVETO\CYVETO eXtreme Emails!"))
+            ' Exists reflects the DirectoryInfo's state as last read. The check and the create are not
+            ' atomic, but Create on a folder that already exists does not throw, so a race between them is
+            ' harmless.
+            If Not d.Exists Then
+                If doCreate Then
+                    d.Create()
+                End If
+            End If
+            ' The same DirectoryInfo is returned whether or not it was created. After Create, its cached
+            ' Exists value can still read False until Refresh is called.
+            Return d
+        End Function
 
         Public Shared ReadOnly Property PreviousMorningGoalsXmlFile() As String
             Get

@@ -1,4 +1,5 @@
 Imports Microsoft.Office.Interop.Outlook
+Imports System.IO
 Imports System.ComponentModel
 Imports CYVETO.Framework.VSTO.Outlook.Core
 Imports CYVETO.Framework.VSTO.Outlook.Objects
@@ -386,6 +387,123 @@ Namespace GalreZa
             ' Saves through the base class, so DateUpdated is not stamped by the override here.
             MyBase.Save()
         End Sub
+
+#Region " Log File "
+        ''' <summary>
+        ''' Makes sure the log file exists, creating its directory after a prompt. It then loads the
+        ''' existing rows with validation and appends one row for this incident. Next it rewrites
+        ''' the whole file and finally adds a stylesheet processing instruction. Only
+        ''' pDateCompleted's nullness is used; the row's fields come from this incident.
+        ''' </summary>
+        Private Sub InsertIntoLogFile(ByVal pstrSubject As String, _
+                ByVal pstrMoveToFolderName As String, ByVal pDateSent As String, ByVal pDateCompleted As Object)
+
+            Dim logFileRow As IncidentPROLogFile.IncidentPROLogRow
+            Dim logFile As New IncidentPROLogFile
+            Dim strLogFilePath As String = eXtremeEmails.GetLogFilePath
+            If File.Exists(strLogFilePath) = False Then
+                If Directory.Exists(strLogFilePath.Substring(0, strLogFilePath.LastIndexOf("\"))) = False Then
+                    If MessageBox.Show("You have selected to log your incidents to " & strLogFilePath.Substring(0, strLogFilePath.LastIndexOf("\")) & Environment.NewLine & _
+                                      "This folder does not exist.  Do you want to create it? ", strProductName & " " & strVersion, _
+                                  MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
+                        Directory.CreateDirectory(strLogFilePath.Substring(0, strLogFilePath.LastIndexOf("\")))
+                    Else
+                        MessageBox.Show("The log file has not been created.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Exit Sub
+                    End If
+                    ' Writes an empty log so the read below always finds a file.
+                    logFile.WriteXml(strLogFilePath)
+                Else
+                    logFile.WriteXml(strLogFilePath)
+                End If
+            End If
+
+            Dim xmlReader As New System.Xml.XmlTextReader(strLogFilePath)
+            ' Stops the reader from resolving external resources referenced by the file.
+            xmlReader.XmlResolver = Nothing
+            Dim xmlValidateReader As System.Xml.XmlValidatingReader
+            xmlValidateReader = New System.Xml.XmlValidatingReader(xmlReader)
+
+            'Check the file for Schema errors
+            Try
+                ' Parses the file into a throwaway DataSet first, then reads it with schema
+                ' validation into the typed log. Only ConstraintException is handled; other read
+                ' errors reach the caller.
+                Dim logFileSchemaTest As New DataSet
+                logFileSchemaTest.ReadXml(strLogFilePath)
+                xmlValidateReader.ValidationType = System.Xml.ValidationType.Schema
+                logFile.ReadXml(xmlValidateReader)
+                xmlValidateReader.Close()
+
+            Catch exp As ConstraintException
+                Beep()
+
+                ' The old backup is removed first because File.Move fails if the destination
+                ' already exists. The reader is closed before the move so the file is no longer
+                ' held open.
+                If File.Exists(strLogFilePath & ".old") Then
+                    File.Delete(strLogFilePath & ".old")
+                End If
+                xmlValidateReader.Close()
+                File.Move(strLogFilePath, strLogFilePath & ".old")
+
+                ' Replaces the broken log with an empty one. The new row is then added to this
+                ' empty set, so earlier rows survive only in the .old file.
+                logFile = New IncidentPROLogFile
+                logFile.WriteXml(strLogFilePath)
+                MessageBox.Show("Recreated your log file: " & strLogFilePath & "." & Environment.NewLine & "Your current one had a problem and has been renamed to " & Environment.NewLine & strLogFilePath & ".old", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Try
+            End Try
+
+            logFileRow = logFile.IncidentPROLog.NewIncidentPROLogRow
+
+            logFileRow.Subject = Me.Subject
+            logFileRow.DateTime = Now
+            logFileRow.UserName = Environment.UserName
+            logFileRow.MachineName = Environment.MachineName
+
+            ' DateSent holds the UTC sent time, while the DateTime column above holds local time.
+            logFileRow.DateSent = Me.SentOnUtc
+            logFileRow.DateCompleted = Me.DateCompleted
+
+            logFileRow.PNo = PNo
+            logFileRow.EstimatedHours = Me.EstimatedHours.ToString
+            logFileRow.Important = Me.Importance.ToString
+            logFileRow.From = Me.SenderName
+
+
+            logFileRow.URL = URL
+            logFileRow.ActualHours = Me.ActualHours.ToString
+            logFileRow.IncidentID = Me.IncidentID
+
+
+            ' Nothing marks the row as not completed and records the intended DestinationFolder.
+            ' Otherwise the folder actually used is recorded.
+            If pDateCompleted Is Nothing Then
+                logFileRow.IsCompleted = False
+                logFileRow.MoveToFolder = Me.DestinationFolder
+            Else
+                logFileRow.IsCompleted = True
+                logFileRow.MoveToFolder = pstrMoveToFolderName
+            End If
+
+            logFile.IncidentPROLog.AddIncidentPROLogRow(logFileRow)
+            ' WriteXml rewrites the whole file with every row in the data set.
+            logFile.WriteXml(strLogFilePath)
+
+            'Add style sheet for Log file
+            Dim xmlDoc As New System.Xml.XmlDocument
+            ' The file is reloaded on every call because WriteXml does not write the processing
+            ' instruction. This inserts it before the root element so the log opens with its
+            ' stylesheet.
+            xmlDoc.XmlResolver = Nothing
+            xmlDoc.Load(strLogFilePath)
+            xmlDoc.InsertBefore(xmlDoc.CreateProcessingInstruction("xml-stylesheet", _
+              "type=" & Chr(34) & "text/xsl" & Chr(34) & " href=" & Chr(34) & "GalreZaLog.xslt" & Chr(34)), _
+              xmlDoc.DocumentElement)
+            xmlDoc.Save(strLogFilePath)
+        End Sub
+#End Region
 
         ''' <summary>
         ''' Raised by CompleteIncident to wrap move and reply failures together with their inner

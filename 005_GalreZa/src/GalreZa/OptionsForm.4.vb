@@ -451,6 +451,16 @@ Partial Public Class OptionsForm
 
     End Sub
 
+    Private Sub btnView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView.Click
+        If IO.File.Exists(txtFileName.Text) = False Then
+            MessageBox.Show("Log file not found. Possible reasons:" & vbCrLf & "1) The Log file can only be created after completion of at least one incident." & vbCrLf & "2) The Log file was moved or deleted.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        Else
+            ' Process.Start on a file path opens it with the program the shell associates with
+            ' its extension.
+            Process.Start(txtFileName.Text)
+        End If
+    End Sub
+
 #End Region
 
 #Region "Check Box Changed"

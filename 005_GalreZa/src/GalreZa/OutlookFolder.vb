@@ -186,6 +186,10 @@ Namespace GalreZa
       TooManyItemsInFolder
       IsDeletedItemFolder
       IsInboxFolder
+      ' The names ReportForm uses for the same values.
+      ReportsSupportedOK = TooManyItemsInFolder
+      ReportsNotSupportedDeletedItems = IsDeletedItemFolder
+      ReportsNotSupportedInbox = IsInboxFolder
     End Enum
 
     ''' <summary>
@@ -414,7 +418,7 @@ Namespace GalreZa
     ''' Retreives a sub folder based on the specified path. Returns nothing if it does not exist.
     ''' </summary>
     ''' <param name="path">Path to folder.</param>
-    Public Function GetSubFolder(ByVal path As String()) As OutlookFolder
+    Public Overloads Function GetSubFolder(ByVal path As String()) As OutlookFolder
       'Copying the folder name array
       Dim currentFolder As Outlook.MAPIFolder = Nothing
       Dim parentFolder As Outlook.MAPIFolder = Nothing
@@ -645,10 +649,10 @@ Namespace GalreZa
         ' '='.
         If msgClass = "IPF.Note" Then
           ' Use Navigation Folder to view Public Folders
-          url &= "://" & CYVETO.eXtremeEmails.Common.Configuration.ServerName & "/owa/?ae=Folder&a=Open&t=" & msgClass & "&id="
+          url &= "://" & Configuration.ServerName & "/owa/?ae=Folder&a=Open&t=" & msgClass & "&id="
         Else
           ' Else can just use simple link
-          url &= "://" & CYVETO.eXtremeEmails.Common.Configuration.ServerName & "/owa/?ae=Item&a=Open&t=" & msgClass & "&id="
+          url &= "://" & Configuration.ServerName & "/owa/?ae=Item&a=Open&t=" & msgClass & "&id="
         End If
 
         Return url & urlID
@@ -671,7 +675,7 @@ Namespace GalreZa
         ' Declare variables
         Dim url As String = mMAPIFolder.FolderPath
         Dim folderPath As String = mMAPIFolder.FolderPath
-        Dim srvName As String = CYVETO.eXtremeEmails.Common.Configuration.ServerName
+        Dim srvName As String = Configuration.ServerName
 
         If folderPath.StartsWith("\\Public Folders\") Then
           ' Replace mapi path to URL path, change \ to / and then prepend URL type

@@ -167,7 +167,7 @@ Public Class ReportForm
             IsCancelled = False
             ' The combo is bound to the ReportList table, so each item is a DataRowView whose Row
             ' is a ReportListRow. An item must be selected.
-            Dim selectedReport As ReportList.ReportListRow = CType(cboReportList.SelectedItem, Data.DataRowView).Row
+            Dim selectedReport As ReportList.ReportListRow = CType(cboReportList.SelectedItem, System.Data.DataRowView).Row
 
             Try
                 ' The row's ReportType picks the path. For Excel rows, the FileName value is
@@ -228,7 +228,7 @@ Public Class ReportForm
                 End Select
 
                 IsCancelled = False
-                Dim selectedReport As ReportList.ReportListRow = CType(cboReportList.SelectedItem, Data.DataRowView).Row
+                Dim selectedReport As ReportList.ReportListRow = CType(cboReportList.SelectedItem, System.Data.DataRowView).Row
 
                 Me.TopMost = False
 
@@ -460,7 +460,7 @@ Public Class ReportForm
                     dlgRes = progressForm.ShowDialog(Me)
 
                     If Not objReportGenerator.CreatedMessage Is Nothing Then
-                        objReportGenerator.CreatedMessage.Display()
+                        objReportGenerator.CreatedMessage.Display(False)
                         Dim objRptStandard As Outlook.MailItem
 
                         Try
@@ -508,7 +508,7 @@ Public Class ReportForm
                         emailReport.BodyFormat = Microsoft.Office.Interop.Outlook.OlBodyFormat.olFormatHTML
                         emailReport.Subject = CStr(GetReportSubjectFromFile(strReportFile, fullFolderPath))
                         Me.Close()
-                        emailReport.Display()
+                        emailReport.Display(False)
 
                     End If
 

@@ -6,6 +6,9 @@ Namespace GalreZa
     Public Enum ReportType
         XSL_EMAIL
         EXCEL
+        ' The names ReportForm uses for the same values.
+        MailReport = XSL_EMAIL
+        ExcelReport = EXCEL
     End Enum
 
     ''' <summary>
@@ -21,6 +24,10 @@ Namespace GalreZa
         Excel_Timeline_Report
         Excel_GraphEmployeeHours_Report
         Excel_GraphProjectHours_Report
+        ' The names ReportForm uses for the same values.
+        Timeline = Excel_Timeline_Report
+        GraphEmployeeHours = Excel_GraphEmployeeHours_Report
+        GraphProjectHours = Excel_GraphProjectHours_Report
     End Enum
 
 End Namespace

@@ -225,7 +225,7 @@ Namespace GalreZa
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("ShouldAlwaysMoveCompleted")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property ShouldAlwaysMoveCompleted() As String
             Get
                 Return CType(Me("ShouldAlwaysMoveCompleted"),String)
@@ -724,6 +724,30 @@ Namespace GalreZa
             End Get
             Set
                 Me("DoneReplyMaxMoveAttempts") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
+        Public Property ShouldUseExchange2007() As Boolean
+            Get
+                Return CType(Me("ShouldUseExchange2007"),Boolean)
+            End Get
+            Set
+                Me("ShouldUseExchange2007") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
+        Public Property ShouldUseSSLConnection() As Boolean
+            Get
+                Return CType(Me("ShouldUseSSLConnection"),Boolean)
+            End Get
+            Set
+                Me("ShouldUseSSLConnection") = value
             End Set
         End Property
     End Class

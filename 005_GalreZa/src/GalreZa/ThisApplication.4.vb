@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On
 
 Imports Microsoft.Office.Core
-Imports CYVETO.Framework.VSTO.Outlook.AddIns
 Imports CYVETO.Registration
 
 Namespace GalreZa

@@ -4,7 +4,6 @@ Option Infer Off
 
 Imports Microsoft.Office.Core
 Imports System.Runtime.InteropServices
-Imports CYVETO.Framework.VSTO.Outlook.AddIns
 
 Imports CYVETO.Framework.VSTO.Outlook.Core
 Imports CYVETO.Framework.VSTO.Outlook.Objects
@@ -47,7 +46,7 @@ Partial Public Class ThisApplication
     ''' explorer key, and Explorer_Closed looks it up, disposes it and removes the entry, so each
     ''' explorer has at most one bar here.
     ''' </summary>
-    Private m_MapBars As Hashtable
+    Private m_MapBars As Hashtable = New Hashtable
     Private m_explorers As Microsoft.Office.Interop.Outlook.Explorers
     Private m_blnRunUnInitHandler As Boolean
     Private mCdoSession As Interop.MAPI.Session
@@ -95,14 +94,14 @@ Partial Public Class ThisApplication
     ''' closes, and InitialiseInspectorToolbarSettings applies it again; the four geometry fields
     ''' are applied only when none of them is -1.
     ''' </summary>
-    Private isItbEnable As Boolean
-    Private isItbVisible As Boolean
-    Private itbPosition As MsoBarPosition
-    Private itbProtection As MsoBarProtection
-    Private itbLeft As Integer
-    Private itbTop As Integer
-    Private itbRowIndex As Integer
-    Private itbWidth As Integer
+    Private isItbEnable As Boolean = True
+    Private isItbVisible As Boolean = True
+    Private itbPosition As MsoBarPosition = MsoBarPosition.msoBarTop
+    Private itbProtection As MsoBarProtection = MsoBarProtection.msoBarNoChangeVisible
+    Private itbLeft As Integer = -1
+    Private itbTop As Integer = -1
+    Private itbRowIndex As Integer = -1
+    Private itbWidth As Integer = -1
 
 
     ''' <summary>

@@ -387,7 +387,7 @@ Namespace GalreZa
 
             While Not currentItem Is Nothing
                 ' The wrapper may come back as Nothing, and such items are skipped.
-                Dim i As Objects.Item = Objects.OutlookItem.Create(currentItem)
+                Dim i As Objects.Item = OutlookItem.Create(currentItem)
 
                 If Not i Is Nothing Then
 

@@ -266,6 +266,61 @@ Namespace GalreZa
       End If
     End Sub
 
+    ''' <summary>
+    ''' Applies the view to the current folder
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub ApplyView()
+      Try
+        ' The Finally block restores the default cursor on every path, including the early
+        ' Exit Sub returns.
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+
+        ' Wraps the active explorer's current folder, so the view goes to whichever folder the
+        ' user is viewing.
+        Dim inected As OutlookFolder = OutlookFolder.Create(ThisApplication.CYVETOOutlookInstance.ActiveExplorer.CurrentFolder.MapiFolder)
+
+        'first grab the view in the int data folder
+        Dim pSourceCodePath As String = System.AppDomain.CurrentDomain.BaseDirectory
+        Dim pViewName As String = ViewName
+
+        ' The view XML is read from the per-user application data folder; the copy in the
+        ' install directory only seeds it.
+        Dim mSRVFileToSet As String = System.IO.Path.Combine(Configuration.GetApplicationDataPath(True).FullName, "GalreZaViewXML.xml")
+        ' The seed is copied on first use only, and later runs reuse the copied file even if
+        ' the seed changes.
+        If System.IO.File.Exists(mSRVFileToSet) = False Then
+          'lets grab it out of the directory
+          Dim mSourcePath As String = System.IO.Path.Combine(pSourceCodePath, "GalreZaViewXML.xml")
+          If System.IO.File.Exists(mSourcePath) = True Then
+            Try
+              ' File.Copy does not overwrite; an IOException here shows the warning and
+              ' stops without applying the view.
+              System.IO.File.Copy(mSourcePath, mSRVFileToSet)
+            Catch ex As IO.IOException
+              MessageBox.Show(mSRVFileToSet & " was not found. Please check if the file exists.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+              Exit Sub
+            End Try
+          Else
+            MessageBox.Show(mSRVFileToSet & " was not found. Please check if the file exists.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+          End If
+        End If
+
+        ' Reads the whole XML into memory; a read failure propagates after the cursor is
+        ' reset.
+        Dim objReader As New IO.StreamReader(mSRVFileToSet)
+        Dim strXML As String = objReader.ReadToEnd
+        objReader.Close()
+
+        'Apply the view to specific folder
+        inected.CreateGalreZaView(strXML, pViewName)
+      Finally
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+      End Try
+
+    End Sub
+
     Public Shared Function GetLogFilePath() As String
       Dim logFileName As String = GalreZa.Configuration.LoggingFileName()
       ' With no configured name, the log goes to the user's roaming application data folder, for
