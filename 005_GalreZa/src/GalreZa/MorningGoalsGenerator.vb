@@ -577,6 +577,36 @@ Public Class MorningGoalsGenerator
 		Return success
 	End Function
 
+#Region " Counter "
+
+	''' <summary>
+	''' The most items one counter pass walks.
+	''' </summary>
+	Private Const cMaxCounterItems As Integer = 50
+
+	''' <summary>
+	''' Gives the range of 0-based indexes over itemCount items (sorted oldest first) for a For
+	''' loop from counterStart To counterEnd Step counterStep, walking at most cMaxCounterItems of
+	''' them. A forward date range (start not after end) walks down from the newest item; a
+	''' reversed range walks up from the oldest. For example 200 items forward give 199 down to
+	''' 150, and 10 items reversed give 0 up to 9. With no items the loop runs zero times.
+	''' </summary>
+	Public Shared Function GetCounterStep(ByVal startDate As DateTime, ByVal endDate As DateTime, ByVal itemCount As Integer) As counterStep
+		Dim result As New counterStep
+		If startDate <= endDate Then
+			result.counterStart = itemCount - 1
+			result.counterEnd = Math.Max(itemCount - cMaxCounterItems, 0)
+			result.counterStep = -1
+		Else
+			result.counterStart = 0
+			result.counterEnd = Math.Min(itemCount, cMaxCounterItems) - 1
+			result.counterStep = 1
+		End If
+		Return result
+	End Function
+
+#End Region
+
 #Region " GetFolderSummaryXmlReport private class "
 
 	''' <summary>
@@ -761,5 +791,14 @@ Public Class MorningGoalsGenerator
 		Return fs
 	End Function
 
+End Class
+
+''' <summary>
+''' The bounds and direction of a counting loop, as MorningGoalsGenerator.GetCounterStep gives them.
+''' </summary>
+Public Class counterStep
+	Public counterStart As Integer
+	Public counterEnd As Integer
+	Public counterStep As Integer
 End Class
 End Namespace
