@@ -13,7 +13,7 @@ Namespace GalreZa
 ''' </summary>
 Public Class ExcelWrapper
 
-    Inherits COMObject
+    Inherits CYVETO.Framework.VSTO.Outlook.COMObject
 
     Friend olExcel As Microsoft.Office.Interop.Excel.Application
     ''' <summary>
