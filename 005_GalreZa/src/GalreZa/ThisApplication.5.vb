@@ -87,8 +87,8 @@ Partial Public Class ThisApplication
 
     ''' <summary>
     ''' Builds a Registration object from the product constants, decrypts the stored registration
-    ''' with bPublicKey and sets the shared gbolRegistered flag from the status: trial and expired
-    ''' give True, registered and any other status give False. Explorer_Created later passes this
+    ''' with bPublicKey and sets the shared gbolRegistered flag from the status: trial and registered
+    ''' give True, expired and any other status give False. Explorer_Created later passes this
     ''' flag to each new bar. Returns True whenever the check finishes, whatever the status.
     ''' </summary>
     Public Function SetupRegistration() As Boolean
@@ -119,12 +119,12 @@ Partial Public Class ThisApplication
             ElseIf (Status = RegistrationStatus.eTimeExpired) Then
 
                 ' Trial version has expired
-                gbolRegistered = True
+                gbolRegistered = False
 
             ElseIf (Status = RegistrationStatus.eRegistered) Then
 
                 ' Successfully registered
-                gbolRegistered = False
+                gbolRegistered = True
             Else
                 ' Registration
                 gbolRegistered = False
