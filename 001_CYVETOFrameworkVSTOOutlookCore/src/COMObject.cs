@@ -103,11 +103,8 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 		{
 			if (o == null)
 				throw new CYVETO.Framework.VSTO.Outlook.Core.Exceptions.ArgumentException("ctor requires non-null object for o");
-			// Marshal.IsComObject is true only for RCWs, so plain .NET objects are rejected before
-			// anything is counted or registered.
-			if (!Marshal.IsComObject(o))
-				throw new CYVETO.Framework.VSTO.Outlook.Core.Exceptions.ArgumentException("object is not a Com object");
-			
+			// Plain .NET objects standing in for Outlook (no COM under Mono) are wrapped and
+			// counted like RCWs; only the release skips them.
 			_comobj = o;
 			this.DebugInfo = DebugInfo;
 			// Counts this wrapper against its RCW. A second wrapper around the same RCW raises the
@@ -194,7 +191,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 				if (AdjustRCWTable(_comobj, -1))
 				{
 					// if we're bringing it to 0, release it
-					int refs = Marshal.ReleaseComObject(_comobj);
+					int refs = ReleaseComObject(_comobj);
 					// ReleaseComObject returns the RCW's remaining reference count. A positive
 					// value means other references remain, so the object is kept for DisposeAll.
 					if (refs > 0)
@@ -237,7 +234,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 
 		protected object Method(string property, object[] args)
 		{
-			BindingFlags bflags = BindingFlags.Static | BindingFlags.Public | BindingFlags.InvokeMethod;
+			BindingFlags bflags = BindingFlags.Static | BindingFlags.Instance | BindingFlags.Public | BindingFlags.InvokeMethod;
 			// InvokeMember on the runtime COM type makes a late-bound call, passing args as the
 			// method's parameters.
 			return comobj.GetType().InvokeMember(property, bflags, null, comobj, args);
@@ -252,7 +249,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 		{
 			try
 			{
-				BindingFlags bflags = BindingFlags.Public | BindingFlags.GetProperty;
+				BindingFlags bflags = BindingFlags.Public | BindingFlags.Instance | BindingFlags.GetProperty;
 				return comobj.GetType().InvokeMember(property, bflags, null, comobj, new object[0]);
 			}
 			catch (TargetInvocationException e)
@@ -272,6 +269,13 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 						throw e.InnerException;
 					}
 				}
+				return null;
+			}
+			catch (MissingMemberException)
+			{
+				// A managed object without the property reads like a failed COM read.
+				if (throwexception)
+					throw;
 				return null;
 			}
 		}
@@ -308,6 +312,15 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 		{
 			// Missing or failed string properties come back as an empty string, not null.
 			return StringProp(property, string.Empty);
+		}
+
+		/// <summary>
+		/// Marshal.ReleaseComObject for COM objects only; a managed object has no RCW to release
+		/// (and ReleaseComObject would throw on it, fatally inside a finalizer).
+		/// </summary>
+		public static int ReleaseComObject(object o)
+		{
+			return Marshal.IsComObject(o) ? Marshal.ReleaseComObject(o) : 0;
 		}
 
 		#region Destructor
@@ -458,7 +471,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 					}
 					// Releases repeatedly until the count reaches zero, dropping every reference
 					// this process holds on the parked object.
-					while (Marshal.ReleaseComObject(o) > 0)
+					while (ReleaseComObject(o) > 0)
 					{
 						// keep releasing until the count goes to 0
 					}

@@ -4,7 +4,6 @@
  */
 using System;
 using CYVETO.Framework.VSTO.Outlook.Core.Objects;
-using CYVETO.Framework.VSTO.Outlook.Core.Local;
 using System.Windows.Forms;
 using System.ComponentModel.Design;
    

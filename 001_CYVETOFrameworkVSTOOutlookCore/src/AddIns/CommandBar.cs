@@ -146,7 +146,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
                 // only the following code is executed.
                 if (msoBar != null)
                 {
-                    Marshal.ReleaseComObject(msoBar);
+                    COMObject.ReleaseComObject(msoBar);
                     msoBar = null;
                 }
             }

@@ -121,6 +121,25 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 				Style = MsoButtonStyle.msoButtonCaption;
 		}
 
+		/// <summary>
+		/// Gives the new Office button the style and face set so far, and listens for its clicks.
+		/// </summary>
+		protected override void OnCreated()
+		{
+			base.OnCreated();
+			Button.Style = m_Style;
+			SetFace();
+			Button.Click += Button_Click;
+		}
+
+		protected override void Dispose(bool disposing)
+		{
+			if (!disposed && IsAttached)
+				Button.Click -= Button_Click;
+			disposed = true;
+			base.Dispose(disposing);
+		}
+
 		private void Button_Click(Microsoft.Office.Core.CommandBarButton Ctrl, ref bool CancelDefault)
 		{
 			OnClick();

@@ -107,6 +107,20 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 			}
 		}
 
+		/// <summary>
+		/// Gives the new Office combo box the items, text and width set so far, and listens for
+		/// its changes.
+		/// </summary>
+		protected override void OnCreated()
+		{
+			base.OnCreated();
+			for (int i = 0; i < m_Items.Count; i++)
+				Combo.AddItem((string)m_Items[i], i + 1);
+			Combo.Text = m_Text;
+			Combo.Width = m_Width;
+			Combo.Change += Combo_Change;
+		}
+
 		private void Combo_Change(Microsoft.Office.Core.CommandBarComboBox Ctrl)
 		{
 			OnChange();

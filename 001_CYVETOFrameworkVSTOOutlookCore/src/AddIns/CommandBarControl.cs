@@ -189,7 +189,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 				}
 				if (msoControl != null)
 				{
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(msoControl);
+					COMObject.ReleaseComObject(msoControl);
 					msoControl = null;
 				}
 			}

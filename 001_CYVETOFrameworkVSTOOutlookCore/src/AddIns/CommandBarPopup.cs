@@ -23,9 +23,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 
 		private bool m_disposed = false;
 	
-		protected CommandBarPopup Popup 
+		protected Microsoft.Office.Core.CommandBarPopup Popup 
 		{
-			get { return (CommandBarPopup) msoControl; }
+			get { return (Microsoft.Office.Core.CommandBarPopup) msoControl; }
 		}
 
 		#region Constructor

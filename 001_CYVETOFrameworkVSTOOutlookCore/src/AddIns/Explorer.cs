@@ -32,6 +32,17 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 		private ExplorerEvents_Event explorerEvents;
 		private bool isCreated = false;
 
+		/// <summary>
+		/// Wraps an Outlook explorer and hooks its Close and ViewSwitch events.
+		/// </summary>
+		public Explorer(object explorer) : base(explorer)
+		{
+			this.explorer = (Microsoft.Office.Interop.Outlook.Explorer)explorer;
+			explorerEvents = (ExplorerEvents_Event)explorer;
+			explorerEvents.Close += tmpExplorer_ExplorerEvents_Event_Close;
+			explorerEvents.ViewSwitch += tmpExplorer_ExplorerEvents_Event_ViewSwitch;
+		}
+
 		public CommandBars CommandBars
 		{
 			get

@@ -12,7 +12,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
     /// <summary>
     /// Summary description for Inspector.
     /// </summary>
-    public class Inspector
+    public class Inspector : IDisposable
     {
         /// <summary>
         /// Delegate for an inspector event.
@@ -26,8 +26,28 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 
         private bool disposed = false;
         
-        private Inspector inspector = null;
+        private iac inspector = null;
         private iae inspectorEvents = null;
+
+        /// <summary>
+        /// Wraps an Outlook inspector and hooks its Close event.
+        /// </summary>
+        public Inspector(object inspector)
+        {
+            this.inspector = (iac)inspector;
+            inspectorEvents = (iae)inspector;
+            inspectorEvents.Close += tmpInspector_InspectorEvents_Event_Close;
+        }
+
+        /// <summary>
+        /// Unhooks the Close event.
+        /// </summary>
+        public void Dispose()
+        {
+            if (!disposed)
+                inspectorEvents.Close -= tmpInspector_InspectorEvents_Event_Close;
+            disposed = true;
+        }
 
 		private void tmpInspector_InspectorEvents_Event_Close()
 		{

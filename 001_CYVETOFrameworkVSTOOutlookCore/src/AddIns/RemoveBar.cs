@@ -54,7 +54,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 				for(int i = 1; i <= oAllExplorers.Count; i++)
 				{
 					Outlook.Explorer oE = (oAllExplorers[i]);
-					foreach(CommandBar oBar in oE.CommandBars)
+					foreach(Microsoft.Office.Core.CommandBar oBar in oE.CommandBars)
 					{
 						// The third argument makes the comparison ignore case, so "MyBar" matches
 						// "mybar".
@@ -66,16 +66,16 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 							al.Add(oBar);
 						}
 						else
-							System.Runtime.InteropServices.Marshal.ReleaseComObject(oBar);
+							COMObject.ReleaseComObject(oBar);
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(oE);
+					COMObject.ReleaseComObject(oE);
 					oE = null;
 				}
 
 				foreach(Microsoft.Office.Core.CommandBar oBar in al)
 				{
 					oBar.Delete();
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(oBar);
+					COMObject.ReleaseComObject(oBar);
 				}
 
 			}
@@ -90,12 +90,12 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 			{
 				if(oAllExplorers != null)
 				{
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(oAllExplorers);
+					COMObject.ReleaseComObject(oAllExplorers);
 					oAllExplorers = null;
 				}
 				if(oNS != null)
 				{
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(oNS);
+					COMObject.ReleaseComObject(oNS);
 					oNS = null;
 				}
 			}

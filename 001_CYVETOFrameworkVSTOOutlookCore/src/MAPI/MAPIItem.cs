@@ -143,7 +143,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.MAPI
                                 }
                                 else
                                 {
-                                    Diagnostics.Log.Warn("GetItemFromID({0}, {1}) returned not supported object type", _entryId, _storeEntryId);
+                                    Diagnostics.Log.Info("GetItemFromID({0}, {1}) returned not supported object type", _entryId, _storeEntryId);
                                     _body = "";
                                 }
                             }

@@ -63,7 +63,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 					foreach (Microsoft.Office.Core.COMAddIn addIn in addIns)
 					{
 						list.Add(addIn.Description);
-						Marshal.ReleaseComObject(addIn);
+						COMObject.ReleaseComObject(addIn);
 					}
 				}
 				catch (Exception exception)
@@ -74,7 +74,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 				{
 					if (addIns != null)
 					{
-						Marshal.ReleaseComObject(addIns);
+						COMObject.ReleaseComObject(addIns);
 						addIns = null;
 					}
 				}
@@ -157,7 +157,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 							{
 								if (controls != null)
 								{
-									Marshal.ReleaseComObject(controls);
+									COMObject.ReleaseComObject(controls);
 								}
 							}
 						}
@@ -166,7 +166,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 					{
 						if (commandBars != null)
 						{
-							Marshal.ReleaseComObject(commandBars);
+							COMObject.ReleaseComObject(commandBars);
 						}
 					}
 				}
@@ -175,7 +175,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 			{
 				if (inspectors != null)
 				{
-					Marshal.ReleaseComObject(inspectors);
+					COMObject.ReleaseComObject(inspectors);
 				}
 			}
 		}
@@ -195,7 +195,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 			foreach (Microsoft.Office.Interop.Outlook.Explorer explorer in this.explorers)
 			{
 				explorer.Close();
-				Marshal.ReleaseComObject(explorer);
+				COMObject.ReleaseComObject(explorer);
 			}
 		}
 		private void Explorers_NewExplorer(Microsoft.Office.Interop.Outlook.Explorer explorer)
@@ -228,12 +228,12 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 			{
 				if (explorer != null)
 				{
-					Marshal.ReleaseComObject(explorer);
+					COMObject.ReleaseComObject(explorer);
 					explorer = null;
 				}
 				if (inspectors != null)
 				{
-					Marshal.ReleaseComObject(inspectors);
+					COMObject.ReleaseComObject(inspectors);
 					inspectors = null;
 				}
 			}
@@ -300,6 +300,19 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 		public void Quit()
 		{
 			this.olApp.Quit();
+		}
+		/// <summary>
+		/// Hooks the application's new explorers and inspectors and reads its version.
+		/// </summary>
+		private ApplicationObject(Microsoft.Office.Interop.Outlook.Application olApp) : base(olApp)
+		{
+			this.olApp = olApp;
+			this.explorers = olApp.Explorers;
+			this.inspectors = olApp.Inspectors;
+			this.explorers.NewExplorer += this.Explorers_NewExplorer;
+			this.inspectors.NewInspector += this.Inspectors_NewInspector;
+			OutlookVersion(olApp);
+			this.EnableShutdownHooks();
 		}
 		public static ApplicationObject CreateApplication()
 		{

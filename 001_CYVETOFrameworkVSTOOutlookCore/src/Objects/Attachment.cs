@@ -108,7 +108,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 
 				return true;
 			}
-			catch (ArgumentException)
+			catch (System.ArgumentException)
 			{
 				return false;
 			}

@@ -162,6 +162,57 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 				return StringProp("Subject");
 			}
 		}
+		/// <summary>
+		/// The time an item is listed by, as MAPIItem takes it: mail by delivery, appointments by
+		/// start, anything else by its last change.
+		/// </summary>
+		public DateTime DisplayTimeUtc
+		{
+			get
+			{
+				if (comobj is MailItem)
+					return ToUtc(DateTimeProp("ReceivedTime"));
+				DateTime start = StartTimeUtc;
+				return start != DateTime.MinValue ? start : LastModificationTimeUtc;
+			}
+		}
+		public string EmailAddresses
+		{
+			get { return Combine("Email1Address", "Email2Address", "Email3Address"); }
+		}
+		public string ParentFolderName
+		{
+			get
+			{
+				using (Folder parent = Parent)
+				{
+					return parent != null ? parent.Name : string.Empty;
+				}
+			}
+		}
+		public string PhoneNumbers
+		{
+			get { return Combine("BusinessTelephoneNumber", "MobileTelephoneNumber", "HomeTelephoneNumber"); }
+		}
+		public string StreetAddresses
+		{
+			get { return Combine("HomeAddress", "BusinessAddress", "OtherAddress"); }
+		}
+		/// <summary>
+		/// Joins the non-empty string properties with ";", as MAPIItem does; items without them
+		/// give an empty string.
+		/// </summary>
+		private string Combine(params string[] properties)
+		{
+			string s = "";
+			foreach (string property in properties)
+			{
+				string value = StringProp(property);
+				if (value != null && value.Length > 0)
+					s += (s.Length > 0 ? ";" : "") + value;
+			}
+			return s;
+		}
 		public virtual IAttachment[] Attachments
 		{
 			get

@@ -18,7 +18,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 		private Folder Folder
 		{
 			get { 
-				object folder = Method("Parent");
+				object folder = Prop("Parent");
 				return folder != null ? new Folder((Outlook.MAPIFolder)folder) : null;
 			}
 		}

@@ -2,7 +2,6 @@
  * Adapts a MapiLib attachment to IAttachment by forwarding each property to it without caching.
  * The constructor can read the body once in advance, controlled by the static PrefetchBodies flag.
  */
-using CYVETO.Framework.VSTO.Outlook.Core.Local;
 using MapiLib;
 
 namespace CYVETO.Framework.VSTO.Outlook.Core.Objects

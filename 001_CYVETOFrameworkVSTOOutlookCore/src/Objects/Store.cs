@@ -4,7 +4,6 @@
  */
 using System;
 using MapiLib;
-using CYVETO.Framework.VSTO.Outlook.Core.Local;
 
 namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 {
