@@ -80,30 +80,37 @@ namespace CYVETO.Framework.VSTO.Outlook
             try
             {
                 object[] args = new object[] { value };
+                // A managed object has no dispatch put: it takes SetProperty, and an enum as
+                // its property's own enum type, as COM would convert it.
+                bool com = Marshal.IsComObject(comobj);
+                PropertyInfo info = com || value == null ? null : comobj.GetType().GetProperty(property);
+                if (info != null && info.PropertyType.IsEnum)
+                    args[0] = Enum.ToObject(info.PropertyType, value);
                 comobj.GetType().InvokeMember(
                         property,
-                        BindingFlags.Public | BindingFlags.PutDispProperty,
+                        BindingFlags.Public | BindingFlags.Instance | (com ? BindingFlags.PutDispProperty : BindingFlags.SetProperty),
                         null,
                         comobj,
                         args);
             }
-            catch (System.Runtime.InteropServices.COMException cex)
+            catch (Exception cex) when (cex is System.Runtime.InteropServices.COMException || cex is TargetInvocationException || cex is MissingMemberException)
             {
-                // Exceptions other than COMException are not caught here and propagate whatever
-                // throwexception says.
+                // A COM error, a failed setter or a missing property is dropped unless
+                // throwexception asks for it.
                 if (throwexception)
                 {
                     // Invoke errors arrive wrapped. An inner COMException is converted to the
                     // framework's exception type, and any other inner exception is rethrown
                     // unwrapped.
-                    if (cex.InnerException.GetType() == typeof(System.Runtime.InteropServices.COMException))
+                    Exception inner = cex.InnerException ?? cex;
+                    if (inner.GetType() == typeof(System.Runtime.InteropServices.COMException))
                     {
-                        System.Runtime.InteropServices.COMException comException = (System.Runtime.InteropServices.COMException)cex.InnerException;
+                        System.Runtime.InteropServices.COMException comException = (System.Runtime.InteropServices.COMException)inner;
                         throw CYVETO.Framework.VSTO.Outlook.Core.Exceptions.COMException.GetException("Could not get property \"" + property + "\"", comException); // wrap the exception in our type of COMException
                     }
                     else
                     {
-                        throw cex.InnerException;
+                        throw inner;
                     }
                 }
             }

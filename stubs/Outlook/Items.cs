@@ -567,7 +567,7 @@ namespace Microsoft.Office.Interop.Outlook
             UserProperty property = Find(Name);
             if (property != null)
             {
-                if (property.Type != Type) throw new COMException("The property " + Name + " exists with another type.");
+                if (property.Type != Type) throw new COMException("The property " + Name + " exists with another type.", unchecked((int)0x80020005));
                 return property;
             }
             property = new UserProperty(item, Name, Type, null);

@@ -108,7 +108,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		public MailItem CreateMailItem()
 		{
 			// The as cast gives null rather than throwing if the created item is not a MailItem.
-			return olApp.CreateItem(OlItemType.olMailItem) as MailItem;
+			return olApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem) as MailItem;
 		}
 
 		/// <summary>
@@ -120,7 +120,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			{
 				object[] inspectorInfo = new object[] { inspector.Caption, inspector.ToString() };
 
-				foreach (CommandBar commandBar in inspector.CommandBars)
+				foreach (Microsoft.Office.Core.CommandBar commandBar in inspector.CommandBars)
 				{
 					// Each bar's Controls collection is released in finally, even if reading a
 					// control throws, so every bar's reference is given back.
@@ -130,7 +130,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 						controls = commandBar.Controls;
 						object[] commandBarInfo = new object[] { commandBar.Name, controls.Count };
 
-						foreach (CommandBarControl control in controls)
+						foreach (Microsoft.Office.Core.CommandBarControl control in controls)
 						{
 							object[] controlInfo = new object[] { control.ToString(), control.Caption, control.TooltipText, control.Type.ToString() };
 						}
@@ -139,7 +139,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 					{
 						if (controls != null)
 						{
-							Marshal.ReleaseComObject(controls);
+							COMObject.ReleaseComObject(controls);
 							controls = null;
 						}
 					}
@@ -200,12 +200,12 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			}
 			finally {
 				if (activeExplorer != null) {
-					Marshal.ReleaseComObject(activeExplorer);
+					COMObject.ReleaseComObject(activeExplorer);
 					activeExplorer = null;
 				}
 
 				if (activeInspectors != null) {
-					Marshal.ReleaseComObject(activeInspectors);
+					COMObject.ReleaseComObject(activeInspectors);
 					activeInspectors = null;
 				}
 			}
@@ -342,7 +342,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 					foreach (COMAddIn comAddIn  in OutlookApp.COMAddIns)
 					{
 						addInsList.Add(comAddIn.Description);
-						Marshal.ReleaseComObject(comAddIn);
+						COMObject.ReleaseComObject(comAddIn);
 					}
 				}
 				catch(System.Exception)
@@ -398,7 +398,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 				if (activeExplorer != null)
 				{
 					active = true;
-					Marshal.ReleaseComObject(activeExplorer);
+					COMObject.ReleaseComObject(activeExplorer);
 					activeExplorer = null;
 				}
 				return active;
@@ -419,11 +419,14 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
         private ApplicationObject(Application olApp)
         {
             // The constructor is private, so instances come only from CreateApplication.
-            LogHandler.Log("Creating ApplicationObject.");
+            Log.Debug("Creating ApplicationObject.");
 
             this.olApp = olApp;
             this.explorers = this.olApp.Explorers;
             this.inspectors = this.olApp.Inspectors;
+            this.explorers.NewExplorer += Explorers_NewExplorer;
+            this.inspectors.NewInspector += Inspectors_NewInspector;
+            OutlookVersion(olApp);
 
             // on Outlook 2000 system shutdown/logoff does not send
             // any normal cleanup events, add our own handler
@@ -475,7 +478,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
             foreach (Microsoft.Office.Interop.Outlook.Explorer explorer in explorers)
             {
                 explorer.Close();
-                Marshal.ReleaseComObject(explorer);
+                COMObject.ReleaseComObject(explorer);
             }
         }
 

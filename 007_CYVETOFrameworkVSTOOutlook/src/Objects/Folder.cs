@@ -149,7 +149,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		{
 			get
 			{
-				return folderObj.DefaultItemType;
+				return (OlItemType)folderObj.DefaultItemType;
 			}
 	    }
 

@@ -321,7 +321,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		{
 			get
 			{
-				return itemObj.Importance;
+				return (OlImportance)itemObj.Importance;
 			}
 			set
 			{
@@ -615,5 +615,6 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		SaveAndClose = 0,
 		DiscardChangesAndSave = 1,
 		PromptForSaveBeforeClosing = 2,
+		olPromptForSave = PromptForSaveBeforeClosing,
 	}
 }

@@ -55,6 +55,14 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		/// Always deletes the current first entry, because each delete shifts the rest down; an
 		/// empty collection exits at once.
 		/// </summary>
+		/// <summary>
+		/// Adds a property with no value yet.
+		/// </summary>
+		public UserProperty Add(string key, Microsoft.Office.Interop.Outlook.OlUserPropertyType type)
+		{
+			return new UserProperty(olProps.Add(key, type, false, null));
+		}
+
 		public void RemoveAll()
 		{
 			while (olProps.Count > 0)
@@ -88,7 +96,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 				{
 					if (olProp != null)
 					{
-						Marshal.ReleaseComObject(olProp);
+						COMObject.ReleaseComObject(olProp);
 						olProp = null;
 					}
 				}
