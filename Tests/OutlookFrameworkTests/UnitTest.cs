@@ -8,7 +8,6 @@ using NUnit.Framework;
 using CYVETO.Framework.VSTO.Outlook;
 using CYVETO.Framework.VSTO.Outlook.AddIns;
 using CYVETO.Framework.VSTO.Outlook.Core;
-using CYVETO.Framework.VSTO.Outlook.Extensions;
 using CYVETO.Framework.VSTO.Outlook.Objects;
 
 namespace CYVETO.Framework.VSTO.Outlook
