@@ -49,6 +49,7 @@ namespace Microsoft.Office.Interop.Outlook
         public OlObjectClass Class => OlObjectClass.olNamespace;
         public Folders Folders => new Folders(this, null);
         public SyncObjects SyncObjects => syncObjects;
+        public AddressLists AddressLists => new AddressLists(this);
 
         /// <summary>Work Offline; the host's command sets it. Offline, sent mail waits in the
         /// Outbox for Send/Receive.</summary>
@@ -167,6 +168,29 @@ namespace Microsoft.Office.Interop.Outlook
         }
 
         internal static bool Same(string a, string b) => string.Equals(a, b, StringComparison.OrdinalIgnoreCase);
+    }
+
+    /// <summary>The address book: one list, the Global Address List.</summary>
+    public class AddressLists : IEnumerable
+    {
+        private readonly AddressList[] lists;
+
+        internal AddressLists(NameSpace ns) { lists = new[] { new AddressList(ns, "Global Address List") }; }
+
+        public int Count => lists.Length;
+
+        /// <summary>A 1-based position or a list name; null when there is no such list.</summary>
+        public AddressList this[object Index] => Index is string name ? lists.FirstOrDefault(l => l.Name == name)
+            : Convert.ToInt32(Index) >= 1 && Convert.ToInt32(Index) <= lists.Length ? lists[Convert.ToInt32(Index) - 1] : null;
+
+        public IEnumerator GetEnumerator() => lists.GetEnumerator();
+    }
+
+    public class AddressList
+    {
+        internal AddressList(NameSpace ns, string name) { Name = name; }
+
+        public string Name { get; }
     }
 
     public delegate void SyncObjectEvents_SyncStartEventHandler();
