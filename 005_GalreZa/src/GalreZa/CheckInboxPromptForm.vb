@@ -1,3 +1,5 @@
+Imports CYVETO.Framework.VSTO.Outlook
+
 Namespace GalreZa
 ''' <summary>
 ''' Asks whether the completed incidents left in the Inbox's zsCompleted folder should move to the

@@ -704,8 +704,8 @@ Namespace GalreZa
                     ' the thread's original culture. The en-US culture is in force only for the
                     ' Excel calls that follow, and it is restored on every path that reaches the
                     ' end of this block.
-                    origThreadCult = Threading.Thread.CurrentThread.CurrentCulture
-                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                    origThreadCult = System.Threading.Thread.CurrentThread.CurrentCulture
+                    System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
 
                     ' Send the Raw data to Excel
                     If Not (excelapp Is Nothing) Then
@@ -739,7 +739,7 @@ Namespace GalreZa
 
                             Else
 
-                                Threading.Thread.CurrentThread.CurrentCulture = origThreadCult
+                                System.Threading.Thread.CurrentThread.CurrentCulture = origThreadCult
                                 cleanExcel(excelapp)
                                 Exit Sub
 
@@ -757,7 +757,7 @@ Namespace GalreZa
 
                     ' The culture is restored before the Excel reference is released, on the
                     ' shown-workbook path and on the path where Excel could not be opened.
-                    Threading.Thread.CurrentThread.CurrentCulture = origThreadCult
+                    System.Threading.Thread.CurrentThread.CurrentCulture = origThreadCult
 
                     ' Release references for garbage collection 
                     cleanExcel(excelapp)

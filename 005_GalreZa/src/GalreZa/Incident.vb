@@ -243,7 +243,7 @@ Namespace GalreZa
             Try
                 ' Both the caller's request and the Outbox check must allow the reply.
                 If sendReply AndAlso doSendReply Then
-                    SendReply(isIncidentCancelled)
+                    Me.SendReply(isIncidentCancelled)
                 End If
             Catch ex As System.Runtime.InteropServices.COMException
                 Throw New IncidentException("The incident was moved and marked as completed, however, a reply could not be sent.", ex)

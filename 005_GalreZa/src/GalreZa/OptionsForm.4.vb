@@ -446,13 +446,13 @@ Partial Public Class OptionsForm
             txtFileName.Text = fdlgsaveFileDialog.FileName
 
             ' So create it if it doesn't exist
-            System.IO.File.Open(txtFileName.Text, IO.FileMode.OpenOrCreate).Close()
+            System.IO.File.Open(txtFileName.Text, System.IO.FileMode.OpenOrCreate).Close()
         End If
 
     End Sub
 
     Private Sub btnView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView.Click
-        If IO.File.Exists(txtFileName.Text) = False Then
+        If System.IO.File.Exists(txtFileName.Text) = False Then
             MessageBox.Show("Log file not found. Possible reasons:" & vbCrLf & "1) The Log file can only be created after completion of at least one incident." & vbCrLf & "2) The Log file was moved or deleted.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ' Process.Start on a file path opens it with the program the shell associates with
@@ -725,11 +725,11 @@ Partial Public Class OptionsForm
         If txtSoundFile.Text <> "" Then
             Dim file As String = txtSoundFile.Text
 
-            If Not IO.File.Exists(file) Then
-                file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, txtSoundFile.Text)
+            If Not System.IO.File.Exists(file) Then
+                file = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, txtSoundFile.Text)
             End If
 
-            If Not IO.File.Exists(file) Then
+            If Not System.IO.File.Exists(file) Then
                 mErrorProvider.SetIconAlignment(txtSoundFile, ErrorIconAlignment.MiddleLeft)
                 mErrorProvider.SetError(txtSoundFile, "File doesn't exist!")
                 Dim response As DialogResult = MessageBox.Show("The specified sound file does not exist! Do you want to select an existing file?", strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
@@ -756,11 +756,11 @@ Partial Public Class OptionsForm
         If txtBooSoundFile.Text <> "" Then
             Dim file As String = txtBooSoundFile.Text
 
-            If Not IO.File.Exists(file) Then
-                file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, txtBooSoundFile.Text)
+            If Not System.IO.File.Exists(file) Then
+                file = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, txtBooSoundFile.Text)
             End If
 
-            If Not IO.File.Exists(file) Then
+            If Not System.IO.File.Exists(file) Then
                 mErrorProvider.SetIconAlignment(txtBooSoundFile, ErrorIconAlignment.MiddleLeft)
                 mErrorProvider.SetError(txtBooSoundFile, "File doesn't exist!")
                 Dim response As DialogResult = MessageBox.Show("The specified sound file does not exist! Do you want to select an existing file?", strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)

@@ -107,7 +107,7 @@ Namespace GalreZa
       ' There are three outcomes. If the named view exists but is not current, it is only applied
       ' and nothing is rebuilt. If it exists and is current, the user must confirm, and then it is
       ' removed and rebuilt. If it does not exist, it is built.
-      Dim objView As Outlook.View
+      Dim objView As CYVETO.Framework.VSTO.Outlook.Objects.View
 
       ' Validate Parameters
       If pViewXML = "" Then
@@ -309,7 +309,7 @@ Namespace GalreZa
         ' Find folder
         objFolders = Me.mMAPIFolder.Folders
         If FolderExists(objFolders, pstrFolderName) Then
-          objFolder = Me.mMAPIFolder.Folders.Item(pstrFolderName)
+          objFolder = OutlookFolder.Create(Me.mMAPIFolder.Folders.Item(pstrFolderName))
           Exit Function
         End If
 
@@ -457,54 +457,6 @@ Namespace GalreZa
 
       ' currentFolder is passed to Create without being released, so the returned wrapper owns it.
       Return Create(currentFolder)
-    End Function
-
-    ''' <summary>
-    ''' Also obsolete with the error flag. It opens a CDO session and looks for the information
-    ''' store whose name equals the first path element, then converts that store's root folder into
-    ''' an Outlook folder through its ID. When addFolder is False, that root folder is returned
-    ''' directly.
-    ''' </summary>
-    <Obsolete("Use CreateSubFolder() and GetSubFolder() instead", True)> _
-    Public Shared Function FindCreateDestinationFolder(ByRef pastrFolderName() As String, Optional ByVal addFolder As Boolean = True, Optional ByVal promptCreate As Boolean = True) As Outlook.MAPIFolder
-      Dim objMAPIFolder As Outlook.MAPIFolder
-      Dim objMAPIFolderParent As Outlook.MAPIFolder
-      Dim objOutlookParent As OutlookFolder
-      Dim objMAPISession As MAPI.Session
-      Dim objInfoStore As MAPI.InfoStore
-      Dim ctr As System.Int16
-
-      'Create a session
-      objMAPISession = New MAPI.SessionClass
-      objMAPISession.Logon(, , , False)
-
-      For Each objInfoStore In objMAPISession.InfoStores
-        If objInfoStore.Name = pastrFolderName(0) Then
-          objMAPIFolderParent = gOutlookApp.GetNamespace("MAPI").GetFolderFromID(objInfoStore.RootFolder.ID)
-          objOutlookParent = New OutlookFolder(objMAPIFolderParent)
-          If addFolder Then
-            For ctr = 1 To UBound(pastrFolderName)
-              objOutlookParent = New OutlookFolder(objMAPIFolderParent)
-              If objMAPIFolderParent Is Nothing Then
-                Return Nothing
-              End If
-            Next
-            objMAPIFolder = objMAPIFolderParent
-            Exit For
-          Else
-            Return objMAPIFolderParent
-          End If
-        End If
-      Next
-
-      Try
-        ' Logoff failures are published through the exception manager instead of propagating.
-        objMAPISession.Logoff()
-      Catch ex As System.Runtime.InteropServices.COMException
-        Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
-      End Try
-
-      Return Nothing
     End Function
 
     ''' <summary>

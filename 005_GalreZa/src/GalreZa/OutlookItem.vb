@@ -21,7 +21,7 @@ Public MustInherit Class OutlookItem
     ''' underlying Outlook object and not by the type of pItem.
     ''' </summary>
     Public Shared Function Create(ByVal pItem As Item) As OutlookItem
-        Return OutlookItem.Create(pItem.OutlookItem)
+        Return Global.GalreZa.OutlookItem.Create(pItem.OutlookItem)
     End Function
 
     ''' <summary>

@@ -322,7 +322,7 @@ Public Class ReportForm
                     Else
                         Exit Sub
                     End If
-                Catch ex As CYVETO.Framework.ExceptionManagement.InvalidStringFormatForTimeSpanException
+                Catch ex As InvalidStringFormatForTimeSpanException
                     ' Names the failing item by its parent folder path and subject, then abandons
                     ' the timeline.
                     MessageBox.Show("Invalid time format found on Outlook item " & ex.OutlookItem.Parent.FullName _

@@ -49,7 +49,7 @@ Namespace GalreZa
         ''' Raises the ProgressChanged event
         ''' </summary>
         ''' <remarks></remarks>
-        Public Sub OnProgressChanged(ByVal e As ProgressChangedEventArgs) Implements IProgressWorker.OnProgressChanged
+        Public Sub OnProgressChanged(ByVal e As ProgressChangedEventArgs)
             ' Every progress step goes through here except the empty-report case in
             ' GenerateReportEmail, which raises the event directly so it can attach an exception.
             RaiseEvent ProgressChanged(Me, e)
@@ -444,7 +444,7 @@ Namespace GalreZa
             Dim strLightBulbPath As String
             strLightBulbPath = System.IO.Path.GetDirectoryName(pXSLTPath)
             ' The image is expected in the same directory as the stylesheet file.
-            xslTransArgs.AddParam("LightBulbPath", "", IO.Path.Combine(strLightBulbPath, "lightbulb_on.png"))
+            xslTransArgs.AddParam("LightBulbPath", "", System.IO.Path.Combine(strLightBulbPath, "lightbulb_on.png"))
             ' For example, 3 additional items out of 12 incidents gives "25 %".
             xslTransArgs.AddParam("AdditionalItemsPersentage", "", GetPercentage(iAdditionItem, iTotalItems))
             xslTransArgs.AddParam("AdditionalEstTimePersentage", "", GetPercentage(iAdditionalEstimatedTimeMinutes, iTotalEstimatedTimeMinutes))

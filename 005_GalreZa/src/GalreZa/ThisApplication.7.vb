@@ -103,6 +103,12 @@ Partial Public Class ThisApplication
         Start()
     End Sub
 
+    ''' <summary>
+    ''' The add-in's start routine. Its steps are still to be written.
+    ''' </summary>
+    Private Sub Start()
+    End Sub
+
     Private Sub ThisApplication_ItemSend(ByVal item As Object, ByRef cancel As Boolean)
 
     End Sub

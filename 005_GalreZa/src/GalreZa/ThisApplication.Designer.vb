@@ -28,6 +28,19 @@ Partial Public NotInheritable Class ThisApplication
     <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> _
     Private DataHost As ICachedDataProvider
 
+    ''' <summary>
+    ''' Called by the Office runtime with its service provider; the base constructor receives the
+    ''' host item provider taken from that same provider, and the callback is kept so Initialize can
+    ''' ask it for more services later.
+    ''' </summary>
+    <System.Diagnostics.DebuggerNonUserCode(), _
+     System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> _
+    Public Sub New(ByVal RuntimeCallback As IRuntimeServiceProvider)
+        MyBase.New(CType(RuntimeCallback.GetService(GetType(IHostItemProvider)), IHostItemProvider), RuntimeCallback, "Application", Nothing, "ThisApplication")
+        Me.RuntimeCallback = RuntimeCallback
+        AddHandler Me.Shutdown, AddressOf Application_Shutdown
+    End Sub
+
     <System.Diagnostics.DebuggerNonUserCode(), _
      System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> _
     Public Sub Initialize() Implements IStartup.Initialize

@@ -45,6 +45,8 @@ Module basGlobals
 
     Public Const INC_PRO_COMMANDBAR_NAME As String = "CYVETO eXtreme Emails!"
     Public Const INC_ON_ACTION As String = "!<GalreZa>"
+    'The shared timer log folder that Sync Timer Log posts to
+    Public Const strPublicTimerLogFolder As String = "\\Public Folders\All Public Folders\GalreZaDatabase\CYVETOTimerLog"
 
     Public intNoOfTrialUses As Integer = 60
     Public strDescription As String = ""
