@@ -42,18 +42,40 @@ Public Class Tutorial
     End Sub
 
     Private Sub ShowPage(ByVal index As Integer)
+        If pnlPage.Controls.Count > 0 Then
+            Dim previous As WizardBase = mPages(mPageIndex)
+            RemoveHandler previous.BackButtonState.Changed, AddressOf PageButtonState_Changed
+            RemoveHandler previous.NextButtonState.Changed, AddressOf PageButtonState_Changed
+            RemoveHandler previous.FinishButtonState.Changed, AddressOf PageButtonState_Changed
+        End If
+
         Dim page As WizardBase = mPages(index)
         mPageIndex = index
 
         pnlPage.Controls.Clear()
         page.Dock = DockStyle.Fill
         pnlPage.Controls.Add(page)
+        AddHandler page.BackButtonState.Changed, AddressOf PageButtonState_Changed
+        AddHandler page.NextButtonState.Changed, AddressOf PageButtonState_Changed
+        AddHandler page.FinishButtonState.Changed, AddressOf PageButtonState_Changed
+        UpdateButtons()
+    End Sub
 
-        Dim isLast As Boolean = (index = mPages.Count - 1)
-        btnBack.Enabled = index > 0 AndAlso page.BackButtonState.Enabled
-        btnNext.Enabled = Not isLast
-        btnFinish.Enabled = isLast
+    ''' <summary>
+    ''' Back needs a page before this one, Next one after it, and Finish is for the last page; each
+    ''' also follows the state the shown page asks for.
+    ''' </summary>
+    Private Sub UpdateButtons()
+        Dim page As WizardBase = mPages(mPageIndex)
+        Dim isLast As Boolean = (mPageIndex = mPages.Count - 1)
+        btnBack.Enabled = mPageIndex > 0 AndAlso page.BackButtonState.Enabled
+        btnNext.Enabled = Not isLast AndAlso page.NextButtonState.Enabled
+        btnFinish.Enabled = isLast AndAlso page.FinishButtonState.Enabled
         Me.AcceptButton = If(isLast, btnFinish, btnNext)
+    End Sub
+
+    Private Sub PageButtonState_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
+        UpdateButtons()
     End Sub
 
     Private Sub btnBack_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBack.Click
