@@ -402,11 +402,11 @@ Namespace GalreZa
             Dim logFile As New IncidentPROLogFile
             Dim strLogFilePath As String = eXtremeEmails.GetLogFilePath
             If File.Exists(strLogFilePath) = False Then
-                If Directory.Exists(strLogFilePath.Substring(0, strLogFilePath.LastIndexOf("\"))) = False Then
-                    If MessageBox.Show("You have selected to log your incidents to " & strLogFilePath.Substring(0, strLogFilePath.LastIndexOf("\")) & Environment.NewLine & _
+                If Directory.Exists(Path.GetDirectoryName(strLogFilePath)) = False Then
+                    If MessageBox.Show("You have selected to log your incidents to " & Path.GetDirectoryName(strLogFilePath) & Environment.NewLine & _
                                       "This folder does not exist.  Do you want to create it? ", strProductName & " " & strVersion, _
                                   MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
-                        Directory.CreateDirectory(strLogFilePath.Substring(0, strLogFilePath.LastIndexOf("\")))
+                        Directory.CreateDirectory(Path.GetDirectoryName(strLogFilePath))
                     Else
                         MessageBox.Show("The log file has not been created.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
