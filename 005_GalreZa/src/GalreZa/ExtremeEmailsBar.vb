@@ -796,20 +796,19 @@ Namespace GalreZa
 
         Public Sub ReleaseResources()
 
-            ' Removes from each button the same delegate instance MakeButton attached. Every
-            ' button field is expected to be set, which is the case when the bar was constructed
-            ' with registered True.
-            RemoveHandler Me.IncidentButton.Clicked, Me.hndlrIncident_Click
-            RemoveHandler Me.ApplyViewButton.Clicked, Me.hndlrApplyView_Click
-            RemoveHandler Me.PriorityUpButton.Clicked, Me.hndlrPriorUp_Click
-            RemoveHandler Me.PriorityDownButton.Clicked, Me.hndlrPriorDown_Click
-            RemoveHandler Me.ReportsButton.Clicked, Me.hndlrReports_Click
-            RemoveHandler Me.MorningGoalButton.Clicked, Me.hndlrMornGoals_Click
-            RemoveHandler Me.OptionButton.Clicked, Me.hndlrOption_Click
-            RemoveHandler Me.ExportSelectionButton.Clicked, Me.hndlrExportSel_Click
-            RemoveHandler Me.DevNotesButton.Clicked, Me.hndlrDevNotes_Click
-            RemoveHandler Me.TimerButton.Clicked, Me.hndlrTimer_Click
-            RemoveHandler Me.SyncButton.Clicked, Me.hndlrSync_Click
+            ' Removes from each button the same delegate instance MakeButton attached. A bar
+            ' constructed with registered False has no buttons, so each is checked first.
+            If Me.IncidentButton IsNot Nothing Then RemoveHandler Me.IncidentButton.Clicked, Me.hndlrIncident_Click
+            If Me.ApplyViewButton IsNot Nothing Then RemoveHandler Me.ApplyViewButton.Clicked, Me.hndlrApplyView_Click
+            If Me.PriorityUpButton IsNot Nothing Then RemoveHandler Me.PriorityUpButton.Clicked, Me.hndlrPriorUp_Click
+            If Me.PriorityDownButton IsNot Nothing Then RemoveHandler Me.PriorityDownButton.Clicked, Me.hndlrPriorDown_Click
+            If Me.ReportsButton IsNot Nothing Then RemoveHandler Me.ReportsButton.Clicked, Me.hndlrReports_Click
+            If Me.MorningGoalButton IsNot Nothing Then RemoveHandler Me.MorningGoalButton.Clicked, Me.hndlrMornGoals_Click
+            If Me.OptionButton IsNot Nothing Then RemoveHandler Me.OptionButton.Clicked, Me.hndlrOption_Click
+            If Me.ExportSelectionButton IsNot Nothing Then RemoveHandler Me.ExportSelectionButton.Clicked, Me.hndlrExportSel_Click
+            If Me.DevNotesButton IsNot Nothing Then RemoveHandler Me.DevNotesButton.Clicked, Me.hndlrDevNotes_Click
+            If Me.TimerButton IsNot Nothing Then RemoveHandler Me.TimerButton.Clicked, Me.hndlrTimer_Click
+            If Me.SyncButton IsNot Nothing Then RemoveHandler Me.SyncButton.Clicked, Me.hndlrSync_Click
 
         End Sub
 

@@ -227,7 +227,7 @@ Public Class InspectorBar
                             ' The timer needs an incident that already exists. An item whose
                             ' IncidentID is empty gets this message, and the Exit Sub still passes
                             ' through Finally.
-                            MessageBox.Show(My.Resources.IncidentTimerNonIncidentItem, strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            MessageBox.Show(String.Format(My.Resources.IncidentTimerNonIncidentItem, Environment.NewLine), strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub
                         End If
                         Dim timerWindow As TimerForm = TimerForm.GetInstance(currentIncident, TimerButton)

@@ -213,7 +213,7 @@ Namespace GalreZa
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("mail.company.example")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("localhost")>  _
         Public Property ServerName() As String
             Get
                 Return CType(Me("ServerName"),String)
@@ -453,7 +453,7 @@ Namespace GalreZa
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("tfs.company.example")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("localhost")>  _
         Public Property TeamFoundationServer() As String
             Get
                 Return CType(Me("TeamFoundationServer"),String)

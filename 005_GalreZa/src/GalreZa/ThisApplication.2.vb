@@ -11,7 +11,7 @@ Partial Public Class ThisApplication
     ''' soon as it appears, and any failure is rethrown as an IncidentException that carries the
     ''' original.
     ''' </summary>
-    Private Sub SentItems_ItemAdd(ByVal item As Object)
+    Private Sub SentItems_ItemAdd(ByVal item As Object) Handles _sentItems.ItemAdd
 
         If TypeOf (item) Is Microsoft.Office.Interop.Outlook.MailItem Then
 

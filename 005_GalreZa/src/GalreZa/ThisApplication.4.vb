@@ -11,18 +11,15 @@ Partial Public Class ThisApplication
 
 
     ''' <summary>
-    ''' Adds the add-in's popup to the active explorer's menu bar and fills it with buttons. Each
-    ''' button's Tag is the key that MenuItem_Click hands to the tied bar, so every tag here must
-    ''' match a name the bar's dispatcher recognises. Every control is added with Temporary set to
+    ''' Adds the add-in's popup to menuBar, which Explorer_Created has set to the menu bar of the
+    ''' explorer it builds for, and fills it with buttons. Each button's Tag is the key that
+    ''' MenuItem_Click hands to the tied bar, so every tag here must match a name the bar's
+    ''' dispatcher recognises. Every control is added with Temporary set to
     ''' True, so Office doesn't keep it after the application closes.
     ''' </summary>
     Private Sub BuildExtremeMenu(ByVal bar As ExtremeEmailsBar)
 
         Dim placeToAddMenu As Integer
-
-        ' The menu bar comes from whichever explorer is active now, read through the shared
-        ' m_Instance, which ThisApplication_Startup sets.
-        menuBar = m_Instance.ActiveExplorer.CommandBars.ActiveMenuBar
 
         ' Store tied bar
         tiedCommandBar = bar

@@ -43,8 +43,8 @@ Partial Public Class ThisApplication
         bar.Attach(explorer.CommandBars)
 
 
-        ' Add the buttons etc
-        menuBar = m_Instance.ActiveExplorer.CommandBars.ActiveMenuBar
+        ' Add the buttons etc to the menu bar of this explorer
+        menuBar = explorer.CommandBars.ActiveMenuBar
 
         ' Store tied bar
         tiedCommandBar = bar
@@ -84,9 +84,9 @@ Partial Public Class ThisApplication
             Dim bar As ExtremeEmailsBar = _
               CType(m_MapBars.Item(explorer), ExtremeEmailsBar)
 
-            bar.ReleaseResources()
-            bar.Delete()
             If bar Is Nothing = False Then
+                bar.ReleaseResources()
+                bar.Delete()
                 bar.Dispose()
                 m_MapBars.Remove(explorer)
             End If
@@ -104,9 +104,72 @@ Partial Public Class ThisApplication
     End Sub
 
     ''' <summary>
-    ''' The add-in's start routine. Its steps are still to be written.
+    ''' The add-in's start routine. It sets the product constants and the exception manager, then
+    ''' checks CDO and the registration; either failing ends the start with no bars. Before any bar
+    ''' exists it opens the framework's application and NameSpace (the bars capture them), the CDO
+    ''' session and the lookup tables. It then hooks the explorers (a bar and the menu on each),
+    ''' the inspectors, Sent Items and Send/Receive, and shows the validation prompts.
     ''' </summary>
     Private Sub Start()
+        initialCulture = System.Threading.Thread.CurrentThread.CurrentCulture
+        strProductName = INC_PRO_COMMANDBAR_NAME
+        strProductVersion = verVersion.ToString()
+        enmTypeOfUses = CYVETO.Registration.enumRegisterType.eUses
+        SetupExceptionManager()
+        If Configuration.ShouldEnableDebugLogging Then Configuration.EnableDebugging()
+        If Not SanityCheck() OrElse Not SetupRegistration() Then Exit Sub
+
+        gOutlookApp = Me
+        m_CYVETOOutlookInstance = CYVETO.Framework.VSTO.Outlook.Objects.ApplicationObject.CreateApplication()
+        m_CYVETOOutlookInstance.OpenNameSpace()
+        m_CdoSession = New Interop.MAPI.Session
+        m_CdoSession.Logon()
+        dsLookup = New DataSet
+        CreateDataSetFromXMLFile(dsLookup, AppDomain.CurrentDomain.BaseDirectory & "LookupTables.xml")
+
+        commonHandler = AddressOf MenuItem_Click
+        homePageHandler = AddressOf NavigateHomePage_Click
+        AddHandler m_CYVETOOutlookInstance.NewExplorer, AddressOf Explorer_Created
+        AddHandler m_CYVETOOutlookInstance.ClosedExplorer, AddressOf Explorer_Closed
+        m_CYVETOOutlookInstance.AddExisting()
+
+        m_explorers = Me.Explorers
+        m_OutlookInspectors = m_CYVETOOutlookInstance.Inspectors
+        m_NewInspector = Me.Inspectors
+        AddHandler m_NewInspector.NewInspector, AddressOf Inspectors_NewInspector
+
+        _sentItemsFolder = Session.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderSentMail)
+        _sentItems = _sentItemsFolder.Items
+        mySyncObject = CType(Session.SyncObjects(1), Microsoft.Office.Interop.Outlook.SyncObjectClass)
+        AddHandler mySyncObject.SyncStart, AddressOf mySyncObject_SyncStart
+        AddHandler mySyncObject.SyncEnd, AddressOf mySyncObject_SyncEnd
+        AddHandler mySyncObject.Progress, AddressOf mySyncObject_SyncProgress
+        AddHandler mySyncObject.OnError, AddressOf mySyncObject_OnError
+
+        ShowValidationPrompts()
+    End Sub
+
+    ''' <summary>
+    ''' Gives each new mail or post inspector its own InspectorBar, laid out as the last one closed.
+    ''' The item's Close saves that layout; when the inspector closes, the bar's handlers are
+    ''' released and the item's Close is unhooked.
+    ''' </summary>
+    Private Sub Inspectors_NewInspector(ByVal inspector As Microsoft.Office.Interop.Outlook.Inspector)
+        If Not (TypeOf inspector.CurrentItem Is Microsoft.Office.Interop.Outlook.MailItem OrElse _
+                TypeOf inspector.CurrentItem Is Microsoft.Office.Interop.Outlook.PostItem) Then Exit Sub
+
+        Dim bar As New InspectorBar(gbolRegistered)
+        bar.Attach(inspector.CommandBars)
+        InitialiseInspectorToolbarSettings(inspector.CommandBars.Item(bar.Name))
+
+        Dim itemEvents As Microsoft.Office.Interop.Outlook.ItemEvents_10_Event = _
+            CType(inspector.CurrentItem, Microsoft.Office.Interop.Outlook.ItemEvents_10_Event)
+        AddHandler itemEvents.Close, AddressOf InspectorOnClose
+        AddHandler CType(inspector, Microsoft.Office.Interop.Outlook.InspectorEvents_Event).Close, _
+            Sub()
+                RemoveHandler itemEvents.Close, AddressOf InspectorOnClose
+                bar.ReleaseResources()
+            End Sub
     End Sub
 
     Private Sub ThisApplication_ItemSend(ByVal item As Object, ByRef cancel As Boolean)

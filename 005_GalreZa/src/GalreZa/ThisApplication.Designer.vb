@@ -38,7 +38,9 @@ Partial Public NotInheritable Class ThisApplication
     Public Sub New(ByVal RuntimeCallback As IRuntimeServiceProvider)
         MyBase.New(CType(RuntimeCallback.GetService(GetType(IHostItemProvider)), IHostItemProvider), RuntimeCallback, "Application", Nothing, "ThisApplication")
         Me.RuntimeCallback = RuntimeCallback
+        AddHandler Me.Startup, AddressOf ThisApplication_Startup
         AddHandler Me.Shutdown, AddressOf Application_Shutdown
+        AddHandler Me.ItemSend, AddressOf ThisApplication_ItemSend
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode(), _

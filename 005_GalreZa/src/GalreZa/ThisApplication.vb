@@ -228,7 +228,7 @@ Partial Public Class ThisApplication
             System.Diagnostics.Process.Start("http://www.contoso.example/kb/KB.aspx?KBID=Q757100")
             SanityCheck = False
         Finally
-            If Not (testSession Is Nothing) Then
+            If Not (testSession Is Nothing) AndAlso Marshal.IsComObject(testSession) Then
                 ' ReleaseComObject drops the wrapper's COM reference at once instead of waiting
                 ' for garbage collection.
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(testSession)

@@ -253,10 +253,10 @@ Module basCYVETOUtils
         Configuration.ShouldPlaySound = True
 
         ' Sets the default location for the success sound file.
-        Configuration.SoundFile = appPath & "applause_short.wav"
+        Configuration.SoundFile = appPath & "Applause_Short.wav"
 
         ' Sets the default location for the error sound file.
-        Configuration.BooSoundFile = appPath & "boo_short.wav"
+        Configuration.BooSoundFile = appPath & "Boo_Short.wav"
 
         ' Send a notification to the action sender?
         Configuration.ShouldSendReply = True
