@@ -3,8 +3,6 @@
 ' application data folder (Mono: $XDG_CONFIG_HOME), where the trial uses are counted, at a scratch
 ' folder of its own.
 Imports Microsoft.Office.Core
-Imports Microsoft.Office.Interop.Outlook
-Imports Microsoft.VisualStudio.Tools.Applications.Runtime
 
 <TestFixture>
 Public Class StartTests
@@ -53,24 +51,19 @@ Public Class StartTests
 
 End Class
 
-''' <summary>Outlook on a mailbox file, with the add-in loaded, in the application domain this
-''' object is made in.</summary>
+''' <summary>The host's start path (Outlook on a mailbox file, the add-in loaded, the first explorer
+''' shown) in the application domain this object is made in.</summary>
 Public Class OutlookStart
     Inherits MarshalByRefObject
 
     Public Function Bars(ByVal mailbox As String) As String()()
-        Dim app As New ApplicationClass(mailbox)
-        Dim runtime As New AddInRuntime(app)
-        runtime.Load(GetType(GalreZa.ThisApplication).Assembly)
-        Dim explorer As Explorer = app.Explorers.Add(app.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox))
-        explorer.Display()
+        Dim outlook As OutlookHost.Host = OutlookHost.Host.Start(mailbox, GetType(GalreZa.ThisApplication).Assembly.Location)
         Try
-            Dim toolbar As CommandBar = explorer.CommandBars("CYVETO eXtreme Emails!")
-            Dim menu As CommandBarPopup = CType(explorer.CommandBars.ActiveMenuBar.Controls("CYVETO e&Xtreme Emails!"), CommandBarPopup)
-            Return New String()() {Captions(toolbar.Controls), Captions(menu.Controls)}
+            Dim explorerBars As CommandBars = outlook.Explorer.CommandBars
+            Dim menu As CommandBarPopup = CType(explorerBars.ActiveMenuBar.Controls("CYVETO e&Xtreme Emails!"), CommandBarPopup)
+            Return New String()() {Captions(explorerBars("CYVETO eXtreme Emails!").Controls), Captions(menu.Controls)}
         Finally
-            runtime.UnloadAll()
-            app.Quit()
+            outlook.Exit()
         End Try
     End Function
 
