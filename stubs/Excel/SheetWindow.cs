@@ -2,7 +2,7 @@
  * Stand-in for Excel's object library (Microsoft.Office.Interop.Excel): the window that
  * Application.Visible shows, one read-only grid per sheet of the active workbook with the active
  * sheet in front, showing the cells' values with their number formats, bold, colours and
- * alignment.
+ * alignment. Each sheet's tab page holds the sheet in its Tag.
  */
 using System;
 using System.Drawing;
@@ -39,7 +39,7 @@ namespace Microsoft.Office.Interop.Excel
             if (book != null)
                 foreach (Worksheet sheet in book.Sheets)
                 {
-                    var page = new TabPage(sheet.Name);
+                    var page = new TabPage(sheet.Name) { Tag = sheet };
                     page.Controls.Add(Grid(sheet));
                     tabs.TabPages.Add(page);
                     if (sheet == book.ActiveSheet) tabs.SelectedTab = page;

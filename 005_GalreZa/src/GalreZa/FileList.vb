@@ -15,8 +15,9 @@ Namespace GalreZa
       Dim fi As FileSystemInfo
 
       ' Searches the top directory only, and the "*.xsl" pattern also matches longer extensions
-      ' that begin with .xsl.
+      ' that begin with .xsl. Sorted by name, as the list positions (labels, usage names) expect.
       Dim aryFi As FileInfo() = di.GetFiles("*.xsl")
+      Array.Sort(aryFi, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
 
       For Each fi In aryFi
         dataSetToFill.ReportList.AddReportListRow(fi.FullName, fi.Name.TrimEnd(fi.Extension.ToCharArray), CStr(0))
@@ -35,7 +36,7 @@ Namespace GalreZa
       Else
         Throw New IndexOutOfRangeException("This is an unknown Excel Report and the ID is not numeric.")
       End If
-      Return (Path.Combine(CurrentDomain.BaseDirectory, "Images\" & reportName & ".gif"))
+      Return (Path.Combine(CurrentDomain.BaseDirectory, "Images", reportName & ".gif"))
     End Function
   End Class
 End Namespace

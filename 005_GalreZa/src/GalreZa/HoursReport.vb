@@ -313,7 +313,7 @@ Public MustInherit Class HoursReport
     ''' points, and writes the report name large at E1.
     ''' </summary>
     Protected Sub InsertExcelHeader(ByVal sheet As Excel.Worksheet, ByVal reportName As String)
-        sheet.Shapes.AddPicture(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Images\eXtremeEmailsTutorial.gif"), Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoCTrue, 0, 0, 140, 42)
+        sheet.Shapes.AddPicture(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Images", "eXtremeEmailsTutorial.gif"), Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoCTrue, 0, 0, 140, 42)
 
         sheet.Cells(1, 5).Value = reportName
         sheet.Cells(1, 5).Font.Size = 24

@@ -80,6 +80,8 @@ Public Class ReportForm
         ReportList1.ReportList.AddReportListRow(2, "7_Microsoft Excel Graph Project Hours", 1)
         ' Marks the appended rows as unchanged, so the data set holds no pending additions.
         ReportList1.AcceptChanges()
+        ' Windows Forms selects the first row once the bound list fills; Mono's leaves none.
+        cboReportList.SelectedIndex = 0
     End Sub
 
     ''' <summary>

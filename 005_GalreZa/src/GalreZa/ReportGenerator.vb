@@ -452,6 +452,8 @@ Namespace GalreZa
             xslTransArgs.AddParam("BugItemsPersentage", "", GetPercentage(iBugCount, iTotalItems))
             xslTransArgs.AddParam("BugEstTimePersentage", "", GetPercentage(iTotalBugItemMaxTime, iTotalEstimatedTimeMinutes))
             xslTransArgs.AddParam("BugActTimePersentage", "", GetPercentage(iTotalBugItemActTime, iTotalActualTimeMinutes))
+            ' Zeros are shown in the style chosen in Options, through urn:XsltDataConverter.
+            xslTransArgs.AddExtensionObject("urn:XsltDataConverter", New ReportZeroDataVisualizer())
             Try
 
                 XFileXSLT.Load(pXSLTPath)
