@@ -54,7 +54,7 @@ Public Class EmployeeHoursReport
         ' Release com reference if we created it
         If Not lFolder Is Nothing Then
             If (FolderBeingProcessed Is Nothing) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder)
                 lFolder = Nothing
             End If
         End If
@@ -72,7 +72,7 @@ Public Class EmployeeHoursReport
             ' Release com reference if we created it
             If Not lFolder2 Is Nothing Then
                 If (FolderBeingProcessed Is Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(lFolder2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
                     lFolder2 = Nothing
                 End If
             End If
@@ -120,9 +120,8 @@ Public Class EmployeeHoursReport
                     Dim status As String = Nothing
                     Dim allocatedTo As String = Nothing
                     Dim actualHours As String = Nothing
-                    If Not lItem.UserProperties("Status") Is Nothing Then
-                        status = CType(lItem.UserProperties("Status").Value, String)
-                    End If
+                    ' Incidents are saved under CurrentStatus; Status reads it (older items: "Status").
+                    status = lItem.Status
                     If Not lItem.UserProperties("AllocatedTo") Is Nothing Then
                         allocatedTo = CType(lItem.UserProperties("AllocatedTo").Value, String)
                     End If
@@ -158,12 +157,10 @@ Public Class EmployeeHoursReport
                                 Else
                                     pEmployeeHours_Dictionary.Add(empName, lThisItemHours)
                                 End If
-
+                                ' The total, like the rows above it, counts completed tasks only.
+                                lHours = lHours.Add(lThisItemHours)
                             End If
                         End If
-                        ' This runs whatever the status, so the returned total, and with it
-                        ' IsZeroCompletedTask, also includes tasks that are not completed.
-                        lHours = lHours.Add(lThisItemHours)
                     End If
                 End If
             Next 'Item
@@ -179,7 +176,7 @@ Public Class EmployeeHoursReport
                     ' lFolder2 and set it to Nothing, so this release only happens in the other
                     ' case.
                     If Not lFolder2 Is Nothing Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(lFolder2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
                     End If
                     lHours = lHours.Add(lSubFolderTotal)
                 Next
@@ -190,14 +187,14 @@ Public Class EmployeeHoursReport
             ' Items and the folder are released only when FolderBeingProcessed is Nothing.
             If Not lItems Is Nothing Then
                 If (FolderBeingProcessed Is Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(lItems) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems)
                     lItems = Nothing
                 End If
             End If
 
             If Not folder Is Nothing Then
                 If (FolderBeingProcessed Is Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(folder)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(folder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(folder)
                     folder = Nothing
                 End If
             End If

@@ -643,6 +643,8 @@ Namespace GalreZa
             For Each selItem As Item In selection
                 Try
                     Dim exportItem As OutlookItem = OutlookItem.Create(selItem)
+                    ' Create gives Nothing for other item types (a meeting request): ignored below.
+                    If exportItem Is Nothing Then Throw New ApplicationException("Unsupported item type")
                     colOutlookItems(itemCount) = exportItem
 
                     txtSelectedMailItems = txtSelectedMailItems & exportItem.IncidentID.ToString & vbTab & exportItem.PNo.ToString & vbTab & exportItem.Status.ToString & vbTab & exportItem.SenderName.ToString & vbTab & exportItem.Subject.ToString & vbTab & exportItem.SentOnUtc.ToString & vbTab & exportItem.EstimatedHours.ToString & vbTab & exportItem.ActualHours.ToString & vbTab & exportItem.IsAdditional.ToString & vbTab & exportItem.AllocatedTo.ToString & vbTab & Environment.NewLine
@@ -789,7 +791,7 @@ Namespace GalreZa
             ' ReleaseComObject drops this process's wrapper reference to Excel, and GC.Collect
             ' then forces a collection. The assignment to Nothing affects only the ByVal
             ' parameter, not the caller's variable.
-            Runtime.InteropServices.Marshal.ReleaseComObject(CType(excelapp, Object))
+            If Runtime.InteropServices.Marshal.IsComObject(CType(excelapp, Object)) Then Runtime.InteropServices.Marshal.ReleaseComObject(CType(excelapp, Object))
             excelapp = Nothing
             GC.Collect()
         End Sub

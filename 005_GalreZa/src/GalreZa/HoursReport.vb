@@ -112,7 +112,7 @@ Public MustInherit Class HoursReport
             Finally
                 If outlookMapiFolder IsNot Nothing AndAlso FolderBeingProcessed Is Nothing Then
                     'outlookFolder is internal ( A comvisible cached object). 
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(outlookMapiFolder)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(outlookMapiFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(outlookMapiFolder)
                     outlookMapiFolder = Nothing
                 End If
             End Try
@@ -247,7 +247,7 @@ Public MustInherit Class HoursReport
         ' so those entries are skipped.
         For Each obj In arrExcelObjects
             If obj IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(obj)
+                If Runtime.InteropServices.Marshal.IsComObject(obj) Then Runtime.InteropServices.Marshal.ReleaseComObject(obj)
                 ' This clears only the loop variable, not the caller's references.
                 obj = Nothing
             End If
@@ -262,7 +262,7 @@ Public MustInherit Class HoursReport
         ' Once this is called, the next GenerateGraphSummary starts a fresh Excel instance and
         ' workbook.
         If ExcelReference IsNot Nothing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(ExcelReference)
+            If Runtime.InteropServices.Marshal.IsComObject(ExcelReference) Then Runtime.InteropServices.Marshal.ReleaseComObject(ExcelReference)
             ExcelReference = Nothing
         End If
     End Sub

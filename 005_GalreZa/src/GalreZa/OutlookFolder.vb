@@ -408,7 +408,7 @@ Namespace GalreZa
         If Not objMsg Is Nothing Then objMsg.Delete()
         If Not _itemObj Is Nothing Then
           ' Releases the runtime-callable wrapper at once instead of leaving it for finalisation.
-          Runtime.InteropServices.Marshal.ReleaseComObject(_itemObj)
+          If Runtime.InteropServices.Marshal.IsComObject(_itemObj) Then Runtime.InteropServices.Marshal.ReleaseComObject(_itemObj)
           _itemObj = Nothing
         End If
       End Try

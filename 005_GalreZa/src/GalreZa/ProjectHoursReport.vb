@@ -38,7 +38,7 @@ Public Class ProjectHoursReport
 
             ' Release com reference if we created it
             If Not lFolder Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder)
                 lFolder = Nothing
             End If
 
@@ -54,7 +54,7 @@ Public Class ProjectHoursReport
 
                 ' Release com reference if we created it
                 If Not lFolder2 Is Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(lFolder2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
                     lFolder2 = Nothing
                 End If
 
@@ -64,17 +64,17 @@ Public Class ProjectHoursReport
             Return lHours
         Finally
             If Not lFolders Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolders)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lFolders) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolders)
                 lFolders = Nothing
             End If
 
             If Not lSelectedItems Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lSelectedItems)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lSelectedItems) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lSelectedItems)
                 lSelectedItems = Nothing
             End If
 
             If Not lFolder Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder)
                 lFolder = Nothing
             End If
 
@@ -109,9 +109,8 @@ Public Class ProjectHoursReport
                     Dim status As String = Nothing
                     Dim allocatedTo As String = Nothing
                     Dim actualHours As String = Nothing
-                    If Not lItem.UserProperties("Status") Is Nothing Then
-                        status = CType(lItem.UserProperties("Status").Value, String)
-                    End If
+                    ' Incidents are saved under CurrentStatus; Status reads it (older items: "Status").
+                    status = lItem.Status
                     If Not lItem.UserProperties("AllocatedTo") Is Nothing Then
                         allocatedTo = CType(lItem.UserProperties("AllocatedTo").Value, String)
                     End If
@@ -142,7 +141,7 @@ Public Class ProjectHoursReport
 
                 End If
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems.Item(lItemIndex))
+                If System.Runtime.InteropServices.Marshal.IsComObject(lItems.Item(lItemIndex)) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems.Item(lItemIndex))
 
             Next 'Item
 
@@ -154,7 +153,7 @@ Public Class ProjectHoursReport
                 For i As Integer = 1 To lNewFolders.Count
                     Dim lFolder2 As Outlook.MAPIFolder = lNewFolders.Item(i)
                     Dim lSubFolderTotal As TimeSpan = GetTotalActualHoursInFolder(lFolder2, recursive)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(lFolder2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolder2)
                     lFolder2 = Nothing
 
                     lHours = lHours.Add(lSubFolderTotal)
@@ -167,12 +166,12 @@ Public Class ProjectHoursReport
         Finally
 
             If Not lItems Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lItems) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems)
                 lItems = Nothing
             End If
 
             If Not folder Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(folder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(folder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(folder)
                 folder = Nothing
             End If
 

@@ -307,7 +307,7 @@ Public Class ReportForm
                     Me.Cursor = Cursors.Default
                 Else
                     'release com object
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(olfBeingProcessed.MapiFolder)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(olfBeingProcessed.MapiFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(olfBeingProcessed.MapiFolder)
                     olfBeingProcessed = Nothing
                 End If
             Case ExcelReportName.Timeline
@@ -348,6 +348,8 @@ Public Class ReportForm
                     End If
                 End If
                 Dim projectHoursReport As ProjectHoursReport = New ProjectHoursReport
+                ' The folder of this pass, so each of several folders gets its own sheet.
+                projectHoursReport.FolderBeingProcessed = olfBeingProcessed
                 projectHoursReport.GenerateGraphSummary("Project Hours Report")
         End Select
 
@@ -361,17 +363,17 @@ Public Class ReportForm
     Private Function GetReportFilter() As String
         Dim reportFilter As String = String.Empty
         ' replace single quotes with 2 single quotes (SQL standard)
-        txtFilterValue.Text = txtFilterValue.Text.Replace("'", "''")
+        Dim filterValue As String = txtFilterValue.Text.Replace("'", "''")
 
         ' need to put some quotes around anything that is a string
         If cboFilterBy.SelectedItem.DataType Is GetType(String) Then
-            ' Escaping and quoting are written back into the text box. For example, O'Brien on a
-            ' string column becomes 'O''Brien', both in the box and in the filter.
-            txtFilterValue.Text = "'" & txtFilterValue.Text & "'"
+            ' Escaped and quoted here only, so the box keeps what was typed for the next folder.
+            ' For example, O'Brien on a string column becomes 'O''Brien' in the filter.
+            filterValue = "'" & filterValue & "'"
         End If
 
         ' check if filter is formatted validly
-        If Not IsFilterValid(txtFilterValue.Text, cboFilterBy.SelectedItem.DataType) Then
+        If Not IsFilterValid(filterValue, cboFilterBy.SelectedItem.DataType) Then
             ' The error icon is set or cleared on every call, so a later valid value removes an
             ' earlier warning.
             FormErrorProvider.SetError(txtFilterValue, "The filter value is invalid.")
@@ -381,15 +383,15 @@ Public Class ReportForm
             ' chop off the last * as it will interfere with the filter
             If cboComparisonOperator.SelectedItem.ToString = "=" And _
                 cboFilterBy.SelectedItem.DataType Is GetType(String) And _
-                (txtFilterValue.Text.IndexOf("*") = 1 Or txtFilterValue.Text.LastIndexOf("*") = txtFilterValue.Text.Length - 2) Then
+                (filterValue.IndexOf("*") = 1 Or filterValue.LastIndexOf("*") = filterValue.Length - 2) Then
                 ' "=" on a string column with * just inside either quote becomes LIKE. For
                 ' example, 'Smith*' has length 8 and its last * is at index 6 = 8 - 2, giving
                 ' "column LIKE 'Smith*'".
-                reportFilter = String.Format("{0} LIKE {1}", cboFilterBy.SelectedItem.ToString, txtFilterValue.Text)
+                reportFilter = String.Format("{0} LIKE {1}", cboFilterBy.SelectedItem.ToString, filterValue)
             Else
                 ' Otherwise a plain comparison is built. For example, an Integer column with ">"
                 ' and 5 gives the column name, the operator and 5 separated by spaces.
-                reportFilter = String.Format("{0} {1} {2}", cboFilterBy.SelectedItem.ToString, cboComparisonOperator.SelectedItem.ToString, txtFilterValue.Text)
+                reportFilter = String.Format("{0} {1} {2}", cboFilterBy.SelectedItem.ToString, cboComparisonOperator.SelectedItem.ToString, filterValue)
             End If
         End If
         Return reportFilter
@@ -779,6 +781,7 @@ Public Class ReportForm
     ''' </summary>
     Public Overrides Sub Refresh()
         MyBase.Refresh()
+        If mEnabledChanging Then Exit Sub
         FillList()
         FillColumnCombos()
         EnableFilterByControls()
@@ -801,6 +804,21 @@ Public Class ReportForm
                 lblFolder.Text &= Environment.NewLine
             Next
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono's Control.OnEnabledChanged calls Refresh (Windows only repaints), and each modal dialog
+    ''' disables and re-enables the open forms: that Refresh only repaints, keeping the choices made.
+    ''' </summary>
+    Private mEnabledChanging As Boolean
+
+    Protected Overrides Sub OnEnabledChanged(ByVal e As System.EventArgs)
+        mEnabledChanging = True
+        Try
+            MyBase.OnEnabledChanged(e)
+        Finally
+            mEnabledChanging = False
+        End Try
     End Sub
 
     Private Sub mnuClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
