@@ -36,8 +36,8 @@ Public Class ReportTests
         StringAssert.Contains("<th>Total</th><th>07:30</th>", r(4))
     End Sub
 
-    ' Actual hours count for completed, in progress and testing items; the remainder is the estimate
-    ' of open items plus what in-progress items have left (none when they overran).
+    ' Actual hours count for completed and in-progress items; the remainder is the estimate of open
+    ' items plus what in-progress items have left.
     <Test>
     Public Sub TestPleaseTotalsActualAndRemainingHoursOfBasicAndAdditionalItems()
         Dim r As String() = CType(Run(Of TestPlease)(), String())
@@ -57,6 +57,7 @@ Public Class ReportTests
         StringAssert.DoesNotContain("Bug: crash on save", r(1))
     End Sub
 
+    ' Completed incidents only (saved under CurrentStatus): not the 1:30 of "Login page" in progress.
     <Test>
     Public Sub EmployeeHoursSheetsTheCompletedHoursPerPersonWithAChart()
         Dim r As String() = CType(Run(Of EmployeeHours)(), String())
