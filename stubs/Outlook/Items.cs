@@ -4,7 +4,8 @@
  * An item keeps the state it was last saved with; Save (and Move, Copy, Send, Post) stores the
  * current state and writes the mailbox file, closing with olDiscard goes back to the saved state.
  * Sending raises ItemSend and moves the mail to Sent Items (to the Outbox when working offline,
- * until Send/Receive); mail addressed to the mailbox owner also arrives in the Inbox.
+ * until Send/Receive); mail addressed to the mailbox owner also arrives in the Inbox. A reply or
+ * forward takes the original's body format.
  */
 using System;
 using System.Collections;
@@ -333,6 +334,7 @@ namespace Microsoft.Office.Interop.Outlook
             var answer = new MailItem(ns, ns.GetDefaultFolder(OlDefaultFolders.olFolderDrafts)) { Subject = prefix + Subject };
             answer.Body = "\r\n\r\n-----Original Message-----\r\nFrom: " + SenderName + "\r\nSent: " + SentOn
                 + "\r\nSubject: " + Subject + "\r\n\r\n" + Body;
+            answer.BodyFormat = bodyFormat;
             foreach (Recipient r in to.Concat(cc))
                 if (!NameSpace.Same(r.Address, ns.OwnerAddress) || r.Address.Length == 0)
                     answer.RecipientList.Add(new Recipient(ns, answer, r.Name) { Address = r.Address, Resolved = r.Resolved, Type = r.Type });

@@ -393,7 +393,10 @@ namespace Microsoft.Office.Interop.Outlook
                 form.Controls.Add(buttons);
                 form.AcceptButton = ok;
                 form.CancelButton = cancel;
-                return form.ShowDialog() == DialogResult.OK ? tree.SelectedNode?.Tag as MAPIFolder : null;
+                // Kept as it is chosen: Mono's tree view forgets its selected node once the dialog closes.
+                MAPIFolder picked = null;
+                tree.AfterSelect += (s, e) => picked = e.Node.Tag as MAPIFolder;
+                return form.ShowDialog() == DialogResult.OK ? picked : null;
             }
         }
 

@@ -821,7 +821,7 @@ Namespace GalreZa
         ''' callers should check Exists.
         ''' </summary>
         Public Shared Function GetApplicationDataPath(ByVal doCreate As Boolean) As IO.DirectoryInfo
-            Dim d As New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "CYVETO\CYVETO eXtreme Emails!"))
+            Dim d As New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "CYVETO", "CYVETO eXtreme Emails!"))
             ' Exists reflects the DirectoryInfo's state as last read. The check and the create are not
             ' atomic, but Create on a folder that already exists does not throw, so a race between them is
             ' harmless.

@@ -520,6 +520,9 @@ Partial Friend Class IncidentForm
         Dim aControl As Control
         Dim IsValid As Boolean = True
         For Each aControl In controls
+            ' Under Mono the error provider puts an unnamed window of its own beside each control
+            ' it is asked about, so asking about those windows would add windows without end.
+            If aControl.Name = "" Then Continue For
 
             IsValid = mErrorProvider.GetError(aControl).Trim.Length = 0
             If Not IsValid Then

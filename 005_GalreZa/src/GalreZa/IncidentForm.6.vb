@@ -284,7 +284,7 @@ Partial Friend Class IncidentForm
             ' Releases the COM recipient after Delete so Outlook does not keep the object alive
             ' until garbage collection.
             If addressEntry IsNot Nothing Then
-                Marshal.ReleaseComObject(addressEntry)
+                If Marshal.IsComObject(addressEntry) Then Marshal.ReleaseComObject(addressEntry)
                 addressEntry = Nothing
             End If
         End Try
@@ -324,7 +324,7 @@ Partial Friend Class IncidentForm
             End If
         Finally
             If addressEntry IsNot Nothing Then
-                Marshal.ReleaseComObject(addressEntry)
+                If Marshal.IsComObject(addressEntry) Then Marshal.ReleaseComObject(addressEntry)
                 addressEntry = Nothing
             End If
         End Try

@@ -408,7 +408,7 @@ Namespace GalreZa
         If Not objMsg Is Nothing Then objMsg.Delete()
         If Not _itemObj Is Nothing Then
           ' Releases the runtime-callable wrapper at once instead of leaving it for finalisation.
-          Runtime.InteropServices.Marshal.ReleaseComObject(_itemObj)
+          If Runtime.InteropServices.Marshal.IsComObject(_itemObj) Then Runtime.InteropServices.Marshal.ReleaseComObject(_itemObj)
           _itemObj = Nothing
         End If
       End Try
@@ -442,12 +442,12 @@ Namespace GalreZa
           ' starting folder, which this object still holds, is skipped. A forced collection then
           ' lets Outlook drop its COM references level by level.
           If Not pFolders Is Nothing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(pFolders)
+            If Runtime.InteropServices.Marshal.IsComObject(pFolders) Then Runtime.InteropServices.Marshal.ReleaseComObject(pFolders)
             pFolders = Nothing
           End If
           If Not parentFolder Is Nothing Then
             If Not parentFolder Is Me.mMAPIFolder Then
-              Runtime.InteropServices.Marshal.ReleaseComObject(parentFolder)
+              If Runtime.InteropServices.Marshal.IsComObject(parentFolder) Then Runtime.InteropServices.Marshal.ReleaseComObject(parentFolder)
             End If
             parentFolder = Nothing
           End If

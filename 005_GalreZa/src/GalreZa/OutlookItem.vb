@@ -509,17 +509,18 @@ Public MustInherit Class OutlookItem
             Catch
             Finally
                 ' Releases the field, then the fields collection, then the message, each only if
-                ' it was obtained, so a failure partway through still frees what was opened.
+                ' it was obtained (and is a COM object: a managed stand-in has nothing to release),
+                ' so a failure partway through still frees what was opened.
                 If Not (objFieldSize Is Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objFieldSize)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objFieldSize) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objFieldSize)
                     objFieldSize = Nothing
                 End If
                 If Not (objFields Is Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objFields)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objFields) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objFields)
                     objFields = Nothing
                 End If
                 If Not (objMessage Is Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objMessage)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objMessage) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objMessage)
                     objMessage = Nothing
                 End If
             End Try
