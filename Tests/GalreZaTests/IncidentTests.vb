@@ -106,7 +106,8 @@ Public Class IncidentTests
     Public Sub CompleteMovesTheMailLogsItAndDraftsTheDoneReplyWhichGoesToZsSentOnceSent()
         Dim r As String() = Run(Of Complete)()
         Assert.AreEqual(New String() {"\\Mailbox - Developer\Inbox\zsCompleted", "3 Completed", "RE: Login page fails after a password reset", "Anna Smith", "Done.", "1", "Sent Items", "1"}, r.Skip(1).ToArray())
-        Assert.AreEqual(r(0), XDocument.Load(Path.Combine(scratch, "config", "GalreZaLog.xml")).Descendants("IncidentID").Single().Value)
+        Dim row As XElement = XDocument.Load(Path.Combine(scratch, "config", "GalreZaLog.xml")).Root.Elements().Last()
+        Assert.AreEqual(New String() {r(0), "true", r(1)}, {row.Element("IncidentID").Value, row.Element("IsCompleted").Value, row.Element("MoveToFolder").Value})
     End Sub
 
     Public Class Complete
@@ -121,7 +122,8 @@ Public Class IncidentTests
             Dim done As String() = {Prop(mail, "IncidentID"), mail.Parent.FullFolderPath, Prop(mail, "CurrentStatus"), reply.Subject, reply.To, reply.Body.Split(ControlChars.Cr)(0)}
             Answers.Enqueue(DialogResult.Yes)
             reply.Send()
-            Dim zsSent As Ol.MAPIFolder = outlook.App.Session.GetDefaultFolder(Ol.OlDefaultFolders.olFolderInbox).Parent.Folders("Saved Items").Folders("zsSent")
+            Application.DoEvents()
+            Dim zsSent As Ol.MAPIFolder = Inbox(outlook).Parent.Folders("Saved Items").Folders("zsSent")
             Return done.Concat({zsSent.Items.Count.ToString(), reply.Parent.Name, Boxes.Count.ToString()}).ToArray()
         End Function
     End Class
@@ -140,6 +142,7 @@ Public Class IncidentTests
             Dim done As New GalreZa.IncidentDoneReply(reply, New GalreZa.Incident(GalreZa.OutlookItem.Create(mail)))
             Answers.Enqueue(DialogResult.No)
             reply.Send()
+            Application.DoEvents()
             Dim zsSent As Ol.MAPIFolder = Inbox(outlook).Parent.Folders("Saved Items").Folders("zsSent")
             Dim unsynced As String = zsSent.Folders("zsToBeSynced").Items.Count.ToString()
             outlook.App.Session.SyncObjects(1).Start()

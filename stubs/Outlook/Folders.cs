@@ -1,7 +1,8 @@
 /*
  * Stand-in for Outlook 2003's folders (Microsoft.Office.Interop.Outlook): MAPIFolder, Folders,
  * Items (with Find/Restrict filters such as "[Subject]='x' AND [UnRead]=True", and Sort) and the
- * folder views. Folder changes are written to the mailbox file at once, as a store does.
+ * folder views. Folder changes are written to the mailbox file at once, as a store does; ItemAdd
+ * comes from the message loop, after the call that added the item.
  */
 using System;
 using System.Collections;
@@ -122,9 +123,16 @@ namespace Microsoft.Office.Interop.Outlook
 
         private IEnumerable<MAPIFolder> Siblings() => parent == null ? ns.Roots : parent.Children;
 
+        /// <summary>Raises ItemAdd as Outlook does: once the call that added the item has returned,
+        /// from the window's message loop (at once where the thread has none), for an item still
+        /// in the folder then.</summary>
         internal void Added(ItemBase item)
         {
-            ItemAdd?.Invoke(item);
+            System.Threading.SynchronizationContext loop = System.Threading.SynchronizationContext.Current;
+            if (loop == null)
+                ItemAdd?.Invoke(item);
+            else
+                loop.Post(_ => { if (item.folder == this && item.Stored) ItemAdd?.Invoke(item); }, null);
         }
 
         internal XElement ToXml()

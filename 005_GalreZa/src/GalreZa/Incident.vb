@@ -164,9 +164,10 @@ Namespace GalreZa
             Dim destFolderPath As String
             ' For an item whose DestinationFolder is under the Inbox, with ShouldMoveCompleted
             ' set, the configured inbox folder is used. Otherwise a subfolder is used, for example
-            ' "\\Mailbox\Projects\Alpha" becomes "\\Mailbox\Projects\Alpha\zsCompleted".
+            ' "\\Mailbox\Projects\Alpha" becomes "\\Mailbox\Projects\Alpha\zsCompleted". With no
+            ' inbox folder set, moving is off, as the options form shows it.
             If Not isIncidentCancelled Then
-                If (Configuration.ShouldMoveCompleted And Me.DestinationFolder.StartsWith(CYVETO.Framework.VSTO.Outlook.Objects.NameSpace.Current.GetDefaultFolder(OlDefaultFolders.olFolderInbox).FullName)) Then
+                If (Configuration.ShouldMoveCompleted And Configuration.InboxCompletedFolder <> "" And Me.DestinationFolder.StartsWith(CYVETO.Framework.VSTO.Outlook.Objects.NameSpace.Current.GetDefaultFolder(OlDefaultFolders.olFolderInbox).FullName)) Then
                     destFolderPath = Configuration.InboxCompletedFolder
                 Else
                     destFolderPath = String.Format("{0}\zsCompleted", Me.DestinationFolder)
