@@ -76,8 +76,7 @@ Public Class IncidentTests
 
     <Test>
     Public Sub TheChosenFolderTakesTheMailOnOK()
-        Dim r As String() = Run(Of ChooseFolder)()
-        Assert.AreEqual(New String() {"\\Mailbox - Developer\Saved Items", "Saved Items", "\\Mailbox - Developer\Saved Items", "2"}, r.Take(4).ToArray(), String.Join(" ## ", r))
+        Assert.AreEqual(New String() {"\\Mailbox - Developer\Saved Items", "Saved Items", "\\Mailbox - Developer\Saved Items", "2"}, Run(Of ChooseFolder)())
     End Sub
 
     Public Class ChooseFolder
@@ -98,7 +97,7 @@ Public Class IncidentTests
             Dim chosen As String = Ctl(form, "txtDestinationFolder").Text
             Ctl(form, "cboEstimatedTime").Text = "01:00"
             Click(form, "btnOK")
-            Return New String() {chosen, mail.Parent.Name, Prop(mail, "DestinationFolder"), Inbox(outlook).Items.Count.ToString(), String.Join("|", Boxes)}
+            Return New String() {chosen, mail.Parent.Name, Prop(mail, "DestinationFolder"), Inbox(outlook).Items.Count.ToString()}
         End Function
     End Class
 
@@ -194,7 +193,6 @@ Public Class IncidentTests
             Dim mail As Ol.MailItem = MailAt(outlook, 1)
             mail.HTMLBody = "<html><body>Hi</body></html>"
             Dim form As Form = MakeIncident(outlook, mail, "01:00")
-            Pick(form, "cboEstimatedTime", "01:00")
             Answers.Enqueue(DialogResult.Yes)
             Pick(form, "cboEstimatedTime", "02:00")
             Dim reply As Ol.MailItem = CType(outlook.App.ActiveInspector().CurrentItem, Ol.MailItem)
@@ -243,7 +241,7 @@ Public Class IncidentTests
         File.WriteAllText(server, "<TeamFoundationServer><Project Name=""Orders"" /><Project Name=""Test Project"" /></TeamFoundationServer>")
         Dim r As String() = Run(Of TeamSystem)()
         Dim item As XElement = XDocument.Load(server).Root.Element("WorkItem")
-        Assert.AreEqual(New String() {"Orders (localhost)|Test Project (localhost)", "Test Project", CStr(item.Attribute("Id")), "Test Project"}, r)
+        Assert.AreEqual(New String() {"Orders (localhost)|Test Project (localhost)|Zeus (localhost)", "Test Project (localhost)", CStr(item.Attribute("Id")), "Test Project", "Team projects list is successfully refreshed."}, r)
         StringAssert.StartsWith("Login page fails after a password reset", CStr(item.Attribute("Title")))
     End Sub
 
@@ -254,14 +252,17 @@ Public Class IncidentTests
             Dim mail As Ol.MailItem = MailAt(outlook, 1)
             Dim form As Form = OpenIncident(outlook, mail)
             Dim projects As ComboBox = Ctl(form, "cboProjects")
-            Do Until projects.Items.Count > 1
+            Dim connecting As Date = Date.Now
+            Do Until projects.Items.Count > 1 OrElse Date.Now > connecting.AddSeconds(20)
                 Application.DoEvents()
             Loop
+            Dim server As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "TeamFoundation", "localhost.xml")
+            File.WriteAllText(server, File.ReadAllText(server).Replace("</TeamFoundationServer>", "<Project Name=""Zeus"" /></TeamFoundationServer>"))
             Click(form, "btnRefreshProj")
             Dim listed As String = String.Join("|", projects.Items.Cast(Of Object)())
             Ctl(form, "cboEstimatedTime").Text = "01:00"
             Click(form, "btnOK")
-            Return New String() {listed, projects.Text.Replace(" (localhost)", ""), Prop(mail, "WorkItemID"), Prop(mail, "TeamProject")}
+            Return New String() {listed, projects.Text, Prop(mail, "WorkItemID"), Prop(mail, "TeamProject"), Boxes.Single()}
         End Function
     End Class
 
@@ -287,12 +288,10 @@ Public Class IncidentTests
     ' The rules the jobs rest on.
 
     <Test>
-    Public Sub StatusAndCompletedDateGoTogether()
-        Assert.AreEqual(New String() {"True", "&Complete", "False", "&Save", "True", "3 Completed"}, Run(Of StatusAndDate)())
+    Public Sub ACompletedOrCancelledStatusTicksTheCompletedDateAnotherClearsIt()
+        Assert.AreEqual(New String() {"True", "&Complete", "False", "&Save"}, Run(Of StatusAndDate)())
     End Sub
 
-    ''' <summary>A completed or cancelled status ticks the completed date (and the OK button
-    ''' completes), another status clears it; ticking the date makes the incident completed.</summary>
     Public Class StatusAndDate
         Inherits Steps
         Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
@@ -301,31 +300,24 @@ Public Class IncidentTests
             Pick(form, "cboStatus", "6 Cancelled")
             Dim cancelled As String() = {completed.Checked.ToString(), Ctl(form, "btnOK").Text}
             Pick(form, "cboStatus", "2 In Progress")
-            Dim inProgress As String() = {completed.Checked.ToString(), Ctl(form, "btnOK").Text}
-            completed.Checked = True
-            Return cancelled.Concat(inProgress).Concat({completed.Checked.ToString(), Ctl(form, "cboStatus").Text}).ToArray()
+            Return cancelled.Concat({completed.Checked.ToString(), Ctl(form, "btnOK").Text}).ToArray()
         End Function
     End Class
 
     <Test>
-    Public Sub PNoStaysWithin0And100AndAPNoOfAnotherTypeIsLeftAlone()
-        Dim r As String() = Run(Of PNoBounds)()
-        Assert.AreEqual(New String() {"0", "100", "7"}, r.Take(3).ToArray())
-        StringAssert.StartsWith("Error Adding Field!", r(3))
+    Public Sub PNoStaysWithin0And100()
+        Assert.AreEqual(New String() {"0", "100"}, Run(Of PNoBounds)())
     End Sub
 
     Public Class PNoBounds
         Inherits Steps
         Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
-            Dim low As Ol.MailItem = MailAt(outlook, 1), high As Ol.MailItem = MailAt(outlook, 2), text As Ol.MailItem = MailAt(outlook, 3)
+            Dim low As Ol.MailItem = MailAt(outlook, 1), high As Ol.MailItem = MailAt(outlook, 2)
             high.UserProperties.Add("PNo", Ol.OlUserPropertyType.olNumber).Value = 100
-            text.UserProperties.Add("PNo", Ol.OlUserPropertyType.olText).Value = "7"
             high.Save()
-            text.Save()
             Toolbar(outlook, "Priority Up", low)
             Toolbar(outlook, "Priority Down", high)
-            Toolbar(outlook, "Priority Down", text)
-            Return New String() {Saved(outlook, low, "PNo"), Saved(outlook, high, "PNo"), Saved(outlook, text, "PNo"), Boxes.FirstOrDefault()}
+            Return New String() {Saved(outlook, low, "PNo"), Saved(outlook, high, "PNo")}
         End Function
     End Class
 

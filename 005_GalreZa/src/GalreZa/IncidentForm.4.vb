@@ -21,6 +21,8 @@ Partial Friend Class IncidentForm
 
         InitializeIncident()
 
+        ' Known before the common values, whose Team System default follows it.
+        newIncident = Not (mIncident.IsTagged OrElse mIncident.IncidentID <> "")
         SetIncidentCommonValues()
 
         If mIncident.IsTagged OrElse mIncident.IncidentID <> "" Then
