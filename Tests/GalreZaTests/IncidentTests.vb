@@ -305,6 +305,23 @@ Public Class IncidentTests
     End Class
 
     <Test>
+    Public Sub AnOldStyleStatusIsSavedInTheNewStyleOnOpening()
+        Assert.AreEqual(New String() {"2 In Progress"}, Run(Of OldStatus)())
+    End Sub
+
+    Public Class OldStatus
+        Inherits Steps
+        Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
+            Dim mail As Ol.MailItem = MailAt(outlook, 1)
+            mail.UserProperties.Add("IncidentID", Ol.OlUserPropertyType.olText).Value = "ABC-123"
+            mail.UserProperties.Add("Status", Ol.OlUserPropertyType.olText).Value = "In Progress"
+            mail.Save()
+            OpenIncident(outlook, mail)
+            Return New String() {Saved(outlook, mail, "CurrentStatus")}
+        End Function
+    End Class
+
+    <Test>
     Public Sub PNoStaysWithin0And100()
         Assert.AreEqual(New String() {"0", "100"}, Run(Of PNoBounds)())
     End Sub
