@@ -393,7 +393,10 @@ namespace Microsoft.Office.Interop.Outlook
                 form.Controls.Add(buttons);
                 form.AcceptButton = ok;
                 form.CancelButton = cancel;
-                return form.ShowDialog() == DialogResult.OK ? tree.SelectedNode?.Tag as MAPIFolder : null;
+                // Read while the window is open: Mono's TreeView forgets its selection once it closes.
+                MAPIFolder picked = null;
+                form.FormClosing += (s, e) => picked = tree.SelectedNode?.Tag as MAPIFolder;
+                return form.ShowDialog() == DialogResult.OK ? picked : null;
             }
         }
 

@@ -18,7 +18,7 @@ Partial Public Class CompletingReleases
     Private Sub documentation_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles documentation.LinkClicked
         ' The shell opens the address in the default browser. The part after the hash sign asks
         ' the browser to scroll to a named section of that page.
-        System.Diagnostics.Process.Start("http://www.vendor.example/Standards/Rules/RulestoSuccessfulProjects.aspx#TriageImportant")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/Standards/Rules/RulestoSuccessfulProjects.aspx#TriageImportant")
     End Sub
 End Class
 End Namespace

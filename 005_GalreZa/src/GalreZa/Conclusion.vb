@@ -27,7 +27,7 @@ Public Class Conclusion
     End Sub
 
     Private Sub linkVisitCYVETO_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        System.Diagnostics.Process.Start("http://www.company.example/")
+        basCYVETOUtils.OpenURL("http://www.company.example/")
     End Sub
 
     ''' <summary>

@@ -88,7 +88,7 @@ Public Class CreatingReleases
 #End Region
     ' link to online documentation
     Private Sub documentation_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Process.Start("http://www.vendor.example/help/ManageProjects.aspx")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/help/ManageProjects.aspx")
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

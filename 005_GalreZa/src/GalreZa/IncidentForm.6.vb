@@ -159,9 +159,9 @@ Partial Friend Class IncidentForm
         ' A placeholder value opens a fixed help page. Anything else is passed to the shell as the
         ' address to open.
         If txtItemURL.Text.StartsWith(Me.cURLUnavailableLink) Then
-            Process.Start("http://www.vendor.example/Standards/BetterSoftwareSuggestions/Office.aspx#OutlookProgramming2")
+            basCYVETOUtils.OpenURL("http://www.vendor.example/Standards/BetterSoftwareSuggestions/Office.aspx#OutlookProgramming2")
         Else
-            Process.Start(CStr(txtItemURL.Text))
+            basCYVETOUtils.OpenURL(CStr(txtItemURL.Text))
         End If
     End Sub
 

@@ -376,7 +376,7 @@ Partial Class IncidentForm
         LnkToCYVETO.LinkVisited = True
 
         'Open Internet Explorer with the following URL address
-        System.Diagnostics.Process.Start("IExplore", "http://www.vendor.example")
+        basCYVETOUtils.OpenURL("http://www.vendor.example")
 
     End Sub
 

@@ -29,13 +29,14 @@ Public Class MailServer
 
         Try
 
-            ' Test to see if the name resolves
-            Dim IPHostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(pServerName)
-
             ' Test to see if /exchange and /public are locked (fail silently if the firewall blocks)
 
             Dim address As Uri = New Uri("http://" & pServerName & "/exchange/")
             Dim publicAddress As Uri = New Uri("http://" & pServerName & "/public/")
+
+            ' Test to see if the name resolves (the host alone: a name may carry a port, as in
+            ' "localhost:8080")
+            Dim IPHostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(address.Host)
 
             Try
 

@@ -607,7 +607,7 @@ Public Class MorningGoalsForm
 
     Private Sub llblRulesToBetterEmail_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblRulesToBetterEmail.LinkClicked
         Dim Link As String = "http://www.productsite.example/Methodology/RulestoSuccessfulProjects.aspx#MorningGoals"
-        System.Diagnostics.Process.Start(Link)
+        basCYVETOUtils.OpenURL(Link)
 
     End Sub
 
@@ -654,7 +654,7 @@ Public Class MorningGoalsForm
 
     Private Sub mnuKB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Const link As String = "http://www.productsite.example/kb/"
-        System.Diagnostics.Process.Start(link)
+        basCYVETOUtils.OpenURL(link)
     End Sub
 
     Private Sub mnuClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -776,7 +776,7 @@ Public Class MorningGoalsForm
     End Function
 
     Private Sub lblKBVPN_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblKBVPN.LinkClicked
-        System.Diagnostics.Process.Start("http://www.productsite.example/kb/KB.aspx?KBID=Q1999031")
+        basCYVETOUtils.OpenURL("http://www.productsite.example/kb/KB.aspx?KBID=Q1999031")
     End Sub
 
 

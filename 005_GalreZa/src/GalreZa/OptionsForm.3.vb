@@ -2050,7 +2050,7 @@ Partial Public Class OptionsForm
         Me.eXtremeEmailsVersionStatus.Name = "eXtremeEmailsVersionStatus"
         Me.eXtremeEmailsVersionStatus.ProductDownloadID = "ExEml1"
         Me.eXtremeEmailsVersionStatus.ProductType = CYVETO.Framework.WindowsUI.VersionStatus.prodType.Free
-        Me.eXtremeEmailsVersionStatus.ProductWebServiceURL = "http://webservices.example/download.asmx"
+        Me.eXtremeEmailsVersionStatus.ProductWebServiceURL = My.Settings.ProductWebServiceURL
         Me.eXtremeEmailsVersionStatus.Size = New System.Drawing.Size(192, 24)
         Me.eXtremeEmailsVersionStatus.TabIndex = 41
         '

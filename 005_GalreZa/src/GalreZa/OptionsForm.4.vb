@@ -47,7 +47,9 @@ Partial Public Class OptionsForm
     Private Function IsControlInvalid(ByVal controls As Control.ControlCollection) As Boolean
         IsControlInvalid = True
 
-        For Each ctrl As Control In controls
+        ' A copy is walked: Mono's GetError adds an error icon control beside the control asked,
+        ' and walking the live collection would reach each new icon in turn without end.
+        For Each ctrl As Control In New ArrayList(controls)
             ' GetError returns an empty string for a control with no error set, so after trimming
             ' only a real message makes the length non-zero.
             IsControlInvalid = mErrorProvider.GetError(ctrl).Trim.Length() = 0
@@ -113,8 +115,8 @@ Partial Public Class OptionsForm
         ' "\zsCancelled". For example, "Inbox\zsCompleted" gives "Inbox\zsCancelled".
         Configuration.InboxCompletedFolder = txtInboxCompletedFolder.Text
 
-        'Set default folder
-        Configuration.InboxCancelledFolder = txtInboxCompletedFolder.Text.Substring(0, txtInboxCompletedFolder.Text.LastIndexOf("\")) & "\zsCancelled"
+        'Set default folder (a path without a backslash, such as the empty default, has none)
+        If txtInboxCompletedFolder.Text.Contains("\") Then Configuration.InboxCancelledFolder = txtInboxCompletedFolder.Text.Substring(0, txtInboxCompletedFolder.Text.LastIndexOf("\")) & "\zsCancelled"
 
         Configuration.ShouldMoveCompleted = chkMoveInbox.Checked
 
@@ -263,7 +265,7 @@ Partial Public Class OptionsForm
             ' The list is built only while it is still Nothing, so later loads of the form reuse
             ' it as it is.
             For Each p As PropertyInfo In GetType(Incident).GetProperties
-                If p.CanRead And p.CanWrite And p.PropertyType Is GetType(String) Or p.PropertyType Is GetType(Int32) Then
+                If p.CanRead And p.CanWrite And (p.PropertyType Is GetType(String) Or p.PropertyType Is GetType(Int32)) Then
                     m_IncidentPropertyList.Add(p.Name)
                 End If
             Next
@@ -285,14 +287,14 @@ Partial Public Class OptionsForm
         cboDescription.SelectedItem = Configuration.TeamFoundationServerDescriptionMapping
 
         ' If no property has the searched name, Find returns Nothing and the combo gets no
-        ' selection.
-        strSearchValue = "Priority"
+        ' selection. The saved mappings are searched for, as OK saves these combos over them.
+        strSearchValue = Configuration.TeamFoundationServerPriorityMapping
         cboPriority.SelectedItem = m_IncidentPropertyList.Find(AddressOf FindString)
 
-        strSearchValue = "IncidentID"
+        strSearchValue = Configuration.TeamFoundationServerIterationMapping
         cboIteration.SelectedItem = m_IncidentPropertyList.Find(AddressOf FindString)
 
-        strSearchValue = "Status"
+        strSearchValue = Configuration.TeamFoundationServerStateMapping
         cboState.SelectedItem = m_IncidentPropertyList.Find(AddressOf FindString)
 
         ' BUG 4847 - Display the time it takes to load the form in seconds here.
@@ -407,7 +409,7 @@ Partial Public Class OptionsForm
     End Sub
 
     Private Sub mnuKB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        System.Diagnostics.Process.Start("http://www.vendor.example/kb/")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/kb/")
     End Sub
 
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -419,7 +421,7 @@ Partial Public Class OptionsForm
 
 #Region "Misc Click"
 
-    Private Sub chkEnableLogging_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkEnableLogging_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEnableLogging.CheckedChanged
 
         pnlEnableLogging.Enabled = chkEnableLogging.Checked
 
@@ -455,9 +457,9 @@ Partial Public Class OptionsForm
         If System.IO.File.Exists(txtFileName.Text) = False Then
             MessageBox.Show("Log file not found. Possible reasons:" & vbCrLf & "1) The Log file can only be created after completion of at least one incident." & vbCrLf & "2) The Log file was moved or deleted.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
-            ' Process.Start on a file path opens it with the program the shell associates with
+            ' OpenURL on a file path opens it with the program the desktop associates with
             ' its extension.
-            Process.Start(txtFileName.Text)
+            basCYVETOUtils.OpenURL(txtFileName.Text)
         End If
     End Sub
 
@@ -563,7 +565,7 @@ Partial Public Class OptionsForm
 
     ' Go to bug report or enhancement web page.
     Private Sub lnkBugReport_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        System.Diagnostics.Process.Start("http://www.vendor.example/Standards/Support/BugReportOrEnhancement.aspx")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/Standards/Support/BugReportOrEnhancement.aspx")
     End Sub
 
 #End Region
@@ -582,7 +584,9 @@ Partial Public Class OptionsForm
             Dim intNum As Integer
             Dim intJustLinking As Integer
 
-            Dim intOutlookVersionNumber As Integer = CInt(strOutlookVersionNumber.Substring(strOutlookVersionNumber.LastIndexOf("office") + (strOutlookVersionNumber.Length - 1)))
+            ' The version is the number after the last "office" in Outlook's folder, e.g.
+            ' "...\Microsoft Office\OFFICE11" gives 11; a folder without one gives 0.
+            Dim intOutlookVersionNumber As Integer = CInt(Conversion.Val(strOutlookVersionNumber.Substring(strOutlookVersionNumber.ToLower().LastIndexOf("office") + "office".Length)))
 
             Dim val As Object
             Dim key As Microsoft.Win32.RegistryKey
@@ -594,6 +598,8 @@ Partial Public Class OptionsForm
 
             ' Opened read-only, since only one value is read from it.
             key = key.OpenSubKey(strRegistryKey, False)
+            ' No key or value means no Outlook 2002 or later, which the message below tells.
+            If key Is Nothing OrElse key.GetValue("OutlookSecureTempFolder") Is Nothing Then Throw New ApplicationException(strRegistryKey)
             val = key.GetValue("OutlookSecureTempFolder")
             intNum = 0
             intJustLinking = 0
@@ -666,7 +672,7 @@ Partial Public Class OptionsForm
     End Sub
 
     Private Sub CYVETOKnowledgeBase_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Process.Start("http://www.vendor.example/KB/KBSearch.aspx")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/KB/KBSearch.aspx")
     End Sub
 
     ''' <summary>

@@ -63,11 +63,11 @@ Partial Public Class OptionsForm
     End Sub
 
     ''' <summary>
-    ''' Process.Start with a web address hands it to the shell, which opens it in the default
+    ''' OpenURL hands a web address to the system's opener, which opens it in the default
     ''' browser.
     ''' </summary>
     Private Sub linkMore_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Process.Start("http://www.vendor.example/CYVETO/eXtremeEmails/")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/CYVETO/eXtremeEmails/")
     End Sub
 
     ''' <summary>
@@ -96,7 +96,7 @@ Partial Public Class OptionsForm
     ''' name.
     ''' </summary>
     Private Sub MenuItemViewApplicationErrors_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemViewApplicationErrors.Click
-        Process.Start("http://webservice.vendor.example/exceptionreportingservice/ExceptionSummary.aspx?productname=CYVETO+eXtreme+Emails!")
+        basCYVETOUtils.OpenURL("http://webservice.vendor.example/exceptionreportingservice/ExceptionSummary.aspx?productname=CYVETO+eXtreme+Emails!")
     End Sub
 
     ''' <summary>
@@ -243,7 +243,7 @@ Partial Public Class OptionsForm
     ''' Opens the guidance page that explains keeping the Inbox as a task list.
     ''' </summary>
     Private Sub lblRulesIsYourInbox_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Process.Start("http://www.vendor.example/cyveto/standards/Rules/RulesToBetterEmails.asp#InboxTaskListOnly")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/cyveto/standards/Rules/RulesToBetterEmails.asp#InboxTaskListOnly")
     End Sub
 
     ''' <summary>
@@ -399,28 +399,28 @@ Partial Public Class OptionsForm
     ''' Opens the reporting tool's product page in the default browser.
     ''' </summary>
     Private Sub lnkExchangeReporter_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkExchangeReporter.LinkClicked
-        Process.Start("http://www.vendor.example/cyveto/ExchangeReporter")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/cyveto/ExchangeReporter")
     End Sub
 
     ''' <summary>
     ''' Opens the knowledge base article linked from this label.
     ''' </summary>
     Private Sub lnkeXtremeEmailsView_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkeXtremeEmailsView.LinkClicked
-        Process.Start("http://www.vendor.example/CYVETO/KB/KB.aspx?KBID=Q1167545")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/CYVETO/KB/KB.aspx?KBID=Q1167545")
     End Sub
 
     ''' <summary>
     ''' Opens the knowledge base article linked from the zsCompleted option.
     ''' </summary>
     Private Sub lnkzsCompleted_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkzsCompleted.LinkClicked
-        Process.Start("http://www.vendor.example/CYVETO/KB/KB.aspx?KBID=Q1164914")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/CYVETO/KB/KB.aspx?KBID=Q1164914")
     End Sub
 
     ''' <summary>
     ''' Opens the Inbox task list guidance page linked from the move option.
     ''' </summary>
     Private Sub lblMoveInboxCompleted_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblMoveInboxCompleted.LinkClicked
-        Process.Start("http://www.vendor.example/cyveto/standards/Rules/RulesToBetterEmail.aspx#InboxTaskListOnly")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/cyveto/standards/Rules/RulesToBetterEmail.aspx#InboxTaskListOnly")
     End Sub
 
     ''' <summary>
@@ -434,7 +434,7 @@ Partial Public Class OptionsForm
         'launch mail
         Dim strSubject As String
         strSubject = strProductName & " " & strVersion & ": Suggestion - "
-        Process.Start("mailto:info@vendor.example?Subject=" & strSubject)
+        basCYVETOUtils.OpenURL("mailto:info@vendor.example?Subject=" & strSubject)
     End Sub
 
 #End Region
@@ -445,7 +445,7 @@ Partial Public Class OptionsForm
     ''' Opens the online user guide with the left navigation hidden through its query string.
     ''' </summary>
     Private Sub mnuOnlineUserGuide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOnlineUserGuide.Click
-        Process.Start("http://www.vendor.example/cyveto/eXtremeEmails/UserGuide.aspx?HideLeftNav=True")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/cyveto/eXtremeEmails/UserGuide.aspx?HideLeftNav=True")
 
     End Sub
 
@@ -456,7 +456,7 @@ Partial Public Class OptionsForm
     Private Sub mnuMakeASuggestion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMakeASuggestion.Click
         Me.Close()
 
-        Process.Start("mailto:info@vendor.example?Subject=" & strProductName & " " & strVersion & ": Suggestion...")
+        basCYVETOUtils.OpenURL("mailto:info@vendor.example?Subject=" & strProductName & " " & strVersion & ": Suggestion...")
 
     End Sub
 
@@ -464,7 +464,7 @@ Partial Public Class OptionsForm
     ''' Opens the bug report and enhancement request page.
     ''' </summary>
     Private Sub mnuReportABug_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportABug.Click
-        Process.Start("http://www.vendor.example/CYVETO/Standards/Support/BugReportOrEnhancement.aspx")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/CYVETO/Standards/Support/BugReportOrEnhancement.aspx")
     End Sub
 
     ''' <summary>
@@ -489,7 +489,7 @@ Partial Public Class OptionsForm
     ''' Opens knowledge base search results filtered by this product's identifier.
     ''' </summary>
     Private Sub mnuCYVETOKnowledgeBase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCYVETOKnowledgeBase.Click
-        Process.Start("http://www.vendor.example/CYVETO/KB/KBResult.aspx?searchOn=ProdID&searchFor=EXTREME")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/CYVETO/KB/KBResult.aspx?searchOn=ProdID&searchFor=EXTREME")
     End Sub
 
 
@@ -572,14 +572,14 @@ Partial Public Class OptionsForm
                 Process.Start(installationLocation & "\" & executable)
             Else
                 If MessageBox.Show("Could not find ""CYVETO Diagnostics""! Would you like to download it?", strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
-                    Process.Start("http://www.vendor.example/cyveto/Redirect/CYVETODiagnosticsBasket.asp")
+                    basCYVETOUtils.OpenURL("http://www.vendor.example/cyveto/Redirect/CYVETODiagnosticsBasket.asp")
                 End If
             End If
 
         Else
             'CYVETODiagnostics is not installed
             If MessageBox.Show("Could not find ""CYVETO Diagnostics""! Would you like to download it?", strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
-                Process.Start("http://www.vendor.example/cyveto/Redirect/CYVETODiagnosticsBasket.asp")
+                basCYVETOUtils.OpenURL("http://www.vendor.example/cyveto/Redirect/CYVETODiagnosticsBasket.asp")
             End If
         End If
     End Sub

@@ -23,10 +23,10 @@ Namespace GalreZa
 		''' </summary>
 		Private IsFormLoadTime As Boolean
 		''' <summary>
-		''' Starts at DateTime.MinValue, not the current time. An elapsed time measured from it
-		''' before it is assigned would span about two thousand years rather than seconds.
+		''' Starts at the time the form is built, so a caller that opens the form without setting
+		''' LoadTime (only the toolbar sets it) is shown the time since then.
 		''' </summary>
-		Private m_loadTime As DateTime
+		Private m_loadTime As DateTime = DateTime.Now
 		''' <summary>
 		''' Declared WithEvents, like the other Friend controls below. Assigning a new object to
 		''' such a field detaches its Handles-clause handlers from the old object and attaches them

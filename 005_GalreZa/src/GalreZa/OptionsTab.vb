@@ -49,7 +49,7 @@ Public Class OptionsTab
   ''' <param name="e"></param>
   ''' <remarks>This method consists of a hardcoded reference to the CYVETO website</remarks>
   Private Sub lnkMore_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkMore.LinkClicked
-    Process.Start("http://www.vendor.example/eXtremeEmails/")
+    basCYVETOUtils.OpenURL("http://www.vendor.example/eXtremeEmails/")
   End Sub
 
 #Region "PropertyPage Interface"

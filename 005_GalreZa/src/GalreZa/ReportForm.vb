@@ -812,7 +812,7 @@ Public Class ReportForm
     End Sub
 
     Private Sub mnuKB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Process.Start("http://www.vendor.example/kb/")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/kb/")
     End Sub
 
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -978,7 +978,7 @@ Public Class ReportForm
 
     Private Sub llbSampleReports_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llbSampleReports.LinkClicked
         ' Opens the sample reports page in the default browser.
-        Process.Start("http://www.vendor.example/eXtremeEmails/Reports/Default.aspx")
+        basCYVETOUtils.OpenURL("http://www.vendor.example/eXtremeEmails/Reports/Default.aspx")
     End Sub
 
 End Class

@@ -153,7 +153,7 @@ Module Sample
 
         ' The raw item is released after saving so that creating many posts does not keep one
         ' Outlook item per row alive.
-        Runtime.InteropServices.Marshal.ReleaseComObject(newEmail)
+        If Runtime.InteropServices.Marshal.IsComObject(newEmail) Then Runtime.InteropServices.Marshal.ReleaseComObject(newEmail)
         newEmail = Nothing
     End Sub
 

@@ -225,6 +225,18 @@ Namespace GalreZa
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/download.asmx")>  _
+        Public Property ProductWebServiceURL() As String
+            Get
+                Return CType(Me("ProductWebServiceURL"),String)
+            End Get
+            Set
+                Me("ProductWebServiceURL") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property ShouldAlwaysMoveCompleted() As String
             Get

@@ -76,7 +76,7 @@ Partial Public Class ThisApplication
     ''' </summary>
     Private Sub NavigateHomePage_Click(ByVal menuItem As _
         CommandBarButton, ByRef CancelDefault As Boolean)
-        System.Diagnostics.Process.Start("http://www.contoso.example/eXtremeEmails/")
+        basCYVETOUtils.OpenURL("http://www.contoso.example/eXtremeEmails/")
     End Sub
 
 #End Region

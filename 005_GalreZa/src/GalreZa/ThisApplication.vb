@@ -225,7 +225,7 @@ Partial Public Class ThisApplication
             Dim tempMsg As String
             tempMsg = "Required component MAPI (Microsoft CDO 1.21 Library) is not available." + System.Environment.NewLine + "To assist you, the relevant Contoso Knowledgebase article will now open in your browser - http://www.contoso.example/kb/KB.aspx?KBID=Q757100"
             MessageBox.Show(tempMsg, strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            System.Diagnostics.Process.Start("http://www.contoso.example/kb/KB.aspx?KBID=Q757100")
+            basCYVETOUtils.OpenURL("http://www.contoso.example/kb/KB.aspx?KBID=Q757100")
             SanityCheck = False
         Finally
             If Not (testSession Is Nothing) AndAlso Marshal.IsComObject(testSession) Then

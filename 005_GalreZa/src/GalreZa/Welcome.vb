@@ -22,19 +22,27 @@ Public Class Welcome
     End Sub
 
     Private Sub documentation_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        ' Process.Start with a URL opens it through the shell in the default browser.
-        System.Diagnostics.Process.Start("http://www.product-vendor.example/eXtremeEmails/")
+        ' OpenURL hands the URL to the system's opener, which opens it in the default browser.
+        basCYVETOUtils.OpenURL("http://www.product-vendor.example/eXtremeEmails/")
     End Sub
 
     ''' <summary>
     ''' Runs when the link label beside the small icon is clicked.
     ''' </summary>
     Private Sub moreOnXPDM_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles moreOnXPDM.LinkClicked
-        System.Diagnostics.Process.Start("http://www.product-vendor.example/methodology/XPDM.aspx")
+        basCYVETOUtils.OpenURL("http://www.product-vendor.example/methodology/XPDM.aspx")
     End Sub
 
     Private Sub textBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtWelcome.TextChanged
 
+    End Sub
+
+    ''' <summary>
+    ''' Stores the inverse of the check box on every toggle, so checking it sets ShowTutorial to
+    ''' False; the designer leaves the box hidden.
+    ''' </summary>
+    Private Sub chkDontShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDontShow.CheckedChanged
+        Configuration.ShowTutorial = Not chkDontShow.Checked
     End Sub
 End Class
 End Namespace

@@ -615,6 +615,20 @@ Module basCYVETOUtils
 
     End Sub
 
+    ''' <summary>
+    ''' Hands a link (a web address, a mailto: address, or a file to show) to the system's opener,
+    ''' as the links' Process.Start(url) did through the Windows shell. Mono has no shell to ask
+    ''' and throws, so elsewhere the link goes to xdg-open, the desktop's opener.
+    ''' </summary>
+    Public Sub OpenURL(ByVal url As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            ' One argument, quoted as the process start rules read it, so spaces stay in the link.
+            Process.Start(New ProcessStartInfo("xdg-open", """" & url.Replace("""", "\""") & """") With {.UseShellExecute = False})
+        Else
+            Process.Start(url)
+        End If
+    End Sub
+
     'To be used for transaction URLs like "New Bug"
     Public Function CreateURL(ByVal url As String) As String
 

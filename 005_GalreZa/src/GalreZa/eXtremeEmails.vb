@@ -79,7 +79,7 @@ Namespace GalreZa
           "The Microsoft CDO 1.21 Library has not been installed." & System.Environment.NewLine & _
           "CDO is part of Microsoft Office and needs to be selected. Do you want to see the CYVETO Knowledge base article?", _
           strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
-            System.Diagnostics.Process.Start("http://www.kb-portal.example/kb/KB.asp?KBID=Q757100")
+            basCYVETOUtils.OpenURL("http://www.kb-portal.example/kb/KB.asp?KBID=Q757100")
           End If
         End If
         ' Reached on both branches, so callers learn of the failure from these global flags, not
