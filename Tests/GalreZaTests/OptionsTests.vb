@@ -40,7 +40,7 @@ Public Class OptionsTests
         Assert.AreEqual(New String() {"TutorialShowEsimateIncident"}, seen(1))
         StringAssert.StartsWith("The tutorial is currently running.", seen(2)(0))
         StringAssert.StartsWith("Sample folder structure successfully created.", seen(2).Last())
-        Assert.AreEqual(New String() {"Release 1: 3", "Release 2: 2"}, seen(3))
+        Assert.AreEqual(New String() {"Unallocated: 2", "Release 1: 3", "Release 2: 2"}, seen(3))
         Assert.AreEqual(New String() {"False", "Closed"}, seen(4))
     End Sub
 
