@@ -123,8 +123,8 @@ Namespace GalreZa
 
         ''' <summary>
         ''' Binds the default local folder, loads the incident's earlier total and seeds the clock
-        ''' with it. IncidentTotalTime returns hh:mm:ss text, so TimeSpan.Parse receives a value in
-        ''' a format it accepts.
+        ''' with it. The clock takes the total as the span IncidentTotalTime summed: its hh:mm:ss
+        ''' text counts the hours on past 23, which TimeSpan.Parse refuses.
         ''' </summary>
         Public Sub New(ByVal strIncidentID As String)
             _incidentID = strIncidentID
@@ -132,7 +132,7 @@ Namespace GalreZa
             SetDataFolder(_OutlookFilePath, False)
 
             _prevTimeTaken = IncidentTotalTime()
-            _ElapsedTime = TimeSpan.Parse(_prevTimeTaken)
+            _ElapsedTime = _timesheetTotalTime
 
             _currentState = TimerState.Running
         End Sub
@@ -244,12 +244,11 @@ Namespace GalreZa
             End Set
         End Property
         ''' <summary>
-        ''' Uses TimeSpan.ToString, so totals of a day or more include a day part (1.02:00:00)
-        ''' unlike the hh:mm:ss text elsewhere.
+        ''' Totals of a day or more count the hours on, so 26 hours gives 26:00:00.
         ''' </summary>
         Public ReadOnly Property TimeSheetTotalTime() As String
             Get
-                Return _timesheetTotalTime.ToString
+                Return GetTimeFormat(_timesheetTotalTime)
             End Get
         End Property
         Public ReadOnly Property PrevTimeTaken() As String
@@ -511,24 +510,27 @@ Namespace GalreZa
         End Function
 
         ''' <summary>
-        ''' A timer still at "00:00:00" returns False and writes nothing. The saved row takes its
-        ''' time from GetCurrentTimeTaken, which uses the start, stop and pause fields, and its date
+        ''' A timer still at "00:00:00", or a session that measured no time (the clock of an incident
+        ''' with earlier entries starts at their total), returns False and writes nothing. The saved
+        ''' row takes its time from GetCurrentTimeTaken, which uses the start, stop and pause fields, and its date
         ''' from _stopTime. The table is then written to a new post item, which replaces the
         ''' previously read item.
         ''' </summary>
         Public Function SaveLocalDeveloperTimerLog(ByVal strTimerTaken As String, ByVal strProjName As String) As Boolean
-            If strTimerTaken.Equals(InitialiseTimer) Then
+            Dim strCurrentTimeTaken As String = GetCurrentTimeTaken()
+            If strTimerTaken.Equals(InitialiseTimer) OrElse strCurrentTimeTaken.Equals(InitialiseTimer) Then
                 Return False
             End If
 
             _projectName = strProjName
             _timeTaken = strTimerTaken
 
+            ' The whole log is read, so the post written below keeps every incident's entries.
             Dim dtOutlookData As DeveloperTimerLogDataTable
-            dtOutlookData = GetLocalDeveloperTimerLogDataTable(True)
+            dtOutlookData = GetLocalDeveloperTimerLogDataTable(False)
             If Not dtOutlookData Is Nothing Then
 
-                dtOutlookData.AddDeveloperTimerLogRow(_incidentID, _stopTime, _DeveloperName, _projectName, GetCurrentTimeTaken)
+                dtOutlookData.AddDeveloperTimerLogRow(_incidentID, _stopTime, _DeveloperName, _projectName, strCurrentTimeTaken)
 
                 Dim memStream As New MemoryStream
 
@@ -658,13 +660,20 @@ Namespace GalreZa
                 _ElapsedTime = _ElapsedTime.Add(New TimeSpan(0, 0, 1))
             End If
 
-            Return GetTimeFormat(_ElapsedTime.Hours, _ElapsedTime.Minutes, _ElapsedTime.Seconds)
+            Return GetTimeFormat(_ElapsedTime)
         End Function
         ''' <summary>
         ''' Pads each part to two digits; for example 7, 5 and 3 become "07:05:03".
         ''' </summary>
         Private Function GetTimeFormat(ByVal intHours As Integer, ByVal intMinutes As Integer, ByVal intSeconds As Integer) As String
             Return String.Format("{0}:{1}:{2}", GetTwoDigitsTime(intHours), GetTwoDigitsTime(intMinutes), GetTwoDigitsTime(intSeconds))
+        End Function
+        ''' <summary>
+        ''' A total as hh:mm:ss with the hours counted on past a day; for example 1.03:00:05 becomes
+        ''' "27:00:05".
+        ''' </summary>
+        Private Function GetTimeFormat(ByVal tsTotal As TimeSpan) As String
+            Return GetTimeFormat(CInt(Math.Floor(tsTotal.TotalHours)), tsTotal.Minutes, tsTotal.Seconds)
         End Function
         ''' <summary>
         ''' Parses and re-formats, which normalises the text; for example "1.02:03:04" becomes
@@ -731,7 +740,7 @@ Namespace GalreZa
                 End If
             End If
 
-            _incidentTimeSheetTotal = GetTimeFormat(totalTime.Hours, totalTime.Minutes, totalTime.Seconds)
+            _incidentTimeSheetTotal = GetTimeFormat(totalTime)
             _prevTimeTaken = _incidentTimeSheetTotal
             Return _incidentTimeSheetTotal
         End Function
@@ -785,7 +794,7 @@ Namespace GalreZa
 
 
         ''' <summary>
-        ''' First sync step. It loads this incident's developer rows and hands them back through the
+        ''' First sync step. It loads the local developer rows and hands them back through the
         ''' ByRef argument for SyncTimerLogData. It writes them as a new post in the public folder
         ''' and removes one older post with the same subject before moving the new one in. Empty XML
         ''' shows an error box and returns False.
@@ -794,7 +803,8 @@ Namespace GalreZa
             Dim memStreamWriter As New MemoryStream
             RaiseEvent ProgressChanged(Me, New ProgressChangedEventArgs("Processing getting developer timer log data...", 10))
 
-            localDeveloperTimerData = GetLocalDeveloperTimerLogDataTable(True)
+            ' The whole local log: the sync's TimerLog has no incident to filter for.
+            localDeveloperTimerData = GetLocalDeveloperTimerLogDataTable(False)
             If Not localDeveloperTimerData Is Nothing Then
                 RaiseEvent ProgressChanged(Me, New ProgressChangedEventArgs("Processing converting and reading developer data into XML...", 20))
 

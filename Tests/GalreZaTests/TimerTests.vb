@@ -1,0 +1,159 @@
+' The timer, the timer log's sync to the public folder and the developer notes, each from the
+' add-in's toolbar on the mails of the sample mailbox.
+Imports System.Windows.Forms
+Imports Microsoft.Office.Interop.Outlook
+
+<TestFixture>
+Public Class TimerTests
+    Inherits AddInFixture
+
+    <Test>
+    Public Sub StartTimerOpensTheTimerAndStopLogsTheTimeUnderTheIncident()
+        Dim seen As String() = CType(Start(Of TimeOneIncident)(), String())
+        Assert.AreEqual("View Timer", seen(0))
+        Assert.AreEqual("Start Timer", seen(1))
+        StringAssert.Contains("<IncidentID>INC-001</IncidentID>", seen(2))
+        StringAssert.Contains("<TimeTaken>00:00:0", seen(2))
+    End Sub
+
+    Public Class TimeOneIncident
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim mail As MailItem = MakeIncident(outlook, "INC-001")
+            Click(outlook, "Start Timer")
+            Dim timer As Form = OpenForm("TimerForm")
+            Dim caption As String = Bar(outlook).Controls(2).Caption
+            Wait(1.2)
+            Button(timer, "btnStop").PerformClick()
+            timer.Close()
+            Return New String() {caption, Bar(outlook).Controls(2).Caption, LogBody(outlook, Environment.UserName & "_TimerLog")}
+        End Function
+    End Class
+
+    <Test>
+    Public Sub StoppingOneIncidentsTimerKeepsTheOtherIncidentsEntries()
+        Dim log As String = CStr(Start(Of TimeTwoIncidents)())
+        StringAssert.Contains("<IncidentID>INC-001</IncidentID>", log)
+        StringAssert.Contains("<IncidentID>INC-002</IncidentID>", log)
+    End Sub
+
+    Public Class TimeTwoIncidents
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            For Each id As String In New String() {"INC-001", "INC-002"}
+                MakeIncident(outlook, id)
+                Click(outlook, "Start Timer")
+                Wait(1.2)
+                Button(OpenForm("TimerForm"), "btnStop").PerformClick()
+                OpenForm("TimerForm").Close()
+            Next
+            Return LogBody(outlook, Environment.UserName & "_TimerLog")
+        End Function
+    End Class
+
+    <Test>
+    Public Sub TotalsOfADayOrMoreCountTheHoursOn()
+        Assert.AreEqual(New String() {"27:00:00", "27:00:00", "3"}, Start(Of LoggedThreeWorkingDays)())
+    End Sub
+
+    ''' <summary>Three logged entries of 9 hours on one incident: the timer's clock, and the Time
+    ''' Sheet's total and entries as the incident form reads them.</summary>
+    Public Class LoggedThreeWorkingDays
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            MakeIncident(outlook, "INC-001")
+            Dim saved As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Parent.Folders("Saved Items")
+            Dim post As PostItem = CType(saved.Folders.Add("CYVETOTimerLog").Items.Add(OlItemType.olPostItem), PostItem)
+            post.Subject = Environment.UserName & "_TimerLog"
+            post.Body = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement>" & String.Concat(Enumerable.Repeat( _
+                "<DeveloperTimerLog><IncidentID>INC-001</IncidentID><LogDate>2024-03-04T17:00:00</LogDate><DeveloperName>dev</DeveloperName><ProjectName /><TimeTaken>09:00:00</TimeTaken></DeveloperTimerLog>", 3)) & "</DocumentElement>"
+            post.Save()
+            Click(outlook, "Start Timer")
+            Dim clock As String = OpenForm("TimerForm").Controls.Find("txtTimeByDay", True)(0).Text
+            OpenForm("TimerForm").Close()
+            Dim sheet As New GalreZa.TimerLog("INC-001")
+            Dim entries As Integer = sheet.GetLocalDeveloperTimesheetDataTable().Rows.Count
+            Return New String() {clock, sheet.TimeSheetTotalTime, entries.ToString()}
+        End Function
+    End Class
+
+    <Test>
+    Public Sub SyncTimerLogPostsTheLocalLogsToThePublicFolderAndCloses()
+        Dim seen As String() = CType(Start(Of SyncAfterTiming)(), String())
+        StringAssert.Contains("<IncidentID>INC-001</IncidentID>", seen(0))
+        StringAssert.Contains("<IncidentID>INC-001</IncidentID>", seen(1))
+        StringAssert.Contains("<DeveloperName>" & Environment.UserName & "</DeveloperName>", seen(1))
+        Assert.AreEqual("closed", seen(2))
+    End Sub
+
+    Public Class SyncAfterTiming
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            MakeIncident(outlook, "INC-001")
+            Click(outlook, "Start Timer")
+            Wait(1.2)
+            Button(OpenForm("TimerForm"), "btnStop").PerformClick()
+            OpenForm("TimerForm").Close()
+            Click(outlook, "Sync Timer Log")
+            Wait(0.5)
+            Dim pub As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olPublicFoldersAllPublicFolders).Folders("GalreZaDatabase").Folders("CYVETOTimerLog")
+            Return New String() {Bodies(pub, Environment.UserName & "_TimerLog"), Bodies(pub, "TimerLog"), If(OpenForm("SyncTimerLogForm") Is Nothing, "closed", "open")}
+        End Function
+    End Class
+
+#Region "Helpers"
+    Friend Shared Function Bar(ByVal outlook As OutlookHost.Host) As Microsoft.Office.Core.CommandBar
+        Return outlook.Explorer.CommandBars("CYVETO eXtreme Emails!")
+    End Function
+
+    Friend Shared Sub Click(ByVal outlook As OutlookHost.Host, ByVal caption As String)
+        For Each c As Microsoft.Office.Core.CommandBarControl In Bar(outlook).Controls
+            If c.Caption = caption Then c.Execute() : Return
+        Next
+        Throw New ArgumentException(caption)
+    End Sub
+
+    ''' <summary>A new HTML mail in the Inbox, an incident with this ID unless it is Nothing, selected alone.</summary>
+    Friend Shared Function MakeIncident(ByVal outlook As OutlookHost.Host, ByVal id As String) As MailItem
+        Dim mail As MailItem = CType(outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Items.Add(OlItemType.olMailItem), MailItem)
+        mail.Subject = "Login page fails " & id
+        mail.HTMLBody = "<html><body>" & vbCrLf & "<p>The login page fails.</p></body></html>"
+        If id IsNot Nothing Then mail.UserProperties.Add("IncidentID", OlUserPropertyType.olText).Value = id
+        mail.Save()
+        outlook.Explorer.ClearSelection()
+        outlook.Explorer.AddToSelection(mail)
+        Return mail
+    End Function
+
+    Friend Shared Function OpenForm(ByVal name As String) As Form
+        Return System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = name AndAlso Not f.IsDisposed)
+    End Function
+
+    Friend Shared Function Button(ByVal form As Form, ByVal name As String) As Button
+        Return CType(form.Controls.Find(name, True)(0), Button)
+    End Function
+
+    Friend Shared Sub Wait(ByVal seconds As Double)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        While Date.Now < until
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+    End Sub
+
+    ''' <summary>The bodies of the posts with this subject in Saved Items\CYVETOTimerLog.</summary>
+    Friend Shared Function LogBody(ByVal outlook As OutlookHost.Host, ByVal subject As String) As String
+        Dim saved As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Parent.Folders("Saved Items")
+        Return Bodies(saved.Folders("CYVETOTimerLog"), subject)
+    End Function
+
+    Friend Shared Function Bodies(ByVal folder As MAPIFolder, ByVal subject As String) As String
+        Return String.Join("|", folder.Items.Cast(Of Object)().Where(Function(i) i.Subject = subject).Select(Function(i) CStr(i.Body)))
+    End Function
+#End Region
+
+End Class
