@@ -105,6 +105,45 @@ Public Class TimerTests
         End Function
     End Class
 
+    <Test>
+    Public Sub AddNotesPutsTheNotesTableInTheBodyAndSavesFromTheToolbarAndTheOpenMail()
+        Dim seen As Object() = CType(Start(Of AddNotesTwice)(), Object())
+        StringAssert.StartsWith("<html><body><table width=""100%""><tr><td colspan=2><FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;DevNotes Name=""Dana""", CStr(seen(0)))
+        StringAssert.Contains("Reset mail sent twice</FONT>", CStr(seen(0)))
+        StringAssert.EndsWith("The login page fails.</body></html>", CStr(seen(0)))
+        Assert.AreEqual("Dana", seen(1))
+        StringAssert.Contains("Fixed in build 12</FONT>", CStr(seen(2)))
+        Assert.AreEqual(True, seen(3))
+    End Sub
+
+    ''' <summary>Notes from the toolbar on the selected mail, then from the bar of the opened mail
+    ''' (its dialog shows the name given the first time): the body after each, and whether the
+    ''' second was saved.</summary>
+    Public Class AddNotesTwice
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim mail As MailItem = MakeIncident(outlook, Nothing)
+            Dim name As String = Nothing
+            WhenShown("DevNotesForm", Sub(f) Note(f, "Dana", "Reset mail sent twice"))
+            Click(outlook, "Add Notes")
+            Dim first As String = mail.HTMLBody
+            mail.Display()
+            WhenShown("DevNotesForm", Sub(f)
+                                          name = f.Controls.Find("txtDeveloperName", True)(0).Text
+                                          Note(f, name, "Fixed in build 12")
+                                      End Sub)
+            mail.GetInspector.CommandBars("CYVETO eXtreme Emails!").Controls("Add Notes").Execute()
+            Return New Object() {first, name, mail.HTMLBody, mail.Saved}
+        End Function
+
+        Private Shared Sub Note(ByVal notes As Form, ByVal name As String, ByVal text As String)
+            notes.Controls.Find("txtDeveloperName", True)(0).Text = name
+            notes.Controls.Find("txtDeveloperNotes", True)(0).Text = text
+            Button(notes, "btnOK").PerformClick()
+        End Sub
+    End Class
+
 #Region "Helpers"
     Friend Shared Function Bar(ByVal outlook As OutlookHost.Host) As Microsoft.Office.Core.CommandBar
         Return outlook.Explorer.CommandBars("CYVETO eXtreme Emails!")
@@ -117,11 +156,11 @@ Public Class TimerTests
         Throw New ArgumentException(caption)
     End Sub
 
-    ''' <summary>A new HTML mail in the Inbox, an incident with this ID unless it is Nothing, selected alone.</summary>
+    ''' <summary>A new mail in the Inbox, an incident with this ID unless it is Nothing, selected alone.</summary>
     Friend Shared Function MakeIncident(ByVal outlook As OutlookHost.Host, ByVal id As String) As MailItem
         Dim mail As MailItem = CType(outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Items.Add(OlItemType.olMailItem), MailItem)
         mail.Subject = "Login page fails " & id
-        mail.HTMLBody = "<html><body>" & vbCrLf & "<p>The login page fails.</p></body></html>"
+        mail.Body = "The login page fails."
         If id IsNot Nothing Then mail.UserProperties.Add("IncidentID", OlUserPropertyType.olText).Value = id
         mail.Save()
         outlook.Explorer.ClearSelection()
@@ -136,6 +175,16 @@ Public Class TimerTests
     Friend Shared Function Button(ByVal form As Form, ByVal name As String) As Button
         Return CType(form.Controls.Find(name, True)(0), Button)
     End Function
+
+    ''' <summary>Acts on the form of that name once it shows (a modal dialog: the job shows it so).</summary>
+    Friend Shared Sub WhenShown(ByVal name As String, ByVal act As Action(Of Form))
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = OpenForm(name)
+                               If f IsNot Nothing AndAlso f.Visible Then t.Stop() : act(f)
+                           End Sub
+        t.Start()
+    End Sub
 
     Friend Shared Sub Wait(ByVal seconds As Double)
         Dim until As Date = Date.Now.AddSeconds(seconds)

@@ -77,7 +77,7 @@ Public Class DevNotesForm
         Dim MatchResult As Match
 
         If Top = True Then
-            BodyText = "<BODY.*>"
+            BodyText = "<BODY[^>]*>"
         Else
             BodyText = "</BODY>"
         End If
@@ -87,10 +87,9 @@ Public Class DevNotesForm
 
         If MatchResult.Success Then
             If Top Then
-                ' Inserts one character past the end of the match: for a body that starts with
-                ' "<BODY>" followed by CRLF, the match is at 0 with length 6, so the text goes in
-                ' at 7, after the CR.
-                Email = Email.Insert(MatchResult.Index + MatchResult.Length + 1, TextToInsert)
+                ' Right after the body tag, which ends at its first ">" (a body on one line goes on
+                ' after the tag).
+                Email = Email.Insert(MatchResult.Index + MatchResult.Length, TextToInsert)
             Else
                 Email = Email.Insert(MatchResult.Index - 1, TextToInsert)
             End If
@@ -122,15 +121,15 @@ Public Class DevNotesForm
             ' Selection being the current selection in the application.
             For Each selectedItem In selection
                 MyOutlookItem = OutlookItem.Create(selectedItem)
-                ' Every selected item is wrapped, changed and saved on its own; for a passed-in
-                ' item, only HTMLBody is set, and Save is not called here.
+                ' Every selected item is wrapped, changed and saved on its own.
                 MyOutlookItem.HTMLBody = InsertTextToEmailBody(MyOutlookItem.HTMLBody, StringToInsert, True)
                 MyOutlookItem.Save()
             Next
         Else
             ' Ok. We have a mail item to work with via the oom.
-            ' Refine the HTMLBody and we're outta here!
+            ' Refine the HTMLBody, save, and we're outta here!
             _myMailItem.HTMLBody = InsertTextToEmailBody(_myMailItem.HTMLBody, StringToInsert, True)
+            _myMailItem.Save()
         End If
 
         Configuration.NoteDeveloperName = txtDeveloperName.Text

@@ -39,6 +39,9 @@ Public Class TimerForm
 		' timerButton argument.
 		If (Not mInstances.Contains(key)) Then
 			Dim form As TimerForm = New TimerForm(item, timerButton)
+			' Without CreateNew the window is only a stand-in for the caller to close: it stays out
+			' of the table, which would otherwise keep handing out the disposed form.
+			If Not CreateNew Then Return form
 			AddHandler form.Closed, AddressOf TimerFormClosed
 			mInstances(key) = form
 
