@@ -1,5 +1,5 @@
 ' The timer, the timer log's sync to the public folder and the developer notes, each from the
-' add-in's toolbar on the mails of the sample mailbox.
+' add-in's bars on mails made in the scratch mailbox as the sample mailbox holds them.
 Imports System.Windows.Forms
 Imports Microsoft.Office.Interop.Outlook
 
@@ -20,7 +20,7 @@ Public Class TimerTests
         Inherits InAddIn
 
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
-            Dim mail As MailItem = MakeIncident(outlook, "INC-001")
+            MakeIncident(outlook, "INC-001")
             Click(outlook, "Start Timer")
             Dim timer As Form = OpenForm("TimerForm")
             Dim caption As String = Bar(outlook).Controls(2).Caption
