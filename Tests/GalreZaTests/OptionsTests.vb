@@ -268,39 +268,39 @@ Public Class OptionsTests
         picker.AcceptButton.PerformClick()
     End Sub
 
-End Class
+    ''' <summary>Answers the modal windows the job's path opens, as the user would, from a timer that
+    ''' runs inside their message loops: a message box is answered with its first button (OK, Yes) and
+    ''' its text kept; any other window is handed to the answer given.</summary>
+    Public Class ModalAnswers
+        Implements IDisposable
 
-''' <summary>Answers the modal windows the job's path opens, as the user would, from a timer that
-''' runs inside their message loops: a message box is answered with its first button (OK, Yes) and
-''' its text kept; any other window is handed to the answer given.</summary>
-Public Class ModalAnswers
-    Implements IDisposable
+        Public ReadOnly Texts As New List(Of String)
+        Private ReadOnly answer As Action(Of Form)
+        Private ReadOnly seen As New HashSet(Of Form)
+        Private WithEvents timer As New Timer With {.Interval = 100, .Enabled = True}
 
-    Public ReadOnly Texts As New List(Of String)
-    Private ReadOnly answer As Action(Of Form)
-    Private ReadOnly seen As New HashSet(Of Form)
-    Private WithEvents timer As New Timer With {.Interval = 100, .Enabled = True}
+        Public Sub New(Optional ByVal answer As Action(Of Form) = Nothing)
+            Me.answer = answer
+        End Sub
 
-    Public Sub New(Optional ByVal answer As Action(Of Form) = Nothing)
-        Me.answer = answer
-    End Sub
+        Private Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
+            For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
+                If Not seen.Add(form) Then Continue For
+                Dim text As FieldInfo = form.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                If text IsNot Nothing Then
+                    Texts.Add(CStr(text.GetValue(form)))
+                    Dim first As Button = Member(Of Button())(form, "buttons")(0)
+                    form.BeginInvoke(New MethodInvoker(AddressOf first.PerformClick))
+                ElseIf answer IsNot Nothing Then
+                    form.BeginInvoke(answer, form)
+                End If
+            Next
+        End Sub
 
-    Private Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
-        For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
-            If Not seen.Add(form) Then Continue For
-            Dim text As FieldInfo = form.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-            If text IsNot Nothing Then
-                Texts.Add(CStr(text.GetValue(form)))
-                Dim first As Button = OptionsTests.Member(Of Button())(form, "buttons")(0)
-                form.BeginInvoke(New MethodInvoker(AddressOf first.PerformClick))
-            ElseIf answer IsNot Nothing Then
-                form.BeginInvoke(answer, form)
-            End If
-        Next
-    End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            timer.Dispose()
+        End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        timer.Dispose()
-    End Sub
+    End Class
 
 End Class
