@@ -586,7 +586,8 @@ Partial Public Class OptionsForm
 
             ' The version is the number after the last "office" in Outlook's folder, e.g.
             ' "...\Microsoft Office\OFFICE11" gives 11; a folder without one gives 0.
-            Dim intOutlookVersionNumber As Integer = CInt(Conversion.Val(strOutlookVersionNumber.Substring(strOutlookVersionNumber.ToLower().LastIndexOf("office") + "office".Length)))
+            Dim officeAt As Integer = strOutlookVersionNumber.ToLower().LastIndexOf("office")
+            Dim intOutlookVersionNumber As Integer = If(officeAt < 0, 0, CInt(Conversion.Val(strOutlookVersionNumber.Substring(officeAt + "office".Length))))
 
             Dim val As Object
             Dim key As Microsoft.Win32.RegistryKey
