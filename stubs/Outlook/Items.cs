@@ -333,8 +333,11 @@ namespace Microsoft.Office.Interop.Outlook
             var answer = new MailItem(ns, ns.GetDefaultFolder(OlDefaultFolders.olFolderDrafts)) { Subject = prefix + Subject };
             answer.Body = "\r\n\r\n-----Original Message-----\r\nFrom: " + SenderName + "\r\nSent: " + SentOn
                 + "\r\nSubject: " + Subject + "\r\n\r\n" + Body;
+            // The owner is left out, except in an answer to the owner's own mail (one in Sent
+            // Items), which Outlook 2003 addresses to its sender, the owner, first.
+            bool own = !string.IsNullOrEmpty(SenderEmailAddress) && NameSpace.Same(SenderEmailAddress, ns.OwnerAddress);
             foreach (Recipient r in to.Concat(cc))
-                if (!NameSpace.Same(r.Address, ns.OwnerAddress) || r.Address.Length == 0)
+                if (own || !NameSpace.Same(r.Address, ns.OwnerAddress) || r.Address.Length == 0)
                     answer.RecipientList.Add(new Recipient(ns, answer, r.Name) { Address = r.Address, Resolved = r.Resolved, Type = r.Type });
             return answer;
         }

@@ -841,7 +841,7 @@ Namespace GalreZa
                 ' and a fixed two-level subfolder. SelectionXmlFile uses the same subfolder.
                 Dim currentDirectory As New DirectoryInfo(System.IO.Path.Combine( _
                     Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), _
-                    "CYVETO\CYVETO eXtreme Emails!"))
+                    "CYVETO", "CYVETO eXtreme Emails!"))
 
                 ' Reading this property creates the folder when it is missing, so the returned
                 ' path can be written to at once. The XML file itself is never created here.
@@ -861,7 +861,7 @@ Namespace GalreZa
                 ' side by side.
                 Dim currentDirectory As New DirectoryInfo(System.IO.Path.Combine( _
                     Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), _
-                    "CYVETO\CYVETO eXtreme Emails!"))
+                    "CYVETO", "CYVETO eXtreme Emails!"))
 
                 ' Creating the folder on every read that finds it missing means callers need no
                 ' directory check of their own.

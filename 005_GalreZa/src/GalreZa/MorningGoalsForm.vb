@@ -203,22 +203,20 @@ Public Class MorningGoalsForm
         End If
 
 
-        ' The selection is saved only when at least one public folder is checked, and a write
-        ' failure is ignored so that generation still goes ahead.
-        If Not (PublicFoldersSelected = 0) Then
-            Try
-                mSelectedFoldersXml.WriteXml(cPreviousSelection)
-            Catch
-            End Try
-
-        End If
+        ' The selection is saved whatever folders are checked (it was saved only with a public
+        ' folder among them), and a write failure is ignored so that generation still goes ahead.
+        Try
+            mSelectedFoldersXml.WriteXml(cPreviousSelection)
+        Catch
+        End Try
 
         Dim SelectedEmailError As Boolean = False
         Dim SelectedItems() As OutlookItem
 
         ' When the checkbox is off, SelectedItems stays Nothing and is passed to the generator
-        ' that way.
-        If chkIncludeSelection.Checked Then
+        ' that way; so too when it is disabled (no emails selected) but left checked by the saved
+        ' preference, which made an empty selected-items section.
+        If chkIncludeSelection.Checked AndAlso chkIncludeSelection.Enabled Then
             If eXtremeEmails.GetInstance().CanAccessCurrentFolder() Then
 
                 Dim selection As CYVETO.Framework.VSTO.Outlook.Objects.Selection = ThisApplication.CYVETOOutlookInstance.ActiveExplorer.Selection
@@ -613,13 +611,14 @@ Public Class MorningGoalsForm
 
     Private Sub tvFolders_AfterChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvFolders.AfterCheck
 
-        ' Unchecking the offline node in code raises AfterCheck again, which reaches the second
-        ' branch and exits, so the count and folder list are never touched for that node.
-        If e.Node.Text = "Public Folders (Unavailable as Offline)" And e.Node.Checked Then
+        ' Unchecking a red placeholder node (offline or not configured: no folder behind it) in
+        ' code raises AfterCheck again, which reaches the second branch and exits, so the count
+        ' and folder list are never touched for that node.
+        If CType(e.Node, Folder).c Is Nothing And e.Node.Checked Then
             '  user should not be able to check this node
             e.Node.Checked = False
 
-        ElseIf e.Node.Text = "Public Folders (Unavailable as Offline)" And Not e.Node.Checked Then
+        ElseIf CType(e.Node, Folder).c Is Nothing And Not e.Node.Checked Then
             ' user should not be able to uncheck this node
             Exit Sub
         Else

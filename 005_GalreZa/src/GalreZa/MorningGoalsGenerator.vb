@@ -272,10 +272,9 @@ Public Class MorningGoalsGenerator
 	''' Inserts new email to the top of the old email
 	Private Function InsertTextToOldEmail(ByVal pEmail As String, ByVal pOldEmail As String) As String
 		' Find the insert point
-		Dim oRegex As New Regex("<BODY.*>", RegexOptions.IgnoreCase)
-
-		' Without Singleline, the greedy ".*" stops at the line end, so the match runs from
-		' "<BODY" to the last ">" on that same line.
+		' The match ends at the BODY tag's own ">" (a greedy ".*" ran on to the last ">" of the
+		' line, past the end of a one-line body).
+		Dim oRegex As New Regex("<BODY[^>]*>", RegexOptions.IgnoreCase)
 		Dim oMatch As Match
 		oMatch = oRegex.Match(CStr(pOldEmail))
 		' Insert into string
@@ -289,14 +288,13 @@ Public Class MorningGoalsGenerator
 			' off before the new HTML is inserted.
 			If oMatchOldBreak.Success Then
 				' Remove the line break,but not the old signature
-				Dim indexOfEndText As Integer = CStr(pOldEmail).IndexOf("<HR tabIndex=-1 align")
+				Dim indexOfEndText As Integer = oMatchOldBreak.Index
 				pOldEmail = CStr(pOldEmail).Substring(0, indexOfEndText)
 			End If
 
-			' Inserts one character past the end of the match. For "<BODY>" found at index 100
-			' (length 6), the new HTML goes in at index 107, after the character that follows the
-			' tag.
-			Return CStr(pOldEmail).Insert(oMatch.Index + oMatch.Length + 1, pEmail)
+			' Inserts right after the tag. For "<BODY>" found at index 100 (length 6), the new HTML
+			' goes in at index 106.
+			Return CStr(pOldEmail).Insert(oMatch.Index + oMatch.Length, pEmail)
 		Else
 			' If the old body has no BODY tag, the old content is dropped and only the new HTML is
 			' returned.
