@@ -393,9 +393,9 @@ namespace Microsoft.Office.Interop.Outlook
                 form.Controls.Add(buttons);
                 form.AcceptButton = ok;
                 form.CancelButton = cancel;
-                // Kept as it is chosen: Mono's tree view forgets its selected node once the dialog closes.
+                // Read while the window is open: Mono's TreeView forgets its selection once it closes.
                 MAPIFolder picked = null;
-                tree.AfterSelect += (s, e) => picked = e.Node.Tag as MAPIFolder;
+                form.FormClosing += (s, e) => picked = tree.SelectedNode?.Tag as MAPIFolder;
                 return form.ShowDialog() == DialogResult.OK ? picked : null;
             }
         }
