@@ -1,6 +1,5 @@
 ' The incident jobs from the toolbar, the menu and the inspector bar, on the sample mailbox, and the
 ' rules they rest on.
-Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports Ol = Microsoft.Office.Interop.Outlook
