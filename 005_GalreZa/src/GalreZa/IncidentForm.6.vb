@@ -159,9 +159,9 @@ Partial Friend Class IncidentForm
         ' A placeholder value opens a fixed help page. Anything else is passed to the shell as the
         ' address to open.
         If txtItemURL.Text.StartsWith(Me.cURLUnavailableLink) Then
-            Process.Start("http://www.vendor.example/Standards/BetterSoftwareSuggestions/Office.aspx#OutlookProgramming2")
+            basCYVETOUtils.OpenURL("http://www.vendor.example/Standards/BetterSoftwareSuggestions/Office.aspx#OutlookProgramming2")
         Else
-            Process.Start(CStr(txtItemURL.Text))
+            basCYVETOUtils.OpenURL(CStr(txtItemURL.Text))
         End If
     End Sub
 
@@ -284,7 +284,7 @@ Partial Friend Class IncidentForm
             ' Releases the COM recipient after Delete so Outlook does not keep the object alive
             ' until garbage collection.
             If addressEntry IsNot Nothing Then
-                Marshal.ReleaseComObject(addressEntry)
+                If Marshal.IsComObject(addressEntry) Then Marshal.ReleaseComObject(addressEntry)
                 addressEntry = Nothing
             End If
         End Try
@@ -324,7 +324,7 @@ Partial Friend Class IncidentForm
             End If
         Finally
             If addressEntry IsNot Nothing Then
-                Marshal.ReleaseComObject(addressEntry)
+                If Marshal.IsComObject(addressEntry) Then Marshal.ReleaseComObject(addressEntry)
                 addressEntry = Nothing
             End If
         End Try

@@ -442,12 +442,12 @@ Namespace GalreZa
           ' starting folder, which this object still holds, is skipped. A forced collection then
           ' lets Outlook drop its COM references level by level.
           If Not pFolders Is Nothing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(pFolders)
+            If Runtime.InteropServices.Marshal.IsComObject(pFolders) Then Runtime.InteropServices.Marshal.ReleaseComObject(pFolders)
             pFolders = Nothing
           End If
           If Not parentFolder Is Nothing Then
             If Not parentFolder Is Me.mMAPIFolder Then
-              Runtime.InteropServices.Marshal.ReleaseComObject(parentFolder)
+              If Runtime.InteropServices.Marshal.IsComObject(parentFolder) Then Runtime.InteropServices.Marshal.ReleaseComObject(parentFolder)
             End If
             parentFolder = Nothing
           End If
