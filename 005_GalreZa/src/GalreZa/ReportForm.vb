@@ -763,7 +763,7 @@ Public Class ReportForm
     Private Sub btnCustomise_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCustomise.Click
         ' Opens the template directory in the shell, so users can add or edit templates that
         ' FillList will pick up.
-        Process.Start(_ReportDirectory)
+        OpenURL(_ReportDirectory)
     End Sub
 
     Private Sub mnuRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -970,7 +970,7 @@ Public Class ReportForm
         Try
             Dim path As String = FileList.GetImagePath(CType(Me.cboReportList.SelectedValue, String))
             If File.Exists(path) Then
-                Process.Start(path)
+                OpenURL(path)
             End If
         Catch ex As System.ComponentModel.Win32Exception
             ' A missing file association gets a guidance message; any other Win32 error is
