@@ -47,9 +47,10 @@ Partial Public Class OptionsForm
     Private Function IsControlInvalid(ByVal controls As Control.ControlCollection) As Boolean
         IsControlInvalid = True
 
-        ' A copy is walked: Mono's GetError adds an error icon control beside the control asked,
-        ' and walking the live collection would reach each new icon in turn without end.
-        For Each ctrl As Control In New ArrayList(controls)
+        For Each ctrl As Control In controls
+            ' Under Mono the error provider puts an unnamed window of its own beside each control
+            ' it is asked about, so asking about those windows would add windows without end.
+            If ctrl.Name = "" Then Continue For
             ' GetError returns an empty string for a control with no error set, so after trimming
             ' only a real message makes the length non-zero.
             IsControlInvalid = mErrorProvider.GetError(ctrl).Trim.Length() = 0
