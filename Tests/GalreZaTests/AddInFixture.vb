@@ -19,6 +19,14 @@ Public MustInherit Class AddInFixture
         Directory.Delete(scratch, True)
     End Sub
 
+    ''' <summary>Starts the add-in, as Start does, on a copy of the sample mailbox
+    ''' (examples/mailbox.xml: three mails in the Inbox, and the address book).</summary>
+    Protected Function StartOnSample(Of T As InAddIn)() As Object
+        Directory.CreateDirectory(scratch)
+        File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../../examples/mailbox.xml"), Path.Combine(scratch, "mailbox.xml"))
+        Return Start(Of T)()
+    End Function
+
     ''' <summary>Starts the add-in on the mailbox file in the scratch folder, in a new application
     ''' domain, runs the steps of a new T there and gives back what they return.</summary>
     Protected Function Start(Of T As InAddIn)() As Object
@@ -51,3 +59,19 @@ Public MustInherit Class InAddIn
     End Function
 
 End Class
+
+''' <summary>What the steps of several jobs do on the add-in's windows.</summary>
+Public Module AddInSteps
+
+    ''' <summary>Clicks the button of that caption on the explorer's "CYVETO eXtreme Emails!"
+    ''' toolbar, as Outlook does.</summary>
+    Public Sub ClickToolbar(ByVal outlook As OutlookHost.Host, ByVal caption As String)
+        outlook.Explorer.CommandBars("CYVETO eXtreme Emails!").Controls(caption).Execute()
+    End Sub
+
+    ''' <summary>The control of that name on the form, at any depth.</summary>
+    Public Function Ctl(ByVal form As System.Windows.Forms.Form, ByVal name As String) As System.Windows.Forms.Control
+        Return form.Controls.Find(name, True)(0)
+    End Function
+
+End Module

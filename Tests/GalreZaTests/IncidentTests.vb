@@ -10,9 +10,7 @@ Public Class IncidentTests
 
     ''' <summary>Starts the add-in on a copy of the sample mailbox (three mails in the Inbox).</summary>
     Private Function Run(Of T As InAddIn)() As String()
-        Directory.CreateDirectory(scratch)
-        File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../../examples/mailbox.xml"), Path.Combine(scratch, "mailbox.xml"))
-        Return CType(Start(Of T)(), String())
+        Return CType(StartOnSample(Of T)(), String())
     End Function
 
     <Test>
@@ -393,7 +391,7 @@ Public Class IncidentTests
             For Each item As Object In items
                 outlook.Explorer.AddToSelection(item)
             Next
-            outlook.Explorer.CommandBars("CYVETO eXtreme Emails!").Controls(caption).Execute()
+            ClickToolbar(outlook, caption)
         End Sub
 
         Protected Shared Function OpenIncident(ByVal outlook As OutlookHost.Host, ByVal item As Object) As Form
@@ -407,10 +405,6 @@ Public Class IncidentTests
             Ctl(form, "cboEstimatedTime").Text = estimate
             Click(form, "btnOK")
             Return OpenIncident(outlook, item)
-        End Function
-
-        Protected Shared Function Ctl(ByVal form As Form, ByVal name As String) As Control
-            Return form.Controls.Find(name, True)(0)
         End Function
 
         ''' <summary>Clicks the form's button, on its tab page.</summary>

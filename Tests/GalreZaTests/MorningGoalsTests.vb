@@ -126,7 +126,7 @@ Public Class MorningGoalsTests
     End Sub
 
     Private Shared Function OpenGoals(ByVal outlook As OutlookHost.Host) As Form
-        outlook.Explorer.CommandBars("CYVETO eXtreme Emails!").Controls("Morning Goals").Execute()
+        ClickToolbar(outlook, "Morning Goals")
         Return System.Windows.Forms.Application.OpenForms("MorningGoalsForm")
     End Function
 

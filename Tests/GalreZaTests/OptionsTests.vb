@@ -171,7 +171,7 @@ Public Class OptionsTests
             Dim page As Func(Of Control) = Function() Member(Of Panel)(wizard, "pnlPage").Controls(0)
             Dim showMe As New List(Of String)
             Using answers As New ModalAnswers(Sub(f As Form) PickFolder(f, "Inbox"))
-                outlook.Explorer.CommandBars("CYVETO eXtreme Emails!").Controls("Options").Execute()
+                ClickToolbar(outlook, "Options")
                 For i As Integer = 1 To 6
                     pages.Add(page().GetType().Name)
                     If i = 2 Then

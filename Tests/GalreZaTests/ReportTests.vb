@@ -9,20 +9,12 @@ Imports Xl = Microsoft.Office.Interop.Excel
 Public Class ReportTests
     Inherits AddInFixture
 
-    ''' <summary>Starts the add-in on a copy of the sample mailbox (its address book resolves the
-    ''' names incidents are allocated to).</summary>
-    Private Function Run(Of T As InAddIn)() As Object
-        Directory.CreateDirectory(scratch)
-        File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../../examples/mailbox.xml"), Path.Combine(scratch, "mailbox.xml"))
-        Return Start(Of T)()
-    End Function
-
     ' Apollo: "Login page" in progress (est 4:00, act 1:30) and "Bug: orders export" additional, to do
     ' (2:00); its zsCompleted: "Build server disk" (1:00, 2:15, Anna) and "CSV export" additional
     ' (0:30, 0:50, Ben); its subfolder Phase 2: "Release notes page" completed (1:00, 1:00, Carla).
     <Test>
     Public Sub PreReleaseMailsTheFolderAndItsCompletedIncidentsWithTheirTotals()
-        Dim r As String() = CType(Run(Of PreRelease)(), String())
+        Dim r As String() = CType(StartOnSample(Of PreRelease)(), String())
         Assert.AreEqual("1_Pre-Release|2_Test Please|3_Test Please Reply|4_Client Debrief|5_New Version|6_Microsoft Excel Graph Employee Hours|7_Microsoft Excel Graph Project Hours", r(0))
         Assert.AreEqual("Release Plan - Apollo", r(1))
         Assert.AreEqual("olImportanceHigh", r(2))
@@ -40,7 +32,7 @@ Public Class ReportTests
     ' items plus what in-progress items have left.
     <Test>
     Public Sub TestPleaseTotalsActualAndRemainingHoursOfBasicAndAdditionalItems()
-        Dim r As String() = CType(Run(Of TestPlease)(), String())
+        Dim r As String() = CType(StartOnSample(Of TestPlease)(), String())
         StringAssert.Contains("<td>Basic</td><td>05:00</td><td>03:45</td><td>02:30</td>", r(0))
         StringAssert.Contains("<td>Additional</td><td>02:30</td><td>00:50</td><td>02:00</td>", r(0))
         StringAssert.Contains("<th>Total</th><th>07:30</th><th>04:35</th><th>04:30</th>", r(0))
@@ -51,7 +43,7 @@ Public Class ReportTests
     ' dialog; the filter value was quoted again for each folder).
     <Test>
     Public Sub ReleaseFoldersGetTheChosenReportAndFilterEach()
-        Dim r As String() = CType(Run(Of ReleaseFolders)(), String())
+        Dim r As String() = CType(StartOnSample(Of ReleaseFolders)(), String())
         Assert.AreEqual("Test Please - Zeus|Test Please - Release 1|Test Please - Release 2", r(0))
         StringAssert.Contains("Search box", r(1))
         StringAssert.DoesNotContain("Bug: crash on save", r(1))
@@ -60,19 +52,19 @@ Public Class ReportTests
     ' Completed incidents only (saved under CurrentStatus): not the 1:30 of "Login page" in progress.
     <Test>
     Public Sub EmployeeHoursSheetsTheCompletedHoursPerPersonWithAChart()
-        Dim r As String() = CType(Run(Of EmployeeHours)(), String())
+        Dim r As String() = CType(StartOnSample(Of EmployeeHours)(), String())
         Assert.AreEqual("Employee Hours Report|Anna Smith=2.25|Carla Diaz=1|Ben Jones=0.83|total=4.08|chart Hours=3|pictures=1", r(0))
     End Sub
 
     <Test>
     Public Sub ProjectHoursSheetsTheCompletedHoursPerFolderWithAChart()
-        Dim r As String() = CType(Run(Of ProjectHours)(), String())
+        Dim r As String() = CType(StartOnSample(Of ProjectHours)(), String())
         Assert.AreEqual("Project Hours Report|Apollo=0|Phase 2=1|zsCompleted=3.08|total=4.08|chart Hours=3|pictures=1", r(0))
     End Sub
 
     <Test>
     Public Sub ExportSelectionPastesTheSelectedIncidentsIntoANewSheet()
-        Dim r As String() = CType(Run(Of Export)(), String())
+        Dim r As String() = CType(StartOnSample(Of Export)(), String())
         Assert.AreEqual("IncidentID|PNo|Status|From|Subject|SentOnUTC|Estimated Hours|Actual Hours|AdditionalItem|AllocatedTo", r(0))
         StringAssert.StartsWith("APO-001|1|2 In Progress||Login page|", r(1))
         StringAssert.EndsWith("|04:00:00|01:30:00|False|Anna Smith", r(1))
@@ -195,7 +187,7 @@ Public Class ReportTests
         ''' <summary>Reports on the project folder: the report form it opens.</summary>
         Protected Shared Function Reports(ByVal outlook As OutlookHost.Host) As Form
             Project(outlook)
-            outlook.Explorer.CommandBars("CYVETO eXtreme Emails!").Controls("Reports").Execute()
+            ClickToolbar(outlook, "Reports")
             Return Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Name = "ReportForm")
         End Function
 
@@ -232,10 +224,6 @@ Public Class ReportTests
         Protected Shared Function ShownSheet() As Xl.Worksheet
             Dim window As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Text.EndsWith("Excel"))
             Return CType(CType(window.Controls(0), TabControl).SelectedTab.Tag, Xl.Worksheet)
-        End Function
-
-        Protected Shared Function Ctl(ByVal form As Form, ByVal name As String) As Control
-            Return form.Controls.Find(name, True)(0)
         End Function
 
         ''' <summary>HTML without line breaks and the spaces between tags.</summary>

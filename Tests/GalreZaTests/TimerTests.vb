@@ -21,7 +21,7 @@ Public Class TimerTests
 
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
             MakeIncident(outlook, "INC-001")
-            Click(outlook, "Start Timer")
+            ClickToolbar(outlook, "Start Timer")
             Dim timer As Form = OpenForm("TimerForm")
             Dim caption As String = Bar(outlook).Controls(2).Caption
             Wait(1.2)
@@ -44,7 +44,7 @@ Public Class TimerTests
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
             For Each id As String In New String() {"INC-001", "INC-002"}
                 MakeIncident(outlook, id)
-                Click(outlook, "Start Timer")
+                ClickToolbar(outlook, "Start Timer")
                 Wait(1.2)
                 Button(OpenForm("TimerForm"), "btnStop").PerformClick()
                 OpenForm("TimerForm").Close()
@@ -71,7 +71,7 @@ Public Class TimerTests
             post.Body = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement>" & String.Concat(Enumerable.Repeat( _
                 "<DeveloperTimerLog><IncidentID>INC-001</IncidentID><LogDate>2024-03-04T17:00:00</LogDate><DeveloperName>dev</DeveloperName><ProjectName /><TimeTaken>09:00:00</TimeTaken></DeveloperTimerLog>", 3)) & "</DocumentElement>"
             post.Save()
-            Click(outlook, "Start Timer")
+            ClickToolbar(outlook, "Start Timer")
             Dim clock As String = OpenForm("TimerForm").Controls.Find("txtTimeByDay", True)(0).Text
             OpenForm("TimerForm").Close()
             Dim sheet As New GalreZa.TimerLog("INC-001")
@@ -94,11 +94,11 @@ Public Class TimerTests
 
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
             MakeIncident(outlook, "INC-001")
-            Click(outlook, "Start Timer")
+            ClickToolbar(outlook, "Start Timer")
             Wait(1.2)
             Button(OpenForm("TimerForm"), "btnStop").PerformClick()
             OpenForm("TimerForm").Close()
-            Click(outlook, "Sync Timer Log")
+            ClickToolbar(outlook, "Sync Timer Log")
             Wait(0.5)
             Dim pub As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olPublicFoldersAllPublicFolders).Folders("GalreZaDatabase").Folders("CYVETOTimerLog")
             Return New String() {Bodies(pub, Environment.UserName & "_TimerLog"), Bodies(pub, "TimerLog"), If(OpenForm("SyncTimerLogForm") Is Nothing, "closed", "open")}
@@ -126,7 +126,7 @@ Public Class TimerTests
             Dim mail As MailItem = MakeIncident(outlook, Nothing)
             Dim name As String = Nothing
             WhenShown("DevNotesForm", Sub(f) Note(f, "Dana", "Reset mail sent twice"))
-            Click(outlook, "Add Notes")
+            ClickToolbar(outlook, "Add Notes")
             Dim first As String = mail.HTMLBody
             mail.Display()
             WhenShown("DevNotesForm", Sub(f)
@@ -149,13 +149,6 @@ Public Class TimerTests
         Return outlook.Explorer.CommandBars("CYVETO eXtreme Emails!")
     End Function
 
-    Friend Shared Sub Click(ByVal outlook As OutlookHost.Host, ByVal caption As String)
-        For Each c As Microsoft.Office.Core.CommandBarControl In Bar(outlook).Controls
-            If c.Caption = caption Then c.Execute() : Return
-        Next
-        Throw New ArgumentException(caption)
-    End Sub
-
     ''' <summary>A new mail in the Inbox, an incident with this ID unless it is Nothing, selected alone.</summary>
     Friend Shared Function MakeIncident(ByVal outlook As OutlookHost.Host, ByVal id As String) As MailItem
         Dim mail As MailItem = CType(outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Items.Add(OlItemType.olMailItem), MailItem)
@@ -173,7 +166,7 @@ Public Class TimerTests
     End Function
 
     Friend Shared Function Button(ByVal form As Form, ByVal name As String) As Button
-        Return CType(form.Controls.Find(name, True)(0), Button)
+        Return CType(Ctl(form, name), Button)
     End Function
 
     ''' <summary>Acts on the form of that name once it shows (a modal dialog: the job shows it so).</summary>
