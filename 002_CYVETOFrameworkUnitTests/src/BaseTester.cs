@@ -6,6 +6,7 @@
 using System;
 using System.CodeDom;
 using System.CodeDom.Compiler;
+using System.Configuration;
 using System.IO;
 using System.Text;
 
@@ -60,11 +61,15 @@ namespace CYVETO.Framework.UnitTests
 		/// </summary>
 		public string CheckProductName(string productName)
 		{
+			// The calling program's setting, named as for a web reference, points the service
+			// elsewhere. It is read first: under Mono, making the client hands the configuration
+			// over to System.Web's, which does not hold it.
+			string url = ConfigurationManager.AppSettings["CYVETO.Framework.UnitTests.CYVETOWebService.Registration"];
 			Registration cyveto_service = new Registration();
 			// PreAuthenticate sends the credentials with the first request instead of waiting for
 			// an authentication challenge.
 			cyveto_service.PreAuthenticate = true;
-			cyveto_service.Url = "http://webservices.example/RegistrationWebService/Registration_v2.asmx";
+			cyveto_service.Url = url ?? "http://webservices.example/RegistrationWebService/Registration_v2.asmx";
 			cyveto_service.Credentials = new System.Net.NetworkCredential("<username>", "<password>", "<domain>");
 			// Uses the system's default proxy settings; when a proxy is present, it authenticates
 			// with the current user's credentials.

@@ -19,7 +19,7 @@ namespace CYVETO.Framework.UnitTests
 {
 	public class FormLoadTester
 	{
-		private Hashtable slowForms;
+		private Hashtable slowForms = new Hashtable();
 		private TimeSpan timeLimit;
 
 		public string ErrorMessage
@@ -68,6 +68,9 @@ namespace CYVETO.Framework.UnitTests
 					{
 						// get the constructor for the class, and instatiate an instance of it
 						ConstructorInfo FormConstructor = element.GetConstructor(Type.EmptyTypes);
+						// a form that needs arguments can't be made here; it is skipped, as DataBindingTester does
+						if (FormConstructor == null)
+							break;
 						Form form = (Form)FormConstructor.Invoke(new object[0]);
 
 						// Only the Show call is timed, at DateTime.Now resolution; construction is

@@ -1,0 +1,112 @@
+/*
+ * Stand-in for the vendor's registration web service (a licence server), on this machine at
+ * http://localhost:<port>/RegistrationWebService/Registration_v2.asmx, where the setting
+ * "CYVETO.Framework.UnitTests.CYVETOWebService.Registration" of the calling program points the
+ * SOAP client of 002. It knows no product and refuses everything: SelectProducts (SOAP 1.1,
+ * document/literal, namespace http://tempuri.org/) answers an empty product list, and every other
+ * operation a SOAP fault. Each operation asked is written to the console and kept in Requests.
+ *   RegistrationService.exe [port]     (port 8090 by default)
+ */
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Text;
+using System.Threading;
+using System.Xml.Linq;
+
+namespace RegistrationService
+{
+    public class Server : IDisposable
+    {
+        private const string Soap = "http://schemas.xmlsoap.org/soap/envelope/";
+        private const string Tempuri = "http://tempuri.org/";
+        private readonly HttpListener listener = new HttpListener();
+        private readonly List<string> requests = new List<string>();
+
+        public Server(int port)
+        {
+            listener.Prefixes.Add("http://localhost:" + port + "/RegistrationWebService/");
+            listener.Start();
+            new Thread(Serve) { IsBackground = true }.Start();
+        }
+
+        /// <summary>The operations asked so far, in order.</summary>
+        public string[] Requests
+        {
+            get { lock (requests) return requests.ToArray(); }
+        }
+
+        private void Serve()
+        {
+            while (listener.IsListening)
+            {
+                HttpListenerContext context;
+                try
+                {
+                    context = listener.GetContext();
+                }
+                catch (HttpListenerException)
+                {
+                    return;
+                }
+                catch (ObjectDisposedException)
+                {
+                    return;
+                }
+                string operation = "";
+                try
+                {
+                    XElement body = XDocument.Load(context.Request.InputStream).Root.Element(XName.Get("Body", Soap));
+                    foreach (XElement call in body.Elements())
+                    {
+                        operation = call.Name.LocalName;
+                        break;
+                    }
+                }
+                catch (System.Xml.XmlException)
+                {
+                }
+                lock (requests) requests.Add(operation);
+                Console.WriteLine(operation);
+
+                XElement answer;
+                if (operation == "SelectProducts")
+                {
+                    answer = new XElement(XName.Get("SelectProductsResponse", Tempuri),
+                        new XElement(XName.Get("SelectProductsResult", Tempuri)));
+                }
+                else
+                {
+                    context.Response.StatusCode = 500;
+                    answer = new XElement(XName.Get("Fault", Soap),
+                        new XElement("faultcode", "soap:Client"),
+                        new XElement("faultstring", "Refused: no product is registered here."));
+                }
+                XDocument reply = new XDocument(new XElement(XName.Get("Envelope", Soap),
+                    new XAttribute(XNamespace.Xmlns + "soap", Soap),
+                    new XElement(XName.Get("Body", Soap), answer)));
+                byte[] bytes = Encoding.UTF8.GetBytes(reply.ToString(SaveOptions.DisableFormatting));
+                context.Response.ContentType = "text/xml; charset=utf-8";
+                context.Response.ContentLength64 = bytes.Length;
+                context.Response.OutputStream.Write(bytes, 0, bytes.Length);
+                context.Response.Close();
+            }
+        }
+
+        public void Dispose()
+        {
+            listener.Close();
+        }
+
+        private static void Main(string[] args)
+        {
+            int port = args.Length > 0 ? int.Parse(args[0]) : 8090;
+            using (new Server(port))
+            {
+                Console.WriteLine("Registration service stand-in on http://localhost:" + port + "/RegistrationWebService/Registration_v2.asmx");
+                Thread.Sleep(Timeout.Infinite);
+            }
+        }
+    }
+}
