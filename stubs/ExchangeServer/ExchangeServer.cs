@@ -8,68 +8,33 @@
  *                                  points; another port is named in the setting: "localhost:8089")
  */
 using System;
-using System.Collections.Generic;
 using System.Net;
 using System.Threading;
+using StandIns;
 
 namespace ExchangeServer
 {
-    public class Server : IDisposable
+    public class Server : HttpStandIn
     {
-        private readonly HttpListener listener = new HttpListener();
-        private readonly List<string> requests = new List<string>();
-
-        public Server(int port)
+        public Server(int port) : base("http://localhost:" + port + "/")
         {
-            listener.Prefixes.Add("http://localhost:" + port + "/");
-            listener.Start();
-            new Thread(Serve) { IsBackground = true }.Start();
         }
 
-        /// <summary>The paths asked so far, in order.</summary>
-        public string[] Requests
+        protected override string Answer(HttpListenerContext context)
         {
-            get { lock (requests) return requests.ToArray(); }
-        }
-
-        private void Serve()
-        {
-            while (listener.IsListening)
+            string path = context.Request.Url.AbsolutePath;
+            string lower = path.ToLowerInvariant();
+            if (lower.StartsWith("/exchange/") || lower.StartsWith("/public/"))
             {
-                HttpListenerContext context;
-                try
-                {
-                    context = listener.GetContext();
-                }
-                catch (HttpListenerException)
-                {
-                    return;
-                }
-                catch (ObjectDisposedException)
-                {
-                    return;
-                }
-                string path = context.Request.Url.AbsolutePath;
-                lock (requests) requests.Add(path);
-                Console.WriteLine(context.Request.HttpMethod + " " + path);
-
-                string lower = path.ToLowerInvariant();
-                if (lower.StartsWith("/exchange/") || lower.StartsWith("/public/"))
-                {
-                    context.Response.StatusCode = 401;
-                    context.Response.AddHeader("WWW-Authenticate", "Basic realm=\"localhost\"");
-                }
-                else
-                {
-                    context.Response.StatusCode = 404;
-                }
-                context.Response.Close();
+                context.Response.StatusCode = 401;
+                context.Response.AddHeader("WWW-Authenticate", "Basic realm=\"localhost\"");
             }
-        }
-
-        public void Dispose()
-        {
-            listener.Close();
+            else
+            {
+                context.Response.StatusCode = 404;
+            }
+            context.Response.Close();
+            return path;
         }
 
         private static void Main(string[] args)

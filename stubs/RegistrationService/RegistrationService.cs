@@ -8,95 +8,62 @@
  *   RegistrationService.exe [port]     (port 8090 by default)
  */
 using System;
-using System.Collections.Generic;
-using System.IO;
 using System.Net;
 using System.Text;
 using System.Threading;
+using System.Xml;
 using System.Xml.Linq;
+using StandIns;
 
 namespace RegistrationService
 {
-    public class Server : IDisposable
+    public class Server : HttpStandIn
     {
         private const string Soap = "http://schemas.xmlsoap.org/soap/envelope/";
         private const string Tempuri = "http://tempuri.org/";
-        private readonly HttpListener listener = new HttpListener();
-        private readonly List<string> requests = new List<string>();
 
-        public Server(int port)
+        public Server(int port) : base("http://localhost:" + port + "/RegistrationWebService/")
         {
-            listener.Prefixes.Add("http://localhost:" + port + "/RegistrationWebService/");
-            listener.Start();
-            new Thread(Serve) { IsBackground = true }.Start();
         }
 
-        /// <summary>The operations asked so far, in order.</summary>
-        public string[] Requests
+        protected override string Answer(HttpListenerContext context)
         {
-            get { lock (requests) return requests.ToArray(); }
-        }
-
-        private void Serve()
-        {
-            while (listener.IsListening)
+            string operation = "";
+            try
             {
-                HttpListenerContext context;
-                try
+                XElement body = XDocument.Load(context.Request.InputStream).Root.Element(XName.Get("Body", Soap));
+                foreach (XElement call in body.Elements())
                 {
-                    context = listener.GetContext();
+                    operation = call.Name.LocalName;
+                    break;
                 }
-                catch (HttpListenerException)
-                {
-                    return;
-                }
-                catch (ObjectDisposedException)
-                {
-                    return;
-                }
-                string operation = "";
-                try
-                {
-                    XElement body = XDocument.Load(context.Request.InputStream).Root.Element(XName.Get("Body", Soap));
-                    foreach (XElement call in body.Elements())
-                    {
-                        operation = call.Name.LocalName;
-                        break;
-                    }
-                }
-                catch (System.Xml.XmlException)
-                {
-                }
-                lock (requests) requests.Add(operation);
-                Console.WriteLine(operation);
-
-                XElement answer;
-                if (operation == "SelectProducts")
-                {
-                    answer = new XElement(XName.Get("SelectProductsResponse", Tempuri),
-                        new XElement(XName.Get("SelectProductsResult", Tempuri)));
-                }
-                else
-                {
-                    context.Response.StatusCode = 500;
-                    answer = new XElement(XName.Get("Fault", Soap),
-                        new XElement("faultcode", "soap:Client"),
-                        new XElement("faultstring", "Refused: no product is registered here."));
-                }
-                XDocument reply = new XDocument(new XElement(XName.Get("Envelope", Soap),
-                    new XAttribute(XNamespace.Xmlns + "soap", Soap),
-                    new XElement(XName.Get("Body", Soap), answer)));
-                byte[] bytes = Encoding.UTF8.GetBytes(reply.ToString(SaveOptions.DisableFormatting));
-                context.Response.ContentType = "text/xml; charset=utf-8";
-                context.Response.ContentLength64 = bytes.Length;
-                context.Response.OutputStream.Write(bytes, 0, bytes.Length);
-                context.Response.Close();
             }
-        }
+            catch (XmlException)
+            {
+            }
 
-        public void Dispose()
-        {
-            listener.Close();
+            XElement answer;
+            if (operation == "SelectProducts")
+            {
+                answer = new XElement(XName.Get("SelectProductsResponse", Tempuri),
+                    new XElement(XName.Get("SelectProductsResult", Tempuri)));
+            }
+            else
+            {
+                context.Response.StatusCode = 500;
+                answer = new XElement(XName.Get("Fault", Soap),
+                    new XElement("faultcode", "soap:Client"),
+                    new XElement("faultstring", "Refused: no product is registered here."));
+            }
+            XDocument reply = new XDocument(new XElement(XName.Get("Envelope", Soap),
+                new XAttribute(XNamespace.Xmlns + "soap", Soap),
+                new XElement(XName.Get("Body", Soap), answer)));
+            byte[] bytes = Encoding.UTF8.GetBytes(reply.ToString(SaveOptions.DisableFormatting));
+            context.Response.ContentType = "text/xml; charset=utf-8";
+            context.Response.ContentLength64 = bytes.Length;
+            context.Response.OutputStream.Write(bytes, 0, bytes.Length);
+            context.Response.Close();
+            return operation;
         }
 
         private static void Main(string[] args)
