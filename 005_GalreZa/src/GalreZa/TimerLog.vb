@@ -796,8 +796,8 @@ Namespace GalreZa
         ''' <summary>
         ''' First sync step. It loads the local developer rows and hands them back through the
         ''' ByRef argument for SyncTimerLogData. It writes them as a new post in the public folder
-        ''' and removes one older post with the same subject before moving the new one in. Empty XML
-        ''' shows an error box and returns False.
+        ''' and removes one older post with the same subject before moving the new one in. A log
+        ''' with no rows shows an error box and returns False.
         ''' </summary>
         Private Function SyncDeveloperTimerLogData(ByRef localDeveloperTimerData As DeveloperTimerLogDataTable) As Boolean
             Dim memStreamWriter As New MemoryStream
@@ -812,7 +812,7 @@ Namespace GalreZa
                 memStreamWriter.Position = 0
                 Dim strReader As New StreamReader(memStreamWriter)
                 Dim strTemp As String = strReader.ReadToEnd
-                If strTemp.Equals(String.Empty) = False Then
+                If localDeveloperTimerData.Rows.Count > 0 Then
                     RaiseEvent ProgressChanged(Me, New ProgressChangedEventArgs("Processing creating new developer XML data...", 30))
 
                     Dim postDevTimer As Objects.Item
