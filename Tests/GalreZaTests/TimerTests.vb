@@ -106,6 +106,33 @@ Public Class TimerTests
     End Class
 
     <Test>
+    Public Sub SyncWithAnEmptyLocalLogSaysSoAndKeepsThePublicCopy()
+        Dim seen As String() = CType(Start(Of SyncWithNothingTimed)(), String())
+        StringAssert.EndsWith("No data found to write a Timer Log.", seen(0))
+        StringAssert.Contains("<IncidentID>INC-001</IncidentID>", seen(1))
+    End Sub
+
+    ''' <summary>A developer log synced before, in the public folder; Sync Timer Log with nothing timed
+    ''' here: the message shown and the public copy afterwards.</summary>
+    Public Class SyncWithNothingTimed
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim pub As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olPublicFoldersAllPublicFolders).Folders.Add("GalreZaDatabase").Folders.Add("CYVETOTimerLog")
+            Dim post As PostItem = CType(pub.Items.Add(OlItemType.olPostItem), PostItem)
+            post.Subject = Environment.UserName & "_TimerLog"
+            post.Body = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement><DeveloperTimerLog><IncidentID>INC-001</IncidentID>" & _
+                "<LogDate>2024-03-04T17:00:00</LogDate><DeveloperName>dev</DeveloperName><ProjectName /><TimeTaken>01:00:00</TimeTaken></DeveloperTimerLog></DocumentElement>"
+            post.Save()
+            Using answers As New OptionsTests.ModalAnswers()
+                ClickToolbar(outlook, "Sync Timer Log")
+                Wait(0.5)
+                Return New String() {String.Join("|", answers.Texts), Bodies(pub, Environment.UserName & "_TimerLog")}
+            End Using
+        End Function
+    End Class
+
+    <Test>
     Public Sub AddNotesPutsTheNotesTableInTheBodyAndSavesFromTheToolbarAndTheOpenMail()
         Dim seen As Object() = CType(Start(Of AddNotesTwice)(), Object())
         StringAssert.StartsWith("<html><body><table width=""100%""><tr><td colspan=2><FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;DevNotes Name=""Dana""", CStr(seen(0)))
