@@ -26,6 +26,11 @@ Public Class OptionsTests
     End Sub
 
     <Test>
+    Public Sub TestOfATypedTeamSystemServerListsItsProjectsAndOkSavesTheServerAndTheProject()
+        Assert.AreEqual(New String() {"Billing (tfs.local)|Orders (tfs.local)|Zeus (tfs.local)", "tfs.local", "Billing", "True"}, Start(Of TeamSystemOnATypedServer)())
+    End Sub
+
+    <Test>
     Public Sub TheExchangeTestAsksTheServerTheSettingNames()
         Dim answer As String()() = CType(Start(Of ExchangeTest)(), String()())
         Assert.AreEqual(New String() {"Test Successful."}, answer(0))
@@ -132,6 +137,36 @@ Public Class OptionsTests
             errors.Add(Member(Of TabControl)(form, "TabControl1").SelectedTab.Text)
             errors.Add(If(form.IsDisposed, "Closed", "Open"))
             Return errors.ToArray()
+        End Function
+    End Class
+
+    ''' <summary>The default server not answering: Use Team System ticked, a server typed, Test,
+    ''' a project added on the server, Refresh, a project picked, OK; gives the projects listed,
+    ''' the server and the project saved, and whether the form closed.</summary>
+    Public Class TeamSystemOnATypedServer
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            GalreZa.Configuration.TeamFoundationServer = "nosuch"
+            Dim server As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "TeamFoundation", "tfs.local.xml")
+            Directory.CreateDirectory(Path.GetDirectoryName(server))
+            File.WriteAllText(server, "<TeamFoundationServer><Project Name=""Billing"" /><Project Name=""Orders"" /></TeamFoundationServer>")
+            Dim form As OptionsForm = OpenOptions(outlook, "Options")
+            Member(Of TabControl)(form, "TabControl1").SelectTab("TabPageTeamSystem")
+            Dim useTeamSystem As CheckBox = Member(Of CheckBox)(form, "chkUseTeamSystem")
+            useTeamSystem.Checked = True
+            Pump(Function() useTeamSystem.Enabled)
+            Member(Of TextBox)(form, "txtTeamFoundationServer").Text = "tfs.local"
+            Dim projects As ComboBox = Member(Of ComboBox)(form, "cboProjects")
+            Using New ModalAnswers()
+                Member(Of Button)(form, "btnTFSTest").PerformClick()
+                File.WriteAllText(server, File.ReadAllText(server).Replace("</TeamFoundationServer>", "<Project Name=""Zeus"" /></TeamFoundationServer>"))
+                Member(Of Button)(form, "btnRefreshProj").PerformClick()
+                Dim listed As String = String.Join("|", projects.Items.Cast(Of Object)())
+                projects.SelectedIndex = 0
+                Member(Of Button)(form, "btnOK").PerformClick()
+                Return New String() {listed, GalreZa.Configuration.TeamFoundationServer, GalreZa.Configuration.TeamFoundationServerDefaultProjectName, form.IsDisposed.ToString()}
+            End Using
         End Function
     End Class
 

@@ -608,11 +608,11 @@ Partial Public Class OptionsForm
     End Sub
 
     ''' <summary>
-    ''' Validates the server name currently typed in the text box. On success the project list is
-    ''' refilled from TFSConnection, which the background worker sets, not from the name just
-    ''' validated. On failure the list is reset to the single default project. In both cases the
-    ''' icon, tooltip and error provider show the outcome, and strError holds the text, shown as
-    ''' information on success and as an error on failure.
+    ''' Validates the server name currently typed in the text box on a connection kept in
+    ''' TFSConnection, for the project lists and for OK to save the server. On success the project
+    ''' list is refilled from it. On failure the list is reset to the single default project. In
+    ''' both cases the icon, tooltip and error provider show the outcome, and strError holds the
+    ''' text, shown as information on success and as an error on failure.
     ''' </summary>
     Private Function ValidateTeamSystem(ByVal IsMessageShown As Boolean, ByVal IsProjectPopulated As Boolean) As Boolean
         ' Put Busy state on cursor
@@ -623,7 +623,8 @@ Partial Public Class OptionsForm
         ' source when validation fails.
         Dim Projects As New ArrayList
         Projects.Add(Configuration.TeamFoundationServerDefaultProjectName)
-        If basCYVETOUtils.ValidateTFSServer(txtTeamFoundationServer.Text, strError) Then
+        TFSConnection = basCYVETOUtils.ConnectTFS(txtTeamFoundationServer.Text, strError)
+        If Not TFSConnection Is Nothing AndAlso TFSConnection.IsConnected Then
             If IsProjectPopulated Then
                 basCYVETOUtils.PopulateTeamSystemProjectsCombo(TFSConnection, cboProjects)
                 ' FindString returns -1 when the default project is not in the list, which leaves
