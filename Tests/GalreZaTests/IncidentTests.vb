@@ -38,6 +38,23 @@ Public Class IncidentTests
     End Class
 
     <Test>
+    Public Sub SavingAgainOnTheAddInsViewRemovesItAndTheFolderShowsItsStandardView()
+        Assert.AreEqual(New String() {"CYVETO eXtreme Emails View", "Messages", "Messages"}, Run(Of SaveTwice)())
+    End Sub
+
+    Public Class SaveTwice
+        Inherits Steps
+        Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
+            Dim form As Form = MakeIncident(outlook, MailAt(outlook, 1), "02:00")
+            Dim applied As String = Inbox(outlook).CurrentView.Name
+            Pick(form, "cboStatus", "2 In Progress")
+            Click(form, "btnOK")
+            Return New String() {applied, Inbox(outlook).CurrentView.Name, _
+                CStr(XDocument.Load(outlook.App.MailboxPath).Descendants("folder").Single(Function(f) CStr(f.Attribute("name")) = "Inbox").Attribute("view"))}
+        End Function
+    End Class
+
+    <Test>
     Public Sub BadInputGivesTheFormsMessagesAndSavesNothing()
         Assert.AreEqual(New String() {"Requested-By: Required Field", "Estimated Time: Incorrect value or format. Please re-enter (hh:mm).", Nothing, "True"}, Run(Of BadInput)())
     End Sub

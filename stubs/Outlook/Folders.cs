@@ -498,9 +498,11 @@ namespace Microsoft.Office.Interop.Outlook
 
         public void Save() => folder.ns.Write();
 
+        /// <summary>Removes the view; a folder that showed it shows its standard view again.</summary>
         public void Delete()
         {
             folder.ViewList.Remove(this);
+            if (folder.CurrentViewName == Name) folder.CurrentViewName = "Messages";
             folder.ns.Write();
         }
 
