@@ -74,6 +74,15 @@ Public Class OptionsTests
         Assert.AreEqual(Enumerable.Repeat("About CYVETO eXtreme Emails!", 3).ToArray(), Start(Of About)())
     End Sub
 
+    <Test>
+    Public Sub RegisterKeepsTheKeyEnteredRefusesItAndTheTrialGoesOn()
+        Dim seen As String() = CType(Start(Of Register)(), String())
+        Assert.AreEqual("The unlock key entered is not valid.", seen(0))
+        StringAssert.EndsWith("The unlock key entered is not valid.", seen(1))
+        Dim registration As String() = File.ReadAllLines(Path.Combine(CYVETO.Registration.Registration.RegistrationFolder, "CYVETO eXtreme Emails!.registration"))
+        CollectionAssert.AreEquivalent(New String() {"Uses=1", "Key=ABCD-1234"}, registration)
+    End Sub
+
     Public Class ChangeOptionsFromTheToolbar
         Inherits InAddIn
 
@@ -261,6 +270,26 @@ Public Class OptionsTests
                 Next
             End Using
             Return captions.ToArray()
+        End Function
+    End Class
+
+    ''' <summary>Help > Register on the Options form, a key entered, Register; gives the message
+    ''' shown and the box's status afterwards.</summary>
+    Public Class Register
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim form As OptionsForm = OpenOptions(outlook, "Options")
+            Dim status As String = Nothing
+            Using answers As New ModalAnswers(Sub(f As Form)
+                                                  f.Controls("txtKey").Text = "ABCD-1234"
+                                                  CType(f.Controls("btnRegister"), Button).PerformClick()
+                                                  status = f.Controls.OfType(Of Label)().Single(Function(l) l.Text.Contains("trial uses")).Text
+                                                  f.Close()
+                                              End Sub)
+                Member(Of MenuItem)(form, "mnuRegister").PerformClick()
+                Return New String() {answers.Texts.Single(), status}
+            End Using
         End Function
     End Class
 

@@ -95,6 +95,10 @@ namespace CYVETO.Registration
         /// </summary>
         public RegistrationStatus Decrypt(string registrationKey, byte[] publicKey)
         {
+            if (IsValidKey(registrationKey))
+            {
+                return RegistrationStatus.eRegistered;
+            }
             Dictionary<string, string> entries = ReadFile();
             int uses = UsesSoFar(entries) + 1;
             entries[UsesEntry] = uses.ToString();
@@ -103,10 +107,16 @@ namespace CYVETO.Registration
         }
 
         /// <summary>
-        /// Shows the product's About box: name, version, description, links, and the registration
-        /// status with the trial uses left. Showing it does not count a use.
+        /// Whether the key unlocks the product. No unlock key has been issued for any product, so
+        /// none does.
         /// </summary>
-        public void ShowAbout()
+        private static bool IsValidKey(string registrationKey)
+        {
+            return false;
+        }
+
+        /// <summary>The registration status with the trial uses left.</summary>
+        private string StatusText()
         {
             int usesLeft = Math.Max(0, trialUses - UsesSoFar(ReadFile()));
             string status = usesLeft > 0
@@ -116,7 +126,17 @@ namespace CYVETO.Registration
             {
                 status += Environment.NewLine + "The unlock key entered is not valid.";
             }
+            return status;
+        }
 
+        /// <summary>
+        /// Shows the product's About box: name, version, description, links, the registration
+        /// status with the trial uses left, and a field for the unlock key. Register stores the key
+        /// where IsRegistered reads it and checks it as a start does. Showing the box or
+        /// registering does not count a use.
+        /// </summary>
+        public void ShowAbout()
+        {
             using (Form about = new Form())
             {
                 about.Text = "About " + productName;
@@ -125,7 +145,7 @@ namespace CYVETO.Registration
                 about.MaximizeBox = false;
                 about.ShowInTaskbar = false;
                 about.StartPosition = FormStartPosition.CenterScreen;
-                about.ClientSize = new Size(400, 250);
+                about.ClientSize = new Size(400, 282);
 
                 Label name = new Label();
                 name.Text = productName + " " + (version == null ? string.Empty : version.ToString());
@@ -135,19 +155,41 @@ namespace CYVETO.Registration
                 text.Text = description;
                 text.SetBounds(12, 38, 376, 60);
                 Label state = new Label();
-                state.Text = status;
+                state.Text = StatusText();
                 state.SetBounds(12, 104, 376, 36);
+                Label keyLabel = new Label();
+                keyLabel.Text = "Unlock key:";
+                keyLabel.SetBounds(12, 198, 376, 16);
+                TextBox key = new TextBox();
+                key.Name = "txtKey";
+                key.Text = IsRegistered;
+                key.SetBounds(12, 216, 376, 20);
+                Button register = new Button();
+                register.Name = "btnRegister";
+                register.Text = "&Register";
+                register.SetBounds(232, 245, 75, 25);
+                register.Click += delegate
+                {
+                    Dictionary<string, string> entries = ReadFile();
+                    entries[KeyEntry] = key.Text.Trim();
+                    WriteFile(entries);
+                    if (!IsValidKey(IsRegistered))
+                    {
+                        MessageBox.Show(about, "The unlock key entered is not valid.", about.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    }
+                    state.Text = StatusText();
+                };
                 Button ok = new Button();
                 ok.Text = "OK";
                 ok.DialogResult = DialogResult.OK;
-                ok.SetBounds(313, 213, 75, 25);
+                ok.SetBounds(313, 245, 75, 25);
                 about.AcceptButton = ok;
                 about.Controls.AddRange(new Control[]
                 {
                     name, text, state,
                     MakeLink("Documentation", documentationLink, 146),
                     MakeLink("Products", productsLink, 172),
-                    ok
+                    keyLabel, key, register, ok
                 });
                 about.ShowDialog();
             }
@@ -175,11 +217,19 @@ namespace CYVETO.Registration
             }
         }
 
-        private static int UsesSoFar(Dictionary<string, string> entries)
+        /// <summary>
+        /// The uses counted so far: none without an entry; a count that can't be read, or that lies
+        /// outside 0 to the trial's uses, counts as all of them.
+        /// </summary>
+        private int UsesSoFar(Dictionary<string, string> entries)
         {
             string text;
             int uses;
-            return entries.TryGetValue(UsesEntry, out text) && int.TryParse(text, out uses) ? uses : 0;
+            if (!entries.TryGetValue(UsesEntry, out text))
+            {
+                return 0;
+            }
+            return int.TryParse(text, out uses) && uses >= 0 && uses <= trialUses ? uses : trialUses;
         }
 
         private Dictionary<string, string> ReadFile()

@@ -108,7 +108,9 @@ Partial Public Class ThisApplication
     ''' checks CDO and the registration; either failing ends the start with no bars. Before any bar
     ''' exists it opens the framework's application and NameSpace (the bars capture them), the CDO
     ''' session and the lookup tables. It then hooks the explorers (a bar and the menu on each),
-    ''' the inspectors, Sent Items and Send/Receive, and shows the validation prompts.
+    ''' the inspectors, Sent Items and Send/Receive. Only while the registration gives the bars
+    ''' their buttons (gbolRegistered) does it take Tools > Options' page (gOutlookApp) and show the
+    ''' validation prompts.
     ''' </summary>
     Private Sub Start()
         initialCulture = System.Threading.Thread.CurrentThread.CurrentCulture
@@ -119,7 +121,7 @@ Partial Public Class ThisApplication
         If Configuration.ShouldEnableDebugLogging Then Configuration.EnableDebugging()
         If Not SanityCheck() OrElse Not SetupRegistration() Then Exit Sub
 
-        gOutlookApp = Me
+        If gbolRegistered Then gOutlookApp = Me
         m_CYVETOOutlookInstance = CYVETO.Framework.VSTO.Outlook.Objects.ApplicationObject.CreateApplication()
         m_CYVETOOutlookInstance.OpenNameSpace()
         m_CdoSession = New Interop.MAPI.Session
@@ -146,7 +148,7 @@ Partial Public Class ThisApplication
         AddHandler mySyncObject.Progress, AddressOf mySyncObject_SyncProgress
         AddHandler mySyncObject.OnError, AddressOf mySyncObject_OnError
 
-        ShowValidationPrompts()
+        If gbolRegistered Then ShowValidationPrompts()
     End Sub
 
     ''' <summary>
