@@ -263,6 +263,7 @@ Public Class IncidentTests
         Inherits Steps
         Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
             GalreZa.Configuration.UseTeamFoundationServer = True
+            GalreZa.Configuration.TeamFoundationServer = "localhost"
             Dim mail As Ol.MailItem = MailAt(outlook, 1)
             Dim form As Form = OpenIncident(outlook, mail)
             Dim projects As ComboBox = Ctl(form, "cboProjects")

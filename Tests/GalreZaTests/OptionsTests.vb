@@ -156,7 +156,7 @@ Public Class OptionsTests
         Inherits InAddIn
 
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
-            GalreZa.Configuration.TeamFoundationServer = "nosuch"
+            GalreZa.Configuration.ShouldUseExchange = False
             Dim server As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "TeamFoundation", "tfs.local.xml")
             Directory.CreateDirectory(Path.GetDirectoryName(server))
             File.WriteAllText(server, "<TeamFoundationServer><Project Name=""Billing"" /><Project Name=""Orders"" /></TeamFoundationServer>")

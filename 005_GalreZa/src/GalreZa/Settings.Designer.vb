@@ -213,7 +213,7 @@ Namespace GalreZa
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("localhost")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("mail.company.example")>  _
         Public Property ServerName() As String
             Get
                 Return CType(Me("ServerName"),String)
@@ -465,7 +465,7 @@ Namespace GalreZa
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("localhost")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("tfs.company.example")>  _
         Public Property TeamFoundationServer() As String
             Get
                 Return CType(Me("TeamFoundationServer"),String)
