@@ -34,8 +34,13 @@ namespace FrameworkUnitTestsTests
         {
             protected override object Steps(OutlookHost.Host outlook)
             {
-                FormLoadTester tester = new FormLoadTester();
-                return tester.Test(GalreZaAssembly, TimeSpan.FromSeconds(10)) ? "" : tester.ErrorMessage;
+                // A form's load may show a message box (SyncTimerLogForm's sync with nothing to
+                // sync): it is answered as the user would.
+                using (new OptionsTests.ModalAnswers())
+                {
+                    FormLoadTester tester = new FormLoadTester();
+                    return tester.Test(GalreZaAssembly, TimeSpan.FromSeconds(10)) ? "" : tester.ErrorMessage;
+                }
             }
         }
 
