@@ -18,6 +18,7 @@ namespace UnitTest
 		{
 		}
 		[Test]
+		[Ignore("It asserts nothing.")]
 		public void NewIncidentSave()
 		{
 		}
@@ -101,6 +102,7 @@ namespace UnitTest
 		}
 
 		[Test]
+		[Ignore("It asserts nothing.")]
 		public void TestReportGeneratorTotalHours()
 		{
 			// Passes as long as the constructor does not throw.

@@ -93,10 +93,12 @@ namespace CYVETO.Framework.VSTO.Outlook
                         comobj,
                         args);
             }
-            catch (Exception cex) when (cex is System.Runtime.InteropServices.COMException || cex is TargetInvocationException || cex is MissingMemberException)
+            catch (Exception cex)
             {
                 // A COM error, a failed setter or a missing property is dropped unless
-                // throwexception asks for it.
+                // throwexception asks for it; any other exception goes on.
+                if (!(cex is System.Runtime.InteropServices.COMException || cex is TargetInvocationException || cex is MissingMemberException))
+                    throw;
                 if (throwexception)
                 {
                     // Invoke errors arrive wrapped. An inner COMException is converted to the

@@ -46,7 +46,7 @@ Public Class OptionsTests
         StringAssert.StartsWith("The tutorial is currently running.", seen(2)(0))
         StringAssert.StartsWith("Sample folder structure successfully created.", seen(2).Last())
         Assert.AreEqual(New String() {"Unallocated: 2", "Release 1: 3", "Release 2: 2"}, seen(3))
-        Assert.AreEqual(New String() {"False", "Closed"}, seen(4))
+        Assert.AreEqual(New String() {"Closed"}, seen(4))
     End Sub
 
     <Test>
@@ -203,7 +203,7 @@ Public Class OptionsTests
 
     ''' <summary>Start on the General tab, Options while the wizard is open, Next through the pages
     ''' (Show Me on the third, Create on the second with the Inbox picked), Back from the last,
-    ''' "Don't show this again", Cancel.</summary>
+    ''' Cancel.</summary>
     Public Class TutorialRun
         Inherits InAddIn
 
@@ -229,13 +229,12 @@ Public Class OptionsTests
                 Next
                 pages.Add(page().GetType().Name)
 
-                Member(Of CheckBox)(wizard.Welcome, "chkDontShow").Checked = True
                 Member(Of Button)(wizard, "btnCancel").PerformClick()
 
                 Dim northwind As Microsoft.Office.Interop.Outlook.MAPIFolder = outlook.App.Session.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox).Folders("Northwind")
                 Dim releases As String() = northwind.Folders.Cast(Of Microsoft.Office.Interop.Outlook.MAPIFolder)().Select(Function(f) f.Name & ": " & f.Items.Count).ToArray()
                 Return New String()() {pages.ToArray(), showMe.ToArray(), answers.Texts.ToArray(), releases, _
-                    New String() {GalreZa.Configuration.ShowTutorial.ToString(), If(wizard.IsDisposed, "Closed", "Open")}}
+                    New String() {If(wizard.IsDisposed, "Closed", "Open")}}
             End Using
         End Function
     End Class

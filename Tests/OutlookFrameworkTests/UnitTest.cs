@@ -29,11 +29,13 @@ namespace CYVETO.Framework.VSTO.Outlook
 		}
 
 		[Test]
+		[Ignore("It asserts nothing.")]
 		public void TestOutlookConnectivity()
 		{
 		}
 
 		[Test]
+		[Ignore("It asserts nothing.")]
 		public void TestCommandBar()
 		{
 		}

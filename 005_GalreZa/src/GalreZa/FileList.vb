@@ -17,11 +17,15 @@ Namespace GalreZa
       ' Searches the top directory only, and the "*.xsl" pattern also matches longer extensions
       ' that begin with .xsl. Sorted by name, as the list positions (labels, usage names) expect.
       Dim aryFi As FileInfo() = di.GetFiles("*.xsl")
-      Array.Sort(aryFi, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
+      Array.Sort(aryFi, AddressOf CompareNames)
 
       For Each fi In aryFi
         dataSetToFill.ReportList.AddReportListRow(fi.FullName, fi.Name.TrimEnd(fi.Extension.ToCharArray), CStr(0))
       Next
+    End Function
+
+    Private Shared Function CompareNames(ByVal a As FileInfo, ByVal b As FileInfo) As Integer
+      Return String.CompareOrdinal(a.Name, b.Name)
     End Function
 
     Friend Shared Function GetImagePath(ByVal reportPath As String) As String

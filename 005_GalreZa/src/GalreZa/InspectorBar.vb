@@ -225,13 +225,9 @@ Public Class InspectorBar
                         ' if IncidentID is not set, the item doesn't have an incident yet.
                         If currentIncident.IncidentID = String.Empty Then
                             ' The timer needs an incident that already exists. An item whose
-                            ' IncidentID is empty gets this question, as on the explorer's bar, and
-                            ' the Exit Sub still passes through Finally.
-                            If MessageBox.Show(String.Format(My.Resources.IncidentTimerNonIncidentItem, Environment.NewLine), strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
-                                Dim incidentDialog As New IncidentForm(currentIncident)
-                                incidentDialog.Show()
-                                incidentDialog.Activate()
-                            End If
+                            ' IncidentID is empty gets this message, and the Exit Sub still passes
+                            ' through Finally.
+                            MessageBox.Show(My.Resources.IncidentTimerNonIncidentItem, strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub
                         End If
                         Dim timerWindow As TimerForm = TimerForm.GetInstance(currentIncident, TimerButton)

@@ -203,8 +203,8 @@ Public Class MorningGoalsForm
         End If
 
 
-        ' The selection is saved whatever folders are checked (it was saved only with a public
-        ' folder among them), and a write failure is ignored so that generation still goes ahead.
+        ' The selection is saved whatever folders are checked, and a write failure is ignored so
+        ' that generation still goes ahead.
         Try
             mSelectedFoldersXml.WriteXml(cPreviousSelection)
         Catch
@@ -215,7 +215,7 @@ Public Class MorningGoalsForm
 
         ' When the checkbox is off, SelectedItems stays Nothing and is passed to the generator
         ' that way; so too when it is disabled (no emails selected) but left checked by the saved
-        ' preference, which made an empty selected-items section.
+        ' preference.
         If chkIncludeSelection.Checked AndAlso chkIncludeSelection.Enabled Then
             If eXtremeEmails.GetInstance().CanAccessCurrentFolder() Then
 
@@ -440,9 +440,8 @@ Public Class MorningGoalsForm
                         End If
 
                         If eXtremeEmails.GetInstance.IsExchangeAvailable Then
-                            ' These placeholder labels must match the text tested in
-                            ' tvFolders_AfterChecked, which blocks checking the "Unavailable as
-                            ' Offline" node.
+                            ' These placeholder nodes have no folder behind them, which
+                            ' tvFolders_AfterChecked tests to keep them from being checked.
                             publicNode = New Folder("Public Folders (Not configured)")
                         Else
                             publicNode = New Folder("Public Folders (Unavailable as Offline)")

@@ -167,12 +167,29 @@ Partial Public Class ThisApplication
         Dim itemEvents As Microsoft.Office.Interop.Outlook.ItemEvents_10_Event = _
             CType(inspector.CurrentItem, Microsoft.Office.Interop.Outlook.ItemEvents_10_Event)
         AddHandler itemEvents.Close, AddressOf InspectorOnClose
-        AddHandler CType(inspector, Microsoft.Office.Interop.Outlook.InspectorEvents_Event).Close, _
-            Sub()
-                RemoveHandler itemEvents.Close, AddressOf InspectorOnClose
-                bar.ReleaseResources()
-            End Sub
+        Dim closing As New InspectorClosing(Me, itemEvents, bar)
+        AddHandler CType(inspector, Microsoft.Office.Interop.Outlook.InspectorEvents_Event).Close, AddressOf closing.Inspector_Close
     End Sub
+
+    ''' <summary>
+    ''' What one inspector's Close releases: the item's Close handler and the inspector's bar.
+    ''' </summary>
+    Private Class InspectorClosing
+        Private m_Application As ThisApplication
+        Private m_ItemEvents As Microsoft.Office.Interop.Outlook.ItemEvents_10_Event
+        Private m_Bar As InspectorBar
+
+        Public Sub New(ByVal application As ThisApplication, ByVal itemEvents As Microsoft.Office.Interop.Outlook.ItemEvents_10_Event, ByVal bar As InspectorBar)
+            m_Application = application
+            m_ItemEvents = itemEvents
+            m_Bar = bar
+        End Sub
+
+        Public Sub Inspector_Close()
+            RemoveHandler m_ItemEvents.Close, AddressOf m_Application.InspectorOnClose
+            m_Bar.ReleaseResources()
+        End Sub
+    End Class
 
     Private Sub ThisApplication_ItemSend(ByVal item As Object, ByRef cancel As Boolean)
 

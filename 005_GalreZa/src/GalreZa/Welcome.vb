@@ -36,13 +36,5 @@ Public Class Welcome
     Private Sub textBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtWelcome.TextChanged
 
     End Sub
-
-    ''' <summary>
-    ''' Stores the inverse of the check box on every toggle, so checking it sets ShowTutorial to
-    ''' False; the designer leaves the box hidden.
-    ''' </summary>
-    Private Sub chkDontShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDontShow.CheckedChanged
-        Configuration.ShowTutorial = Not chkDontShow.Checked
-    End Sub
 End Class
 End Namespace

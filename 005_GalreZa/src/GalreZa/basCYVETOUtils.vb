@@ -623,7 +623,9 @@ Module basCYVETOUtils
     Public Sub OpenURL(ByVal url As String)
         If Environment.OSVersion.Platform = PlatformID.Unix Then
             ' One argument, quoted as the process start rules read it, so spaces stay in the link.
-            Process.Start(New ProcessStartInfo("xdg-open", """" & url.Replace("""", "\""") & """") With {.UseShellExecute = False})
+            Dim startInfo As New ProcessStartInfo("xdg-open", """" & url.Replace("""", "\""") & """")
+            startInfo.UseShellExecute = False
+            Process.Start(startInfo)
         Else
             Process.Start(url)
         End If

@@ -52,10 +52,6 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		}
 
 		/// <summary>
-		/// Always deletes the current first entry, because each delete shifts the rest down; an
-		/// empty collection exits at once.
-		/// </summary>
-		/// <summary>
 		/// Adds a property with no value yet.
 		/// </summary>
 		public UserProperty Add(string key, Microsoft.Office.Interop.Outlook.OlUserPropertyType type)
@@ -63,6 +59,10 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			return new UserProperty(olProps.Add(key, type, false, null));
 		}
 
+		/// <summary>
+		/// Always deletes the current first entry, because each delete shifts the rest down; an
+		/// empty collection exits at once.
+		/// </summary>
 		public void RemoveAll()
 		{
 			while (olProps.Count > 0)
