@@ -285,8 +285,8 @@ Public Class IncidentTests
     ' The rules the jobs rest on.
 
     <Test>
-    Public Sub ACompletedOrCancelledStatusTicksTheCompletedDateAnotherClearsIt()
-        Assert.AreEqual(New String() {"True", "&Complete", "False", "&Save"}, Run(Of StatusAndDate)())
+    Public Sub ACompletedOrCancelledStatusTicksTheCompletedDateAnotherClearsItAndTickingItCompletes()
+        Assert.AreEqual(New String() {"True", "&Complete", "False", "&Save", "3 Completed", "&Complete"}, Run(Of StatusAndDate)())
     End Sub
 
     Public Class StatusAndDate
@@ -297,7 +297,14 @@ Public Class IncidentTests
             Pick(form, "cboStatus", "6 Cancelled")
             Dim cancelled As String() = {completed.Checked.ToString(), Ctl(form, "btnOK").Text}
             Pick(form, "cboStatus", "2 In Progress")
-            Return cancelled.Concat({completed.Checked.ToString(), Ctl(form, "btnOK").Text}).ToArray()
+            Dim cleared As String() = {completed.Checked.ToString(), Ctl(form, "btnOK").Text}
+            ' A click on the picker's check box, as the mouse reaches it: down, then up.
+            completed.Focus()
+            Dim click As New MouseEventArgs(MouseButtons.Left, 1, 8, completed.Height \ 2, 0)
+            For Each raise As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(raise, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(completed, {click})
+            Next
+            Return cancelled.Concat(cleared).Concat({Ctl(form, "cboStatus").Text, Ctl(form, "btnOK").Text}).ToArray()
         End Function
     End Class
 

@@ -495,6 +495,7 @@ Partial Friend Class IncidentForm
     ''' status.
     ''' </summary>
     Private Sub dtpDateCompleted_ValueChangedHandler()
+        mDateCompletedChecked = dtpDateCompleted.Checked
 
         If dtpDateCompleted.Checked Then
 
@@ -543,6 +544,19 @@ Partial Friend Class IncidentForm
     ''' </summary>
     Private Sub dtpDateCompleted_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateCompleted.ValueChanged, dtpDateCompleted.Click
         dtpDateCompleted_ValueChangedHandler()
+    End Sub
+
+    ' Mono's picker ticks its check box on a click or the space bar without raising ValueChanged
+    ' or Click, so the box as it was on entering the picker (or as the status logic last saw it)
+    ' is kept, and a click or key that changed it runs the status logic.
+    Private mDateCompletedChecked As Boolean
+
+    Private Sub dtpDateCompleted_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateCompleted.Enter
+        mDateCompletedChecked = dtpDateCompleted.Checked
+    End Sub
+
+    Private Sub dtpDateCompleted_MouseUp(ByVal sender As Object, ByVal e As EventArgs) Handles dtpDateCompleted.MouseUp, dtpDateCompleted.KeyUp
+        If dtpDateCompleted.Checked <> mDateCompletedChecked Then dtpDateCompleted_ValueChangedHandler()
     End Sub
 
     Private Sub dtpDateCompleted_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDateCompleted.Validated
