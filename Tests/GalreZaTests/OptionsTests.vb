@@ -1,5 +1,5 @@
 ' The options: the form from the toolbar, the menu and Tools > Options, its checks on OK, the
-' Exchange test, the tutorial wizard, the registration box and the links.
+' Exchange test, the tutorial wizard, the registration box, the links and the unit tests runner.
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Microsoft.Office.Core
@@ -62,6 +62,18 @@ Public Class OptionsTests
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
         End Try
+    End Sub
+
+    <Test>
+    Public Sub UnitTestsStartTheRunnerInTheAddInsFolderOnTheTestProject()
+        Dim log As String = Path.Combine(scratch, "nunit.log")
+        Environment.SetEnvironmentVariable("NUNIT_LOG", log)
+        Start(Of UnitTests)()
+        Dim deadline As DateTime = DateTime.Now.AddSeconds(10)
+        While Not File.Exists(log) AndAlso DateTime.Now < deadline
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.AreEqual(New String() {Path.Combine(TestContext.CurrentContext.TestDirectory, "CYVETO.eXtremeEmails.UnitTest.dll.nunit")}, File.ReadAllLines(log))
     End Sub
 
     <Test>
@@ -205,6 +217,19 @@ Public Class OptionsTests
             Dim menu As CommandBarPopup = CType(outlook.Explorer.CommandBars.ActiveMenuBar.Controls("CYVETO e&Xtreme Emails!"), CommandBarPopup)
             menu.Controls("&About Contoso eXtreme Emails!").Execute()
             Member(Of MenuItem)(OpenOptions(outlook, "Options"), "mnuMakeASuggestion").PerformClick()
+            Return Nothing
+        End Function
+    End Class
+
+    ''' <summary>The Options form's Help > Run Unit Tests (the NUnit runner's stand-in beside the
+    ''' add-in records the project); a message box saying it can't is answered.</summary>
+    Public Class UnitTests
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Using New ModalAnswers()
+                Member(Of MenuItem)(OpenOptions(outlook, "Options"), "mnuUnitTests").PerformClick()
+            End Using
             Return Nothing
         End Function
     End Class

@@ -506,9 +506,9 @@ Partial Public Class OptionsForm
             Dim currentStartup As String = Application.StartupPath
 
 
-            ' CodeBase is a file URI. Wrapping its directory part in a Uri and reading LocalPath
-            ' turns it back into an ordinary file-system path.
-            Dim folder As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
+            ' CodeBase is a file URI: its LocalPath is the assembly's file-system path, whose
+            ' directory is the add-in's folder (Mono's GetDirectoryName spoils the URI itself).
+            Dim folder As String = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath)
             Dim folderUri As New Uri(folder)
 
             'Getting the path of the dll unit tests
