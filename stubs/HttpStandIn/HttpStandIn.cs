@@ -1,7 +1,8 @@
 /*
- * What the HTTP stand-ins on this machine (ExchangeServer, RegistrationService) share, compiled into
- * each: an HttpListener on one prefix, served on a background thread. Each request goes to Answer,
- * which answers it; what Answer gives back is written to the console and kept in Requests.
+ * What the HTTP stand-ins on this machine (ExchangeServer, RegistrationService, VersionService)
+ * share, compiled into each: an HttpListener on one prefix, served on a background thread. Each
+ * request goes to Answer, which answers it; what Answer gives back is written to the console and
+ * kept in Requests.
  */
 using System;
 using System.Collections.Generic;
