@@ -170,10 +170,11 @@ namespace CYVETO.Registration
                 register.SetBounds(232, 245, 75, 25);
                 register.Click += delegate
                 {
+                    string registrationKey = key.Text.Trim();
                     Dictionary<string, string> entries = ReadFile();
-                    entries[KeyEntry] = key.Text.Trim();
+                    entries[KeyEntry] = registrationKey;
                     WriteFile(entries);
-                    if (!IsValidKey(IsRegistered))
+                    if (!IsValidKey(registrationKey))
                     {
                         MessageBox.Show(about, "The unlock key entered is not valid.", about.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     }
