@@ -66,11 +66,7 @@ Public Class TimerTests
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
             MakeIncident(outlook, "INC-001")
             Dim saved As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Parent.Folders("Saved Items")
-            Dim post As PostItem = CType(saved.Folders.Add("CYVETOTimerLog").Items.Add(OlItemType.olPostItem), PostItem)
-            post.Subject = Environment.UserName & "_TimerLog"
-            post.Body = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement>" & String.Concat(Enumerable.Repeat( _
-                "<DeveloperTimerLog><IncidentID>INC-001</IncidentID><LogDate>2024-03-04T17:00:00</LogDate><DeveloperName>dev</DeveloperName><ProjectName /><TimeTaken>09:00:00</TimeTaken></DeveloperTimerLog>", 3)) & "</DocumentElement>"
-            post.Save()
+            PostTimerLog(saved.Folders.Add("CYVETOTimerLog"), 3)
             ClickToolbar(outlook, "Start Timer")
             Dim clock As String = OpenForm("TimerForm").Controls.Find("txtTimeByDay", True)(0).Text
             OpenForm("TimerForm").Close()
@@ -119,11 +115,7 @@ Public Class TimerTests
 
         Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
             Dim pub As MAPIFolder = outlook.App.Session.GetDefaultFolder(OlDefaultFolders.olPublicFoldersAllPublicFolders).Folders.Add("GalreZaDatabase").Folders.Add("CYVETOTimerLog")
-            Dim post As PostItem = CType(pub.Items.Add(OlItemType.olPostItem), PostItem)
-            post.Subject = Environment.UserName & "_TimerLog"
-            post.Body = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement><DeveloperTimerLog><IncidentID>INC-001</IncidentID>" & _
-                "<LogDate>2024-03-04T17:00:00</LogDate><DeveloperName>dev</DeveloperName><ProjectName /><TimeTaken>01:00:00</TimeTaken></DeveloperTimerLog></DocumentElement>"
-            post.Save()
+            PostTimerLog(pub, 1)
             Using answers As New OptionsTests.ModalAnswers()
                 ClickToolbar(outlook, "Sync Timer Log")
                 Wait(0.5)
@@ -187,6 +179,16 @@ Public Class TimerTests
         outlook.Explorer.AddToSelection(mail)
         Return mail
     End Function
+
+    ''' <summary>A developer's timer log post in the folder, as a stop or a sync leaves it: that many
+    ''' entries of 9 hours on INC-001.</summary>
+    Friend Shared Sub PostTimerLog(ByVal folder As MAPIFolder, ByVal entries As Integer)
+        Dim post As PostItem = CType(folder.Items.Add(OlItemType.olPostItem), PostItem)
+        post.Subject = Environment.UserName & "_TimerLog"
+        post.Body = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement>" & String.Concat(Enumerable.Repeat( _
+            "<DeveloperTimerLog><IncidentID>INC-001</IncidentID><LogDate>2024-03-04T17:00:00</LogDate><DeveloperName>dev</DeveloperName><ProjectName /><TimeTaken>09:00:00</TimeTaken></DeveloperTimerLog>", entries)) & "</DocumentElement>"
+        post.Save()
+    End Sub
 
     Friend Shared Function OpenForm(ByVal name As String) As Form
         Return System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = name AndAlso Not f.IsDisposed)
