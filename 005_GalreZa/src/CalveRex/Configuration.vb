@@ -621,9 +621,10 @@ Public Class Configuration
       End Try
     End Get
     Set(ByVal Value As Boolean)
-      ' Unlike the other setters, this one does not call My.Settings.Save. The new value is only
-      ' held in memory until some other setter or ResetDefaults saves the store.
+      ' Like the other setters, this one calls My.Settings.Save right after storing the new
+      ' value, so the choice survives a restart of the host application.
       My.Settings.ShouldEnableDebugLogging = Value
+      My.Settings.Save()
 
       ' The empty True-branch means setting False does nothing beyond storing the value. Only
       ' setting True calls EnableDebugging.
