@@ -114,9 +114,8 @@ Public Class DevNotesForm
         Dim RegOptions As System.Text.RegularExpressions.RegexOptions
 
         If Top Then
-            ' The greedy .* runs to the last '>' on the same line, so "<BODY><P>x</P>" matches as
-            ' a whole.
-            RegularExpression = "<BODY.*>"
+            ' [^>]* stops at the first '>', so in "<BODY><P>x</P>" only "<BODY>" matches.
+            RegularExpression = "<BODY[^>]*>"
         Else
             RegularExpression = "</BODY>"
         End If
@@ -129,9 +128,9 @@ Public Class DevNotesForm
 
         If Match.Success Then
             If Top Then
-                ' Inserts one character past the match: for "<BODY>Xy", the index is 0 and the
-                ' length is 6, so the text goes in at 7, after the X.
-                Email = Email.Insert(Match.Index + Match.Length + 1, TextToInsert)
+                ' Inserts right after the match: for "<BODY>Xy", the index is 0 and the
+                ' length is 6, so the text goes in at 6, before the X.
+                Email = Email.Insert(Match.Index + Match.Length, TextToInsert)
             Else
                 Email = Email.Insert(Match.Index - 1, TextToInsert)
             End If
@@ -139,6 +138,10 @@ Public Class DevNotesForm
 
         Return Email
 
+    End Function
+
+    Private Function EncodeHtmlText(ByVal Text As String) As String
+        Return Text.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
     End Function
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -157,12 +160,12 @@ Public Class DevNotesForm
         ' The note marker is written as escaped text, so it shows as visible red text rather than
         ' as a tag.
         StartDevNotesTag = "<FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;DevNotes" + _
-                    " Name=""" + txtDeveloperName.Text + """ Date=""" + txtDate.Text + _
+                    " Name=""" + EncodeHtmlText(txtDeveloperName.Text) + """ Date=""" + EncodeHtmlText(txtDate.Text) + _
                     """ Time=""" + _
                     System.DateTime.Now.ToShortTimeString + """&gt;</FONT>"
         EndDevNotesTag = "<FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;/DevNotes&gt;</FONT>"
 
-        ReplaceEnterWithBRTag(txtDeveloperNotes.Text, DevNotesHtmlString)
+        ReplaceEnterWithBRTag(EncodeHtmlText(txtDeveloperNotes.Text), DevNotesHtmlString)
 
         DevNotesEntryTag = "<table width=""100%""><tr><td colspan=2>" + StartDevNotesTag + "</td></tr><tr><td width=""5%""></td><td><FONT" + _
                     " color=#ff0000 SIZE=2 FACE=""Arial"">" + DevNotesHtmlString + _
@@ -178,10 +181,12 @@ Public Class DevNotesForm
                 ' a time.
                 myOutlookMailItem = OutlookItem.Create(myMailItem)
 
-                myOutlookMailItem.HTMLBody = InsertTextToEmailBody(myOutlookMailItem.HTMLBody, DevNotesEntryTag, True)
+                If myOutlookMailItem IsNot Nothing Then
+                    myOutlookMailItem.HTMLBody = InsertTextToEmailBody(myOutlookMailItem.HTMLBody, DevNotesEntryTag, True)
 
-                ' save the mail
-                myOutlookMailItem.Save()
+                    ' save the mail
+                    myOutlookMailItem.Save()
+                End If
 
             Next
         Else
