@@ -76,6 +76,11 @@ Public Class EmployeeHoursReport
             End If
         Next
 
+        If Not (lFolders Is Nothing) Then
+            Marshal.ReleaseComObject(lFolders)
+            lFolders = Nothing
+        End If
+
         ' The flag is True whenever the returned total is under one hour, e.g. a total of 0:45
         ' gives True and 1:00 gives False.
         If lHours.TotalHours >= 1 Then
@@ -225,7 +230,8 @@ Public Class EmployeeHoursReport
 
         For Each name As String In lNames
             If Not mFullNames.Contains(name) Then
-                Dim lMailItem As New MailItem(gOutlookApp.CreateItem(Outlook.OlItemType.olMailItem))
+                Dim lRawItem As Object = gOutlookApp.CreateItem(Outlook.OlItemType.olMailItem)
+                Dim lMailItem As New MailItem(lRawItem)
                 Dim lOutlookRecipient As Outlook.Recipient
                 ' A throwaway mail item supplies a Recipients collection through which Outlook
                 ' resolves the address-book entry.
@@ -234,6 +240,9 @@ Public Class EmployeeHoursReport
                 ' The Boolean returned by Resolve is not checked; Recipient.Name is cached either
                 ' way.
                 mFullNames(name) = lOutlookRecipient.Name
+                Marshal.ReleaseComObject(lOutlookRecipient)
+                CType(lRawItem, Outlook._MailItem).Close(Outlook.OlInspectorClose.olDiscard)
+                Marshal.ReleaseComObject(lRawItem)
             End If
 
             result.Add(mFullNames(name))
