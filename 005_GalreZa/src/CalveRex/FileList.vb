@@ -26,12 +26,13 @@ Public Class FileList
 
     ''' <summary>
     ''' For example, "C:\R\Weekly.xsl" gives Images\Weekly.gif under the install directory, and "3"
-    ''' gives the ExcelReportName member whose value is 3. EndsWith is case-sensitive.
+    ''' gives the ExcelReportName member whose value is 3. The extension check ignores case and
+    ''' also accepts longer extensions such as ".xslt", as the file listing does.
     ''' </summary>
     Friend Shared Function GetImagePath(ByVal reportPath As String) As String
         Dim imageName As String
 
-        If reportPath.EndsWith(".xsl") = True Then
+        If IO.Path.GetExtension(reportPath).StartsWith(".xsl", StringComparison.OrdinalIgnoreCase) = True Then
             imageName = IO.Path.GetFileNameWithoutExtension(reportPath)
         ElseIf IsNumeric(reportPath) = True Then
             imageName = System.Enum.GetName(GetType(ExcelReportName), System.Convert.ToInt16(reportPath))
