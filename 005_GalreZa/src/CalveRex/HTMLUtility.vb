@@ -22,9 +22,9 @@ Public Class HTMLUtility
         Dim strRegex As String
         ' For tag "EX" this matches "<!--<EX>Subject=…;DateSent=…</EX>-->"; group 2 is the subject
         ' and group 4 is the date text. The tag is inserted as pattern text, so regex characters
-        ' in it act as syntax. Because . is greedy and skips newlines, two markers on one line
-        ' merge into one match.
-        strRegex = "(<!--<" & pHiddenTagMatch & ">Subject=)(.*(?=;DateSent=))(;DateSent=)(.*(?=</" & pHiddenTagMatch & ">-->))"
+        ' in it act as syntax. Because . is lazy and skips newlines, each match ends at the first
+        ' closing text on its line, so two markers on one line give two matches.
+        strRegex = "(<!--<" & pHiddenTagMatch & ">Subject=)(.*?(?=;DateSent=))(;DateSent=)(.*?(?=</" & pHiddenTagMatch & ">-->))"
 
         objRegex = New Regex(strRegex, RegexOptions.IgnorePatternWhitespace)
 
