@@ -61,16 +61,26 @@ Public MustInherit Class HoursReport
         Dim excelSeriesCollection As Excel.SeriesCollection = Nothing
         ' declare rowNum to row 6 (gap between columns and text)
         Dim rowNum As Integer = 6
+        Dim CurrentCulture As System.Globalization.CultureInfo = _
+        Threading.Thread.CurrentThread.CurrentCulture
         ' The Finally block releases the COM references whether or not the report completes.
         Try
             ' change culture to ensure timestamp is generated in an expected/usable format
             ' (and to avoid REF! errors when sorting in Excel if a user is using a French culture
             '  for example)
-            Dim CurrentCulture As System.Globalization.CultureInfo = _
-            Threading.Thread.CurrentThread.CurrentCulture
             ' Under en-US, TotalHours.ToString writes 7.5 rather than 7,5, so Excel reads each
             ' table value as a number it can format and sort.
             Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
+
+            ' A kept instance that was closed, or has no workbook left, is released so that a new
+            ' one is created below.
+            If Not ExcelReference Is Nothing Then
+                Try
+                    If ExcelReference.ActiveWorkbook Is Nothing Then ReleaseExcel()
+                Catch ex As Runtime.InteropServices.COMException
+                    ReleaseExcel()
+                End Try
+            End If
 
             ' On the first call a new workbook is created; on later calls the kept instance gets a
             ' new sheet in its active workbook.
@@ -82,15 +92,16 @@ Public MustInherit Class HoursReport
             'add workbook
             wkBook = excelApp.Workbooks.Add
             ' Alerts are turned off so that deleting sheets does not stop on a confirmation
-            ' prompt, and they are turned back on once only Sheet3 remains.
+            ' prompt, and they are turned back on once only one sheet remains.
             excelApp.DisplayAlerts = False
             'delete other sheets
-            CType(wkBook.Worksheets("Sheet1"), Excel.Worksheet).Delete()
-            ' This assumes the new workbook holds default sheets named Sheet1 to Sheet3, and
-            ' Sheet3 becomes the report sheet.
-            CType(wkBook.Worksheets("Sheet2"), Excel.Worksheet).Delete()
+            Do While wkBook.Worksheets.Count > 1
+                CType(wkBook.Worksheets(1), Excel.Worksheet).Delete()
+            Loop
+            ' Whatever the number or names of the default sheets, the last one becomes the
+            ' report sheet.
 
-            wkSheetProjects = CType(wkBook.Worksheets("Sheet3"), Excel.Worksheet)
+            wkSheetProjects = CType(wkBook.Worksheets(1), Excel.Worksheet)
             excelApp.DisplayAlerts = True
             ' From here on, the Finally block no longer adds excelApp to the release list, so the
             ' instance stays alive for reuse.
@@ -216,7 +227,7 @@ Public MustInherit Class HoursReport
             wkSheetProjects.Range("B6:B" & rowNum.ToString).NumberFormat = "0.00"
 
             'sort summary data (highest to lowest total time)
-            If reportName.StartsWith("Project") Then
+            If reportName.StartsWith("Project") AndAlso rowNum > 6 Then
                 ' The project report sorts by column A (folder name) ascending and breaks ties on
                 ' column B.
                 wkSheetProjects.Range("A6:B" & (rowNum - 1).ToString).Sort( _
@@ -227,7 +238,7 @@ Public MustInherit Class HoursReport
                     Excel.XlSortDataOption.xlSortNormal, Excel.XlSortDataOption.xlSortNormal)
             End If
 
-            If reportName.StartsWith("Employee") Then
+            If reportName.StartsWith("Employee") AndAlso rowNum > 6 Then
                 ' The employee report sorts by hours in column B, highest first, and breaks ties
                 ' on the name in column A ascending.
                 wkSheetProjects.Range("A6:B" & (rowNum - 1).ToString).Sort( _
@@ -239,6 +250,7 @@ Public MustInherit Class HoursReport
             End If
 
             ' Do the charting thing
+            If rowNum > 6 Then
             excelObjects = _
                 CType(wkSheetProjects.ChartObjects(Type.Missing), Excel.ChartObjects)
             ' The chart is placed 220 points from the left and 68 from the top, 450 wide and 300
@@ -262,6 +274,7 @@ Public MustInherit Class HoursReport
             ' it gives the legend its label.
             excelSeries = excelSeriesCollection.Item(excelSeriesCollection.Count)
             excelSeries.Name = "Hours"
+            End If
 
             InsertExcelFooter(wkSheetProjects, reportName)
 
@@ -274,11 +287,19 @@ Public MustInherit Class HoursReport
             SoundHelper.ProvideFeedbackWithSound()
 
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = CurrentCulture
             Dim MyabstractList As New ArrayList
             ' Once the first report has succeeded, ExcelReference is no longer Nothing, so the
-            ' application object is kept. It is released here only when a failure came before it
-            ' was stored.
+            ' application object is kept. It is quit and released here only when a failure came
+            ' before it was stored.
             If ExcelReference Is Nothing Then
+                If Not excelApp Is Nothing Then
+                    Try
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    Catch ex As Runtime.InteropServices.COMException
+                    End Try
+                End If
                 MyabstractList.Add(excelApp)
             End If
             MyabstractList.Add(wkBook)
