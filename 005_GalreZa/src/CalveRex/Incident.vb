@@ -82,11 +82,10 @@ Namespace CalveRex
         End Function
 
         ''' <summary>
-        ''' Wraps a newly created mail item in an Item and returns that item's SenderEmail. The
-        ''' value comes from the new item, not from this incident.
+        ''' Wraps this incident's mail item in an Item and returns that item's SenderEmail.
         ''' </summary>
         Public Function GetEmailOfSender() As String
-            Dim oItem As New Item(ThisAddIn.CYVETOOutlookInstance.CreateMailItem())
+            Dim oItem As New Item(Me.OutlookItem)
             Return oItem.SenderEmail
         End Function
 
@@ -537,6 +536,8 @@ Namespace CalveRex
                 logFile.WriteXml(strLogFilePath)
                 MessageBox.Show("Recreated your log file: " & strLogFilePath & "." & Environment.NewLine & "Your current one had a problem and has been renamed to " & Environment.NewLine & strLogFilePath & ".old", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Try
+            Finally
+                xmlValidateReader.Close()
             End Try
 
             logFileRow = logFile.IncidentPROLog.NewIncidentPROLogRow
