@@ -271,9 +271,12 @@ Public Class IncidentDoneReply
             ' "<body" is found at 6 in the lowered copy, the next ">" is at 14, and the split
             ' point is 15, which gives "<html><BODY x>" + block + "hi".
             intBodyPosition = contentString.ToLower.IndexOf("<body")
-            intBodyCloseTagPosition = _
-                contentString.ToLower.IndexOf(">", _
-                                              intBodyPosition) + 1
+            intBodyCloseTagPosition = 0
+            If intBodyPosition >= 0 Then
+                intBodyCloseTagPosition = _
+                    contentString.ToLower.IndexOf(">", _
+                                                  intBodyPosition) + 1
+            End If
             ' When no ">" follows, IndexOf gives -1 and the position is 0, so the block is simply
             ' prepended to the whole HTML.
             If intBodyCloseTagPosition > 1 Then
