@@ -73,7 +73,7 @@ Namespace CalveRex
         ''' <summary>
         ''' Binds the local timesheet rows for this incident's ID to the grid. When the table has
         ''' five or more columns, it hides or renames them by name. Otherwise it adds three unbound
-        ''' columns with the same names, so the width settings at the end always find LogDate,
+        ''' columns, once, with the same names, so the width settings at the end always find LogDate,
         ''' DeveloperName and TimeTaken.
         ''' </summary>
         Private Sub LoadTimesheetData()
@@ -87,7 +87,7 @@ Namespace CalveRex
                 dgvTimeSheet.Columns("DeveloperName").HeaderText = "Allocated To"
                 dgvTimeSheet.Columns("TimeTaken").HeaderText = "Time (hh:mm:ss)"
 
-            Else
+            ElseIf Not dgvTimeSheet.Columns.Contains("LogDate") Then
                 'this is only for tracking the bug in winmail
                 dgvTimeSheet.Columns.Add("LogDate", "Date")
                 dgvTimeSheet.Columns.Add("DeveloperName", "Allocated To")
@@ -348,7 +348,8 @@ Namespace CalveRex
                             MessageBoxButtons.YesNo, _
                             MessageBoxIcon.Exclamation, _
                             MessageBoxDefaultButton.Button2) Then
-                        TabControl.TabPages("TabPageGeneral").Show()
+                        TabControl.SelectedTab = TabControl.TabPages("TabPageGeneral")
+                        cboActualTime.Focus()
                         cboActualTime.Select(0, cboActualTime.Text.Length)
                         Exit Sub
                     End If
