@@ -37,8 +37,8 @@ Namespace CalveRex
                     If Not String.IsNullOrEmpty(mIncident.IncidentID) Then
                         txtIncidentID.Text = mIncident.IncidentID
                     Else
-                        SetIncidentID()
                         txtIncidentID.Text = mIncident.IncidentID
+                        SetIncidentID()
                     End If
 
                     ' Assigning a DateTimePicker a Value outside MinDate..MaxDate throws, and the
@@ -100,9 +100,9 @@ Namespace CalveRex
                                 mAlreadyCompleted = False
                             End If
                         End If
-                        ' When no exception is thrown, the picker always ends in Short format.
-                        ' Only the Catch path leaves the blank custom format in place.
-                        dtpDateCompleted.Format = DateTimePickerFormat.Short
+                        ' When no exception is thrown, the picker ends in Short format unless no
+                        ' completion date applies; that case and the Catch path leave it blank.
+                        If mAlreadyCompleted Then dtpDateCompleted.Format = DateTimePickerFormat.Short
 
                     Catch
                         dtpDateCompleted.Format = DateTimePickerFormat.Custom
@@ -129,7 +129,7 @@ Namespace CalveRex
 
                     ' Maps the underscore form and the bare form of each status onto the "N Name"
                     ' entries. For example, "2_In Progress" and "In Progress" both become "2 In
-                    ' Progress". Any other text, including a value already in "N Name" form, is
+                    ' Progress". Any other non-empty text, including a value already in "N Name" form, is
                     ' copied through unchanged.
                     If mIncident.Status = "1_To Do" Or mIncident.Status = "To Do" Then
                         cboStatus.Text = "1 To Do"
@@ -145,7 +145,7 @@ Namespace CalveRex
                         cboStatus.Text = "6 Cancelled"
                     Else
                         'verson 1 we did not have the closed status.
-                        cboStatus.Text = mIncident.Status
+                        If mIncident.Status <> "" Then cboStatus.Text = mIncident.Status
                     End If
 
                     ' The loaded estimate is also kept in oldEstimate, so ValidateInput can tell
@@ -210,7 +210,7 @@ Namespace CalveRex
                                 ' Could not parse the date time string
                             End Try
                             Try
-                                txtDateUpdate.Tag = CDate(DateTime.Parse(mIncident.DateUpdated2, CultureInfo.InvariantCulture.DateTimeFormat))
+                                txtDateUpdate.Tag = CDate(DateTime.Parse(mIncident.DateUpdated2))
                             Catch ex1 As FormatException
                                 '' cannot parse current, try another cultures
                                 txtDateUpdate.Tag = GetDateTimeByCultures(mIncident.DateUpdated2)
