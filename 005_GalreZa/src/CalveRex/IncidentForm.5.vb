@@ -201,7 +201,7 @@ Namespace CalveRex
             ' Trick here to set the Custom format to as empty as possible.
             ' This way DateTimePicker ignores the length of the customformat value
             ' to calculate the default width to set the control at.
-            Me.dtpDateRequired.CustomFormat = " "
+            Me.dtpDateCompleted.CustomFormat = " "
             Me.dtpDateCompleted.Checked = False
         End Sub
 
@@ -778,11 +778,15 @@ Namespace CalveRex
 
             ' The file dialog reopens while the last error message was answered with Retry.
             Do
+                AssemblyInfoDiaglogShownResult = DialogResult.Ignore
                 If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
                     Try
                         txtVersionNumber.Text = GetVersionNumber(OpenFileDialog1.FileName.Trim())
                     Catch ex As System.IO.FileNotFoundException
                         AssemblyInfoDiaglogShownResult = MessageBox.Show("The file cannot be found or the file specified by path does not exist.", "Exception Occured", MessageBoxButtons.RetryCancel, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                        txtVersionNumber.Text = ""
+                    Catch ex As ArgumentException
+                        AssemblyInfoDiaglogShownResult = MessageBox.Show("The selected file type is not supported. Please choose a .cs or .vb file.", "Exception Occured", MessageBoxButtons.RetryCancel, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         txtVersionNumber.Text = ""
                     End Try
                 End If
