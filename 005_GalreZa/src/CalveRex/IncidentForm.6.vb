@@ -48,6 +48,7 @@ Partial Public Class IncidentForm
         CheckTFSConfiguration()
 
         frmO.TabPageTeamSystem.Show()
+        frmO.Dispose()
 
         If Configuration.UseTeamFoundationServer Then
             chkUseTeamSystem.Checked = True
@@ -58,7 +59,9 @@ Partial Public Class IncidentForm
             pnlTFS.Enabled = False
             ' RunWorkerAsync throws InvalidOperationException if BackgroundWorker1 is still busy,
             ' for example after a start from btnRefreshProj_Click.
-            BackgroundWorker1.RunWorkerAsync()
+            If Not BackgroundWorker1.IsBusy Then
+                BackgroundWorker1.RunWorkerAsync()
+            End If
         End If
     End Sub
 
@@ -133,12 +136,12 @@ Partial Public Class IncidentForm
     End Sub
 
     ''' <summary>
-    ''' Runs on both typing and list selection, and acts only when the incident already has a
+    ''' Runs when the box is left and on list selection, and acts only when the incident already has a
     ''' non-zero estimate and the box is not empty. A badly formatted entry raises an error. A valid
     ''' entry that is at least 10% above the previous estimate offers to open a reply to the client
     ''' with a prepared template.
     ''' </summary>
-    Private Sub cboEstimatedTime_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEstimatedTime.TextUpdate, cboEstimatedTime.SelectedIndexChanged
+    Private Sub cboEstimatedTime_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEstimatedTime.Leave, cboEstimatedTime.SelectedIndexChanged
 
         '============================
         'EstimatedTime must be hh:mm
@@ -245,9 +248,12 @@ Partial Public Class IncidentForm
                             ' Adding 1 moves past the closing ">" of the opening body tag. For
                             ' "<html><body>Hi", "<body" is at 6, ">" is at 11, and the insert
                             ' point is 12.
-                            intSubPosEnd = strTemp.ToLower.IndexOf(">", intSubPos) + 1
+                            intSubPosEnd = 0
+                            If intSubPos >= 0 Then
+                                intSubPosEnd = strTemp.ToLower.IndexOf(">", intSubPos) + 1
+                            End If
 
-                            ' When no ">" follows, IndexOf gives -1 and the sum is 0, so the
+                            ' Without a body tag, or when no ">" follows, the position is 0, so the
                             ' template is placed in front of the whole body instead.
                             If intSubPosEnd > 1 Then
                                 objOutlookItem.HTMLBody = strTemp.Substring(0, intSubPosEnd) & strInsert & strTemp.Substring(intSubPosEnd, strTemp.ToString.Length - intSubPosEnd)
@@ -273,7 +279,7 @@ Partial Public Class IncidentForm
         ' Sometimes, TFSConnection would be null in this section. Need to check for this condition
         ' and go and make the connection to TFS.
 
-        If TFSConnection Is Nothing And Configuration.UseTeamFoundationServer Then
+        If TFSConnection Is Nothing And Configuration.UseTeamFoundationServer And Not Me.BackgroundWorker1.IsBusy Then
             Me.BackgroundWorker1.RunWorkerAsync()
         End If
 
@@ -282,6 +288,9 @@ Partial Public Class IncidentForm
         btnRefreshProj.Enabled = False
         cboProjects.Enabled = False
         Application.DoEvents()
+        Do While Me.BackgroundWorker1.IsBusy
+            Application.DoEvents()
+        Loop
         basCYVETOUtils.PopulateTeamSystemProjectsCombo(TFSConnection, cboProjects, True)
 
         'down here to preserve original selection, since it gets reset when refreshing
