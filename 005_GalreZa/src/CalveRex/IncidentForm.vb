@@ -132,7 +132,7 @@ Namespace CalveRex
         ''' and "2:60" fails because 6 cannot be taken by the 0-5 class and a single trailing digit
         ''' must end the string.
         ''' </summary>
-        Private Shared timeRE As New System.Text.RegularExpressions.Regex("^(?<H>\d+):(?<M>[0-5]*\d)$")
+        Private Shared timeRE As New System.Text.RegularExpressions.Regex("^(?<H>\d+):(?<M>[0-5]?\d)$")
 
 
 #End Region
