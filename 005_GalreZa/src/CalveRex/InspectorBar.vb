@@ -88,8 +88,9 @@ Public Class InspectorBar
 	''' </summary>
 	Private Sub mcmdDevNotes_Click(ByVal sender As Object, ByVal e As EventArgs)
 		Dim thisItem As OutlookItem = OutlookItem.Create(ThisAddIn.Instance.Application.ActiveInspector.CurrentItem)
-		Dim objForm As DevNotesForm = New DevNotesForm(thisItem)
-		objForm.ShowDialog()
+		Using objForm As DevNotesForm = New DevNotesForm(thisItem)
+			objForm.ShowDialog()
+		End Using
 	End Sub
 	Private Sub mcmdTimer_Click(ByVal sender As Object, ByVal ea As EventArgs)
 		DisplayIncident(Enumerations.IncidentDisplayMethod.Timer)
