@@ -54,10 +54,11 @@ Public Class MailServer
         Try
             ' verify is a valid server entry in DNS
             'This should resolve it using LdAP as well (Reserched Aug 2007)
+            ' (the host alone: a name may carry a port, as in "localhost:8080")
             If pServerName Is Nothing OrElse pServerName.Length < 1 Then
                 pServerName = CYVETO.eXtremeEmails.Common.Configuration.ServerName
-                If pServerName Is Nothing Or pServerName.Length < 1 Then
-                    Net.Dns.GetHostEntry(pServerName)
+                If pServerName IsNot Nothing AndAlso pServerName.Length > 0 Then
+                    Net.Dns.GetHostEntry(New Uri("http://" & pServerName).Host)
                 End If
             End If
 
