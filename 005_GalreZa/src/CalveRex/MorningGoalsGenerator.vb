@@ -268,32 +268,32 @@ Public Class MorningGoalsGenerator
 
     ''' <summary>
     ''' Cuts the old HTML at the first "&lt;HR tabIndex=-1 align" marker, dropping the quoted text
-    ''' below it. It then inserts the new HTML just after the first &lt;BODY ...&gt; match. Because
-    ''' .* does not cross line breaks, the match runs to the last "&gt;" on the BODY tag's line. If
-    ''' no BODY tag is found, it returns only the new HTML and the old content is dropped.
+    ''' below it. It then inserts the new HTML just after the first &lt;BODY ...&gt; tag, which
+    ''' ends at its own "&gt;" even when the whole body is on one line. If no BODY tag is found, it
+    ''' returns only the new HTML and the old content is dropped.
     ''' </summary>
     Private Function InsertTextToOldEmail(ByVal pEmail As String, ByVal pOldEmail As String) As String
         'Find the start of the body
-        Dim BodyRegExp As Regex = New Regex("<BODY.*>", RegexOptions.IgnoreCase)
+        Dim BodyRegExp As Regex = New Regex("<BODY[^>]*>", RegexOptions.IgnoreCase)
 
         ' The BODY position is found before the old text is cut, so the insert index comes from
         ' the uncut string.
         Dim BodyMatch As Match = BodyRegExp.Match(pOldEmail)
         If BodyMatch.Success Then
-            ' The case-insensitive regex checks that the marker is present. IndexOf then finds
-            ' where to cut.
+            ' The case-insensitive regex checks that the marker is present. The match index then
+            ' gives where to cut.
             Dim HRRegExp As Regex = New Regex("<HR tabIndex=-1 align.*>", RegexOptions.IgnoreCase)
             Dim HRMatch As Match = HRRegExp.Match(pOldEmail)
             'Chop old email body if its ends with "-----Original Message-----"
             If HRMatch.Success Then
-                Dim HRIndex As Integer = pOldEmail.IndexOf("<HR tabIndex=-1 align")
+                Dim HRIndex As Integer = HRMatch.Index
                 pOldEmail = pOldEmail.Substring(0, HRIndex)
             End If
 
             'Insert the email at the end of the BODY tag
-            'Add 1 as we are inserting AFTER the BODY element and if we insert at the end
-            '(BodyMatch.Length) we will lose the ">"
-            Return pOldEmail.Insert(BodyMatch.Index + BodyMatch.Length + 1, pEmail)
+            'The match already ends with the ">", so its end (BodyMatch.Length) is just
+            'AFTER the BODY element
+            Return pOldEmail.Insert(BodyMatch.Index + BodyMatch.Length, pEmail)
         Else
             'Just Append to the old email as we can't find the BODY element?!
             Return pEmail
