@@ -127,9 +127,11 @@ Namespace CalveRex
             ' The cancelled folder is a sibling of the completed folder, built by replacing the
             ' last path segment. For example, "Inbox\zsCompleted" has its last backslash at index
             ' 5, Substring(0, 5) gives "Inbox", and the result is "Inbox\zsCancelled". Text with
-            ' no backslash makes LastIndexOf return -1, and Substring then throws
-            ' ArgumentOutOfRangeException.
-            Configuration.InboxCancelledFolder = txtInboxCompletedFolder.Text.Substring(0, txtInboxCompletedFolder.Text.LastIndexOf("\")) & "\zsCancelled"
+            ' no backslash makes LastIndexOf return -1, and the stored cancelled folder is then
+            ' left as it is.
+            If txtInboxCompletedFolder.Text.LastIndexOf("\") >= 0 Then
+                Configuration.InboxCancelledFolder = txtInboxCompletedFolder.Text.Substring(0, txtInboxCompletedFolder.Text.LastIndexOf("\")) & "\zsCancelled"
+            End If
 
             Configuration.ShouldMoveCompleted = chkMoveInbox.Checked
 
@@ -295,14 +297,17 @@ Namespace CalveRex
 
             ' hack to find the "first" or default value for the other settings ( if there are 2, then this fails )
             strSearchValue = "Priority"
-            ' Priority, Iteration and State are set from fixed property names, not from the stored
-            ' mappings. Find returns the first match, or Nothing when that name is absent, which
-            ' clears the selection.
+            ' Priority, Iteration and State start from fixed property names, and then take the
+            ' stored mappings when those are in the list. Find returns the first match, or Nothing
+            ' when that name is absent, which clears the selection.
             cboPriority.SelectedItem = m_IncidentPropertyList.Find(AddressOf FindString)
             strSearchValue = "IncidentID"
             cboIteration.SelectedItem = m_IncidentPropertyList.Find(AddressOf FindString)
             strSearchValue = "Status"
             cboState.SelectedItem = m_IncidentPropertyList.Find(AddressOf FindString)
+            If m_IncidentPropertyList.Contains(Configuration.TeamFoundationServerPriorityMapping) Then cboPriority.SelectedItem = Configuration.TeamFoundationServerPriorityMapping
+            If m_IncidentPropertyList.Contains(Configuration.TeamFoundationServerIterationMapping) Then cboIteration.SelectedItem = Configuration.TeamFoundationServerIterationMapping
+            If m_IncidentPropertyList.Contains(Configuration.TeamFoundationServerStateMapping) Then cboState.SelectedItem = Configuration.TeamFoundationServerStateMapping
 
             ' Elapsed time since StartLoadTime, rounded to milliseconds for the status bar. For
             ' example, 1.23456 seconds is shown as "1.235".
@@ -580,10 +585,12 @@ Namespace CalveRex
                 ' The key is opened read-only. OpenSubKey returns Nothing when the key does not
                 ' exist.
                 regKey = regKey.OpenSubKey(sKeyName, False)
+                If regKey Is Nothing Then Throw New ApplicationException()
                 ' OutlookSecureTempFolder holds the path of Outlook's temporary folder for opened
                 ' attachments. Every file directly inside it is deleted, and subfolders are not
                 ' visited.
                 Dim sFolderPath As String = CStr(regKey.GetValue("OutlookSecureTempFolder"))
+                regKey.Close()
 
                 Dim sPath As String
                 For Each sPath In Directory.GetFiles(sFolderPath)
@@ -595,6 +602,8 @@ Namespace CalveRex
                     Catch u As System.UnauthorizedAccessException
                         filesdeleteFailCount = filesdeleteFailCount + 1
                     Catch a As System.ApplicationException
+                        filesdeleteFailCount = filesdeleteFailCount + 1
+                    Catch io As IOException
                         filesdeleteFailCount = filesdeleteFailCount + 1
                     End Try
                 Next
@@ -670,7 +679,7 @@ Namespace CalveRex
                 OpenFileDialog.FileName = txtBooSoundFile.Text
             End If
 
-            If Not OpenFileDialog.CheckPathExists Then
+            If Not File.Exists(OpenFileDialog.FileName) Then
                 OpenFileDialog.FileName = Nothing
             End If
 
