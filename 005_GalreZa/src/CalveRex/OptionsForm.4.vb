@@ -184,12 +184,12 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
             'Look for CYVETO Diagnostics installation location in the LocalMachine hive of the registry
             'If it is not find the installation location I will loook in the CurrentUser,
             'and lastly I will look in the Wise registry keys ie. Programs Added/Removed window
-            regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE").OpenSubKey("CYVETO")
+            regKey = OpenSubKeyAndClose(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE"), "CYVETO")
 
             If regKey Is Nothing Then
                 foundInstallLocation = False
             Else
-                regKey = regKey.OpenSubKey("CYVETODiagnostics")
+                regKey = OpenSubKeyAndClose(regKey, "CYVETODiagnostics")
 
                 If regKey Is Nothing Then
                     foundInstallLocation = False
@@ -198,6 +198,7 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
                     ' InstallationLocation therefore counts as not found, and the search moves on
                     ' to the next hive.
                     cyvetoDiagnosticsDirectory = CStr(regKey.GetValue("InstallationLocation"))
+                    regKey.Close()
 
                     If cyvetoDiagnosticsDirectory IsNot Nothing Then
                         foundInstallLocation = True
@@ -210,13 +211,13 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
             ' Runs only when the machine-wide lookup found nothing. It repeats the same key path
             ' and value name under HKEY_CURRENT_USER.
             If foundInstallLocation = False Then
-                regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("CYVETO")
+                regKey = OpenSubKeyAndClose(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE"), "CYVETO")
 
                 If regKey Is Nothing Then
                     foundInstallLocation = False
                 Else
                     Try
-                        regKey = regKey.OpenSubKey("CYVETODiagnostics")
+                        regKey = OpenSubKeyAndClose(regKey, "CYVETODiagnostics")
                     Catch exp As ArgumentNullException
                         foundInstallLocation = False
                     End Try
@@ -225,6 +226,7 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
                         foundInstallLocation = False
                     Else
                         cyvetoDiagnosticsDirectory = CStr(regKey.GetValue("InstallationLocation"))
+                        regKey.Close()
 
                         If cyvetoDiagnosticsDirectory IsNot Nothing Then
                             foundInstallLocation = True
@@ -238,10 +240,10 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
             ' Look for CYVETODiagnostics installation location in Wise registry
             If foundInstallLocation = False Then
                 Try
-                    ' If any subkey in this chain is absent, the next OpenSubKey call is made on
-                    ' Nothing and throws. The NullReferenceException handler below turns that into
-                    ' "not found" instead of letting it escape to the menu handler.
-                    regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE").OpenSubKey("Wise Solutions").OpenSubKey("WiseUpdate").OpenSubKey("AppPaths")
+                    ' If any subkey in this chain is absent, the chain yields Nothing and the
+                    ' check below counts it as "not found" instead of letting it escape to the
+                    ' menu handler.
+                    regKey = OpenSubKeyAndClose(OpenSubKeyAndClose(OpenSubKeyAndClose(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE"), "Wise Solutions"), "WiseUpdate"), "AppPaths")
 
                     If regKey Is Nothing Then
                         foundInstallLocation = False
@@ -256,7 +258,7 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
                         For Each appPath As String In aryStrAppPaths
 
                             Dim reg As Regex = New Regex("CYVETO Diagnostics")
-                            If reg.Match(appPath).Success = True Then
+                            If reg.Match(appPath).Success = True AndAlso appPath.LastIndexOf("\") >= 0 Then
                                 cyvetoDiagnosticsDirectory = appPath.Substring(0, appPath.LastIndexOf("\"))
                                 If IO.File.Exists(cyvetoDiagnosticsDirectory + "\" + cyvetoDiagExeName) Then
                                     foundInstallLocation = True
@@ -264,6 +266,7 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
                                 End If
                             End If
                         Next
+                        regKey.Close()
                     End If
                 Catch nre As NullReferenceException
                     foundInstallLocation = False
@@ -273,6 +276,18 @@ ByVal e As System.EventArgs) Handles PictureBox11.Click
             ' If every source fails, the result is String.Empty or Nothing. After a match in the
             ' last search that lacked the executable, it is the last directory matched.
             Return cyvetoDiagnosticsDirectory
+        End Function
+
+        ''' <summary>
+        ''' Opens the named subkey of parent and closes parent. Returns Nothing when parent is Nothing.
+        ''' </summary>
+        Private Function OpenSubKeyAndClose(ByVal parent As Microsoft.Win32.RegistryKey, ByVal name As String) As Microsoft.Win32.RegistryKey
+            If parent Is Nothing Then Return Nothing
+            Try
+                Return parent.OpenSubKey(name)
+            Finally
+                parent.Close()
+            End Try
         End Function
 
         Private Sub lblRulesIsYourInbox_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
