@@ -101,6 +101,7 @@ Partial Public Class OptionsTab
             ' closes the dialog.
             objOptionsMain.CreateControl()
             objOptionsMain.ShowDialog()
+            objOptionsMain.Dispose()
 
         End If
     End Sub
