@@ -560,7 +560,7 @@ Namespace CalveRex
                     End If
 
                     ' Any failure while opening the message or reading the field is swallowed,
-                    ' which leaves web_url empty. The public-folder link then ends at "/public".
+                    ' which leaves web_url empty. A public-folder item then gets no link.
                     Try
                         email = CType(session.GetMessage(EntryID), MAPI.Message)
                         fields = email.Fields
@@ -594,13 +594,14 @@ Namespace CalveRex
                     End If
                     ' The folder path is split on backslashes. For example, "\\Public Folders\All
                     ' Public Folders\Sales" splits into "", "", "Public Folders", "All Public
-                    ' Folders", "Sales". The checks below therefore need at least four segments.
+                    ' Folders", "Sales". Paths with fewer than four segments get the mailbox link.
                     Dim path() As String = Me.Parent.FullName.Split(CType("\", Char))
 
                     'We should probably be hardcoding at a named based element so that we do not need to know about it's position within the string.
-                    If path(3).StartsWith("All Public Folders") Then
+                    If path.Length >= 4 AndAlso path(3).StartsWith("All Public Folders") Then
+                        If web_url = String.Empty Then Return String.Empty
                         Return http & s & "/public" + web_url
-                    ElseIf path(3).StartsWith("Favorites") Then
+                    ElseIf path.Length >= 4 AndAlso path(3).StartsWith("Favorites") Then
                         ' Items under Favorites get no link at all.
                         Return String.Empty
                     Else
