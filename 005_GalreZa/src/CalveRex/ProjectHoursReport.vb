@@ -103,6 +103,7 @@ Public Class ProjectHoursReport
     Public Function GetTotalActualHoursInFolder(ByVal folder As Outlook.MapiFolder, ByVal recursive As Boolean) As TimeSpan
         Dim lFolders As Outlook.Folders = Nothing
         Dim lItems As Outlook.Items = Nothing
+        Dim lItem As Object = Nothing
         Dim lHours As TimeSpan = New TimeSpan(0)
 
         Try
@@ -112,7 +113,8 @@ Public Class ProjectHoursReport
 
             For lItemIndex As Integer = 1 To lItems.Count
 
-                Dim lOutlookItem As OutlookItem = OutlookItem.Create(lItems.Item(lItemIndex))
+                lItem = lItems.Item(lItemIndex)
+                Dim lOutlookItem As OutlookItem = OutlookItem.Create(lItem)
                 If Not (lOutlookItem Is Nothing) Then
 
                     Dim lStringTimeSpan As String = String.Empty
@@ -150,9 +152,12 @@ Public Class ProjectHoursReport
                             lHours = lHours.Add(lTimeSpan)
                         End If
                     End If
-                    ' Garbage collection of outlook objects
-                    Marshal.ReleaseComObject(lItems(lItemIndex))
+                End If
 
+                ' Garbage collection of outlook objects
+                If Not (lItem Is Nothing) Then
+                    Marshal.ReleaseComObject(lItem)
+                    lItem = Nothing
                 End If
             Next
 
@@ -179,6 +184,11 @@ Public Class ProjectHoursReport
 
             ' The items and subfolder collections obtained here are released even when an
             ' exception ends the scan.
+            If Not (lItem Is Nothing) Then
+                Marshal.ReleaseComObject(lItem)
+                lItem = Nothing
+            End If
+
             If Not (lItems Is Nothing) Then
                 Marshal.ReleaseComObject(lItems)
                 lItems = Nothing
