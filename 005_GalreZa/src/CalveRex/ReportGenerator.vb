@@ -197,7 +197,7 @@ Public Class ReportGenerator
             End If
 
             dvTest = AddOutlookItemsToDataView(strFolderURL, dtAllSummary, pFolder.Items, totalItemsCount)
-            If Not ofCompleted Is Nothing Then
+            If Not ofCompleted Is Nothing AndAlso totalItemsCount > 0 Then
                 ' The second pass starts where the first ended. With 30 folder items and 10
                 ' completed items the total is 40, so the first pass ends at 10 + floor(30/40*60)
                 ' = 55. The second pass then runs from 55 up to 55 + floor(10/40*60) = 70.
@@ -563,10 +563,10 @@ Public Class ReportGenerator
                     strTotalRemainingEstimate = ReportForm.GetTimeSumOrDifference(strTotalRemainingEstimate, strEstimated, ReportForm.SumOrDifference.Sum)
                 Case Else
                     If statusValue = StatusType.InProgress OrElse statusValue = StatusType.Testing Then
-                        ' This compares the two values as text, not as durations, and only when
-                        ' that comparison is greater is the difference added to the over-budget
+                        ' This compares the two values as durations in minutes, and only when
+                        ' the estimate is greater is the difference added to the over-budget
                         ' remainder.
-                        If strEstimated > strActual Then
+                        If GetTotalInt32MinutesFromTimeSpanString(strEstimated) > GetTotalInt32MinutesFromTimeSpanString(strActual) Then
                             strRemainder = ReportForm.GetTimeSumOrDifference(strEstimated, strActual, ReportForm.SumOrDifference.Difference)
                             strReportTotalOverBudgetRemaining = ReportForm.GetTimeSumOrDifference(strReportTotalOverBudgetRemaining, strRemainder, ReportForm.SumOrDifference.Sum)
                         End If
