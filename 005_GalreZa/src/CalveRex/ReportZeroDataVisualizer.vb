@@ -15,9 +15,27 @@ Public Class ReportZeroDataVisualizer
     InitializeUserZerosChoice()
 
     ' Subscribing after the first load keeps the placeholders in step when the report style
-    ' setting changes at runtime.
-    AddHandler My.Settings.PropertyChanged, AddressOf ZeroReportSettingChanged
+    ' setting changes at runtime. The settings object only holds a weak link to this instance.
+    Dim relay As New WeakSettingRelay(Me)
+    AddHandler My.Settings.PropertyChanged, AddressOf relay.OnChanged
   End Sub
+
+  Private Class WeakSettingRelay
+    Private ReadOnly target As WeakReference
+
+    Sub New(ByVal owner As ReportZeroDataVisualizer)
+      Me.target = New WeakReference(owner)
+    End Sub
+
+    Public Sub OnChanged(ByVal sender As Object, ByVal ea As System.ComponentModel.PropertyChangedEventArgs)
+      Dim owner As ReportZeroDataVisualizer = TryCast(Me.target.Target, ReportZeroDataVisualizer)
+      If owner Is Nothing Then
+        RemoveHandler My.Settings.PropertyChanged, AddressOf Me.OnChanged
+      Else
+        owner.ZeroReportSettingChanged(sender, ea)
+      End If
+    End Sub
+  End Class
 
   Private Sub ZeroReportSettingChanged(ByVal sender As Object, ByVal ea As System.ComponentModel.PropertyChangedEventArgs)
     ' Changes to other settings leave the placeholders untouched.
@@ -69,8 +87,9 @@ Public Class ReportZeroDataVisualizer
     Else
       Dim time As TimeSpan = TimeSpan.Parse(data)
       ' Whole days fold into the hour count and seconds are dropped, so "1.02:05:00" becomes
-      ' "26:05".
-      Return String.Format("{0}:{1}", (time.Days * 24 + time.Hours).ToString("00"), time.Minutes.ToString("00"))
+      ' "26:05"; a negative duration gets one leading minus sign.
+      Dim length As TimeSpan = time.Duration()
+      Return String.Format("{0}{1}:{2}", IIf(time < TimeSpan.Zero, "-", String.Empty), (length.Days * 24 + length.Hours).ToString("00"), length.Minutes.ToString("00"))
     End If
   End Function
 
@@ -87,8 +106,9 @@ Public Class ReportZeroDataVisualizer
       If time = TimeSpan.Zero OrElse time = TimeSpan.MinValue Then
         Return Me.zeroHoursMinutes
       Else
-        ' For "150", 150 minutes is 2 hours 30 minutes, shown as "02:30".
-        Return String.Format("{0}:{1}", (time.Days * 24 + time.Hours).ToString("00"), time.Minutes.ToString("00"))
+        ' For "150", 150 minutes is 2 hours 30 minutes, shown as "02:30", and "-90" as "-01:30".
+        Dim length As TimeSpan = time.Duration()
+        Return String.Format("{0}{1}:{2}", IIf(time < TimeSpan.Zero, "-", String.Empty), (length.Days * 24 + length.Hours).ToString("00"), length.Minutes.ToString("00"))
       End If
     Catch ex As Exception
       Return Me.zeroHoursMinutes
