@@ -55,12 +55,13 @@ Public Class SyncTimerLogForm
             AddHandler t.ProgressChanged, AddressOf OnComplete
 
             'create the form to execute the worker
-            Dim pForm As ProgressForm = New ProgressForm(t, True, True)
-            pForm.StartPosition = FormStartPosition.CenterParent
-            pForm.AllowBubbleExceptions = True
-            ' ShowDialog blocks until the progress dialog closes, so Close in Finally runs only
-            ' after the sync has ended or failed.
-            pForm.ShowDialog(Me)
+            Using pForm As ProgressForm = New ProgressForm(t, True, True)
+                pForm.StartPosition = FormStartPosition.CenterParent
+                pForm.AllowBubbleExceptions = True
+                ' ShowDialog blocks until the progress dialog closes, so Close in Finally runs only
+                ' after the sync has ended or failed.
+                pForm.ShowDialog(Me)
+            End Using
 
         Catch exp As ApplicationException
             CYVETO.Framework.WindowsUI.MessageBoxHelper.ShowError(Me, exp.Message)
