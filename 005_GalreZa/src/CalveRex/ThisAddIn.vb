@@ -365,9 +365,9 @@ Namespace CalveRex
 
             bar.Attach(explorer.CommandBars)
 
-            ' The menu bar is taken from the active explorer, not from the explorer passed in, and
-            ' is stored in the shared menuBar field that BuildExtremeMenu reads again.
-            menuBar = m_Instance.Application.ActiveExplorer().CommandBars.ActiveMenuBar
+            ' The menu bar is taken from the explorer passed in, and is stored in the shared
+            ' menuBar field that BuildExtremeMenu reads again.
+            menuBar = explorer.CommandBars.ActiveMenuBar
 
             tiedCommandBar = bar
 
@@ -398,9 +398,9 @@ Namespace CalveRex
         Protected Sub Explorer_Closed(ByVal explorer As CYVETO.Framework.VSTO.Outlook.AddIns.Explorer)
             If Not m_MapBars Is Nothing Then
                 Dim bar As ExtremeEmailsBar = m_MapBars.Item(explorer)
-                bar.ReleaseResources()
-                bar.Delete()
                 If Not (bar Is Nothing) Then
+                    bar.ReleaseResources()
+                    bar.Delete()
                     bar.Dispose()
                     m_MapBars.Remove(explorer)
                 End If
@@ -499,18 +499,20 @@ Namespace CalveRex
         ''' button shares the same dispatch path.
         ''' </summary>
         Private Sub BuildExtremeMenu(ByVal bar As ExtremeEmailsBar)
-            menuBar = m_Instance.Application.ActiveExplorer().CommandBars.ActiveMenuBar
+            If menuBar Is Nothing Then
+                menuBar = m_Instance.Application.ActiveExplorer().CommandBars.ActiveMenuBar
+            End If
 
             tiedCommandBar = bar
 
             Dim index As Integer
 
             Try
-                ' The popup goes just before Help. If Help is not found, Count is used, and Add's
-                ' Before argument then places the popup ahead of the last existing menu.
+                ' The popup goes just before Help. If Help is not found, Count + 1 is used, and
+                ' Add's Before argument then places the popup after the last existing menu.
                 index = menuBar.Controls.Item("&Help").Index
             Catch e As ArgumentException
-                index = menuBar.Controls.Count
+                index = menuBar.Controls.Count + 1
             End Try
 
             'SSW_MENU
@@ -722,6 +724,7 @@ Namespace CalveRex
                         ' Shown modally, so the second sound check below does not run until the
                         ' user closes this dialog.
                         options.ShowDialog()
+                        options.Dispose()
                     End If
                 Else
                     ' use default file
@@ -744,6 +747,7 @@ Namespace CalveRex
                         options.mErrorProvider.SetError(options.txtBooSoundFile, "File doesn't exist!")
 
                         options.ShowDialog()
+                        options.Dispose()
                     End If
                 Else
                     ' use default file
