@@ -27,9 +27,9 @@ Public Class TimeLineReport
 
         Try
             Dim timelineDs As New TimeLineDataSet()
-            ' The first release starts at the current moment, and each later release starts where
+            ' The first release starts at dateStart, and each later release starts where
             ' the previous one ended.
-            FillTimeLineDataSet(Now, timelineDs)
+            FillTimeLineDataSet(dateStart, timelineDs)
 
             'Create Excel Sheet
             Dim excelApp As New msoExcel.ApplicationClass
@@ -51,9 +51,9 @@ Public Class TimeLineReport
             Dim projectLimit As ProjectLimit = GetProjectLimit(timelineDs)
             Dim numberOfMonths As Integer
             ' DateDiff counts month boundaries crossed, so the 10th to the 25th of one month gives
-            ' 0; the IIf below still writes one month header in that case.
+            ' 0; one more than that is the number of months spanned, each given a header.
             numberOfMonths = DateDiff(DateInterval.Month, projectLimit.StartDate, projectLimit.EndDate)
-            FillDateHeader(projectLimit.StartDate, IIf(numberOfMonths = 0, 1, numberOfMonths), sheet)
+            FillDateHeader(projectLimit.StartDate, numberOfMonths + 1, sheet)
 
             Dim row As Long = 3
             Dim column As Long = 3
@@ -223,9 +223,11 @@ Public Class TimeLineReport
                     Throw comEx
                 End If
             Catch appEx As ApplicationException
-                ' For any ApplicationException the item stays Nothing, so it is skipped.
+                ' For the unsupported-type exception the item stays Nothing, so it is skipped.
                 If appEx.Message = "The Outlook item type is not supported by CYVETO ExtremeEmails." Then
                     item = Nothing
+                Else
+                    Throw appEx
                 End If
             End Try
 
@@ -287,16 +289,18 @@ Public Class TimeLineReport
 
     ''' <summary>
     ''' Parses "hours:minutes" text, so "7:30" gives 7 h 30 min. Any text after a second colon is
-    ''' ignored, and TimeSpan turns "1:90" into 2 h 30 min. Text with no colon or a non-numeric hour
-    ''' part raises InvalidStringFormatForTimeSpanException.
+    ''' ignored, and TimeSpan turns "1:90" into 2 h 30 min. Text with no colon or an hour or minute
+    ''' part that is not a whole number raises InvalidStringFormatForTimeSpanException.
     ''' </summary>
     Private Shared Function GetTimeSpan(ByVal amountOfTime As String) As TimeSpan
         Dim timeArray As String() = amountOfTime.Split(":")
-        If (UBound(timeArray) = 0) OrElse Not IsNumeric(timeArray(0)) Then
+        Dim hours, minutes As Integer
+        If (UBound(timeArray) = 0) OrElse Not IsNumeric(timeArray(0)) _
+        OrElse Not Int32.TryParse(timeArray(0), hours) OrElse Not Int32.TryParse(timeArray(1), minutes) Then
             Throw New InvalidStringFormatForTimeSpanException
         End If
 
-        Dim toReturn As New Timespan(Int32.Parse(timeArray(0)), Int32.Parse(timeArray(1)), 0)
+        Dim toReturn As New Timespan(hours, minutes, 0)
         Return toReturn
     End Function
 
