@@ -80,11 +80,14 @@ Public Class TimerForm
             ' GetInstance keeps returning the closed form.
             mInstances.Remove(item.EntryID + item.StoreID)
         Catch ex As COMException
+            For Each k As Object In New ArrayList(mInstances.Keys)
+                If mInstances(k) Is sender Then mInstances.Remove(k)
+            Next
             ' Work around stop Default Admin showing "Could not get property Subject" error msg 
             ' Not sure why fires an event though after inspector close
             If ex.Message = "Could not get property ""EntryID""" Then
                 ' Only this exact message text shows a prompt; other COMExceptions are swallowed
-                ' and the entry stays in the table.
+                ' after the entry is removed by matching the form itself.
                 MessageBox.Show("Please restore Network Connection", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
         End Try
@@ -149,6 +152,7 @@ Public Class TimerForm
 
             ' Save the Local Timer
             IncidentTimer.SaveLocalTimerLog()
+            IncidentTimer.StartTime()
             ' Setup the Start Timer button
             btnStart.Image = My.Resources.media_pause
             ' This tooltip is the state flag: btnStart_Click compares it with SetTimerStartText or
