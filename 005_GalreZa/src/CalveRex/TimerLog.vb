@@ -120,13 +120,14 @@ Namespace CalveRex
         Public Sub New(ByVal strIncidentID As String)
 
             _incidentID = strIncidentID
-            ' IncidentTotalTime returns "00:00:00" when there are no rows, so TimeSpan.Parse
-            ' always gets a valid value here.
+            ' IncidentTotalTime returns "00:00:00" when there are no rows, so the split below
+            ' always gets three fields here.
             SetDataFolder(_OutlookFilePath, False)
 
             ' initiate TimeSpan for existing incident (TimeTaken value is not empty but e.g. "01:10:07")
             _prevTimeTaken = IncidentTotalTime()
-            _ElapsedTime = TimeSpan.Parse(_prevTimeTaken)
+            Dim prevTimeParts() As String = _prevTimeTaken.Split(":"c)
+            _ElapsedTime = New TimeSpan(CInt(prevTimeParts(0)), CInt(prevTimeParts(1)), CInt(prevTimeParts(2)))
 
             ' initio timer state into Running state at very first time of creating Timer log object
             _currentState = TimerState.Running
@@ -210,12 +211,15 @@ Namespace CalveRex
         End Sub
 
         ''' <summary>
-        ''' IIf evaluates both branches. Both _PublicDataFolder and _DataFolder must be set before
-        ''' this property is read, whichever flag is passed.
+        ''' Only the folder chosen by the flag is read, so it alone must be set before this
+        ''' property is read.
         ''' </summary>
         Public ReadOnly Property GetDataFolderLocation(ByVal IsPublicFolder As Boolean) As String
             Get
-                Return IIf(IsPublicFolder, _PublicDataFolder.MapiFolder.FolderPath, _DataFolder.MapiFolder.FolderPath).ToString()
+                If IsPublicFolder Then
+                    Return _PublicDataFolder.MapiFolder.FolderPath.ToString()
+                End If
+                Return _DataFolder.MapiFolder.FolderPath.ToString()
             End Get
         End Property
 
@@ -557,10 +561,10 @@ Namespace CalveRex
 
             ' This read also stores the existing developer log item in _existedMailItem, so
             ' CreatePostItem can delete it after writing the new one.
-            Dim localDeveloperTimerLogDataTable As DeveloperTimerLog.DeveloperTimerLogDataTable = GetLocalDeveloperTimerLogDataTable(True)
+            Dim localDeveloperTimerLogDataTable As DeveloperTimerLog.DeveloperTimerLogDataTable = GetLocalDeveloperTimerLogDataTable(False)
             If localDeveloperTimerLogDataTable IsNot Nothing Then
-                ' The new body holds the rows returned by the filtered read plus this row. Because
-                ' the read filters by incident, those rows belong to _incidentID.
+                ' The new body holds every row returned by the unfiltered read plus this row, so
+                ' sessions logged for other incidents are kept.
                 localDeveloperTimerLogDataTable.AddDeveloperTimerLogRow(_incidentID, _stopTime, _DeveloperName, _projectName, GetCurrentTimeTaken())
 
                 Dim utime As New IO.MemoryStream
@@ -704,7 +708,7 @@ Namespace CalveRex
                 _ElapsedTime = _ElapsedTime.Add(New TimeSpan(0, 0, 1))
             End If
 
-            Return GetTimeFormat(_ElapsedTime.Hours, _ElapsedTime.Minutes, _ElapsedTime.Seconds)
+            Return GetTimeFormat(_ElapsedTime.Days * 24 + _ElapsedTime.Hours, _ElapsedTime.Minutes, _ElapsedTime.Seconds)
         End Function
 
         ''' <summary>
@@ -795,8 +799,8 @@ Namespace CalveRex
                 End If
             End If
 
-            ' Only the hour, minute and second components of the sum are formatted.
-            _incidentTimeSheetTotal = GetTimeFormat(total.Hours, total.Minutes, total.Seconds)
+            ' Whole days of the sum are folded into the hour field, so 25 hours gives "25:00:00".
+            _incidentTimeSheetTotal = GetTimeFormat(total.Days * 24 + total.Hours, total.Minutes, total.Seconds)
             _prevTimeTaken = _incidentTimeSheetTotal
             Return _incidentTimeSheetTotal
         End Function
@@ -861,7 +865,7 @@ Namespace CalveRex
 #Region " Syncronise Timer Log "
 
         ''' <summary>
-        ''' Copies the current incident's developer log rows into a new post item in the public
+        ''' Copies all of this developer's log rows into a new post item in the public
         ''' folder, replacing the first existing public item with the same subject. The table it
         ''' read is returned through the ByRef argument so SyncTimerLogData can reuse it.
         ''' </summary>
@@ -870,8 +874,8 @@ Namespace CalveRex
 
             RaiseEvent ProgressChanged(Me, New ProgressChangedEventArgs("Processing getting developer timer log data...", 10))
 
-            ' This is the filtered read, so only rows for _incidentID are copied.
-            localDeveloperTimerData = GetLocalDeveloperTimerLogDataTable(True)
+            ' This is the unfiltered read, so rows for every incident are copied.
+            localDeveloperTimerData = GetLocalDeveloperTimerLogDataTable(False)
             If localDeveloperTimerData IsNot Nothing Then
 
                 RaiseEvent ProgressChanged(Me, New ProgressChangedEventArgs("Processing converting and reading developer data into XML...", 20))
