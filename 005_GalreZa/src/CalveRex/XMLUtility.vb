@@ -50,7 +50,7 @@ Namespace CalveRex
             'Folder Full URL / Path
             Dim objXMLElementURL As XmlElement
             objXMLElementURL = objXMLDataDocument.CreateElement("FolderFullURL")
-            objXMLElementURL.InnerXml = pFolderFullURL
+            objXMLElementURL.InnerText = pFolderFullURL
             objXMLNode.AppendChild(objXMLElementURL)
 
             'Full Folder Name
@@ -85,7 +85,7 @@ Namespace CalveRex
             objXMLElementReleaseNotes = objXMLDataDocument.CreateElement("ReleaseNotes")
             ' The notes are found by scanning the current folder, which can take a while on a
             ' large folder.
-            objXMLElementReleaseNotes.InnerXml = addReleaseNotes()
+            objXMLElementReleaseNotes.InnerText = addReleaseNotes()
             objXMLNode.AppendChild(objXMLElementReleaseNotes)
 
             ' The end time is taken after the release notes are gathered, so the folder scan
