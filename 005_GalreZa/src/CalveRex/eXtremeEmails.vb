@@ -328,13 +328,14 @@ Public Class eXtremeEmails
         Try
             localNameSpace = gOutlookApp.GetNamespace("MAPI")
 
-            ' The connection modes fall into two groups. No Exchange, offline, cached offline and
-            ' disconnected give False. Online and the cached connected modes give True, and
-            ' olCachedDisconnected is also placed in the True group. A mode in neither list gives
+            ' The connection modes fall into two groups. No Exchange, offline, cached offline,
+            ' disconnected and cached disconnected give False. Online and the cached connected
+            ' modes give True. A mode in neither list gives
             ' False, and each comparison reads the property again.
             If (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olNoExchange) OrElse _
                 (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olOffline) OrElse _
                 (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedOffline) OrElse _
+                (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedDisconnected) OrElse _
                 (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olDisconnected) Then
 
                 ' not online - so return false;
@@ -343,8 +344,7 @@ Public Class eXtremeEmails
             ElseIf (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olOnline) OrElse _
                 (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedConnectedFull) OrElse _
                 (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedConnectedHeaders) OrElse _
-                (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedConnectedDrizzle) OrElse _
-                (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedDisconnected) Then
+                (localNameSpace.ExchangeConnectionMode = Outlook.OlExchangeConnectionMode.olCachedConnectedDrizzle) Then
 
                 ' We know that we will be connected - online or offline - so return true;
                 Return True
@@ -354,14 +354,9 @@ Public Class eXtremeEmails
             End If
 
         Catch ex As ApplicationException
-            ' Only ApplicationException is turned into False; COM errors from Outlook propagate
-            ' after the Finally block runs.
+            ' Only ApplicationException is turned into False; COM errors from Outlook propagate.
             Return False
 
-        Finally
-            ' The Finally block runs after every Return above, so each call ends by logging off
-            ' the namespace it obtained.
-            localNameSpace.Logoff()
         End Try
 
     End Function
