@@ -9,8 +9,8 @@ Imports Microsoft.Office.Interop.Outlook
 Namespace GalreZa
     ''' <summary>
     ''' Exposes each user preference as a Shared property over one My.Settings entry, so every
-    ''' caller shares the same settings instance and no object of this class is ever created. Nearly
-    ''' every setter assigns the value and then calls My.Settings.Save, so the change is written
+    ''' caller shares the same settings instance and no object of this class is ever created. Every
+    ''' setter assigns the value and then calls My.Settings.Save, so the change is written
     ''' before the setter returns. Most getters wrap the read in Try and return a fixed fallback
     ''' when it throws, and the sound-file getters turn Nothing into String.Empty. Two Boolean
     ''' preferences are kept as strings and converted with CStr and CBool. Two read-only properties
@@ -890,9 +890,9 @@ Namespace GalreZa
                 End Try
             End Get
             Set(ByVal Value As Boolean)
-                ' Unlike the other setters, this one calls no Save, so the new value is written
-                ' only when a later setter or ResetDefaults saves the settings.
+                ' Like the other setters, this one saves the new value straight away.
                 My.Settings.ShouldEnableDebugLogging = Value
+                My.Settings.Save()
 
                 ' False shuts log4net down. True runs EnableDebugging, which configures log4net
                 ' from the file again, so each True assignment reloads the configuration.
