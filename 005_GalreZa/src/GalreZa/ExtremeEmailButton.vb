@@ -49,7 +49,7 @@ Namespace GalreZa
     End Sub
 
     Protected Overrides Sub Dispose(ByVal selfDisposed As Boolean)
-
+      MyBase.Dispose(selfDisposed)
     End Sub
   End Class
 End Namespace 'GalreZa
