@@ -295,9 +295,12 @@ Namespace GalreZa
                                     userProp = item.UserProperties.Add("PNo", Microsoft.Office.Interop.Outlook.OlUserPropertyType.olNumber)
                                 Catch COMEx
                                     errValue = COMEx.ErrorCode
-                                    'DISP_E_TYPEMISMATCH = &H80020005 = -2147352567
-                                    If errValue = -2147352567 Then
+                                    'DISP_E_TYPEMISMATCH = &H80020005 = -2147352571
+                                    If errValue = -2147352571 Then
                                         MessageBox.Show("Error Adding Field!" + Environment.NewLine + "The Priority Number (PNo) Field is already defined on this folder, but using the incorrect datatype." + Environment.NewLine + "Please remove this field from the current folder using the Outlook Field Chooser.", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        Exit For
+                                    Else
+                                        MessageBox.Show("Error Adding Field!" + Environment.NewLine + COMEx.Message, strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
                                         Exit For
                                     End If
                                 End Try
@@ -395,10 +398,12 @@ Namespace GalreZa
             Catch comEx As COMException
 
                 ' Only COM errors whose message starts with this prefix are shown to the user. Any
-                ' other COMException ends the handler without a message, and the empty Finally
+                ' other COMException is published without a message, and the empty Finally
                 ' does not touch the cursor.
                 If comEx.Message.StartsWith("The messaging interface") Then
                     MessageBox.Show(comEx.Message, strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Else
+                    ExceptionManager.Publish(comEx)
                 End If
 
             Catch ex As ApplicationException
@@ -619,8 +624,9 @@ Namespace GalreZa
             ' DevNotesForm is shown modally, so this handler returns only after the form closes.
             ' The selection is checked here but not passed to the form.
             If Me.IsValidSelection Then
-                Dim cyvetoDevNotesForm As DevNotesForm = New DevNotesForm
-                cyvetoDevNotesForm.ShowDialog()
+                Using cyvetoDevNotesForm As DevNotesForm = New DevNotesForm
+                    cyvetoDevNotesForm.ShowDialog()
+                End Using
             End If
 
         End Sub
@@ -712,6 +718,7 @@ Namespace GalreZa
                     ' Send the Raw data to Excel
                     If Not (excelapp Is Nothing) Then
 
+                        Try
                         With excelapp
                             .Workbooks.Add()
                             ' DoEvents lets pending window messages run between adding the
@@ -721,6 +728,11 @@ Namespace GalreZa
                             System.Windows.Forms.Application.DoEvents()
                             .CommandBars("Edit").Controls("Paste").Execute()
                         End With
+                        Catch comEx As COMException
+                            System.Threading.Thread.CurrentThread.CurrentCulture = origThreadCult
+                            cleanExcel(excelapp)
+                            Throw
+                        End Try
 
                         ' Put in a fix for blatted spreadsheet - if no focus on paste as a spreadsheet (tempRange) then prompt the user
 
