@@ -20,7 +20,7 @@ Namespace GalreZa
       Array.Sort(aryFi, AddressOf CompareNames)
 
       For Each fi In aryFi
-        dataSetToFill.ReportList.AddReportListRow(fi.FullName, fi.Name.TrimEnd(fi.Extension.ToCharArray), CStr(0))
+        dataSetToFill.ReportList.AddReportListRow(fi.FullName, Path.GetFileNameWithoutExtension(fi.Name), CStr(0))
       Next
     End Function
 
@@ -31,7 +31,7 @@ Namespace GalreZa
     Friend Shared Function GetImagePath(ByVal reportPath As String) As String
       Dim reportName As String
       '  ' Try find the other option
-      If reportPath.EndsWith(".xsl") Then
+      If Path.GetExtension(reportPath).StartsWith(".xsl", StringComparison.OrdinalIgnoreCase) Then
         reportName = Path.GetFileNameWithoutExtension(reportPath)
       ElseIf IsNumeric(reportPath) Then
         ' For "2", the name of the ExcelReportName member whose value is 2 becomes the image file
