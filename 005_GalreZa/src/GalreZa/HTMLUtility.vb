@@ -16,7 +16,7 @@ Namespace GalreZa
 
       ' The tag text is inserted without escaping, and "." stops at line breaks, so each hidden
       ' comment must sit on one line.
-      Dim rxExtractMeetingDetailsFromHtml As Regex = New Regex("(<!--<" + pHiddenTagMatch + ">Subject=)(.*(?=;DateSent=))(;DateSent=)(.*(?=</" + pHiddenTagMatch + ">-->))", RegexOptions.IgnorePatternWhitespace)
+      Dim rxExtractMeetingDetailsFromHtml As Regex = New Regex("(<!--<" + pHiddenTagMatch + ">Subject=)(.*?(?=;DateSent=))(;DateSent=)(.*?(?=</" + pHiddenTagMatch + ">-->))", RegexOptions.IgnorePatternWhitespace)
       Dim mc As MatchCollection = rxExtractMeetingDetailsFromHtml.Matches(pHTML)
 
       Dim Row As DataRow
