@@ -61,6 +61,14 @@ namespace Microsoft.Office.Interop.Excel
             }
         }
 
+        /// <summary>Ends the application: its window closes and its workbooks are dropped.</summary>
+        public void Quit()
+        {
+            if (window != null && !window.IsDisposed) window.Close();
+            Workbooks.Clear();
+            ActiveWorkbook = null;
+        }
+
         internal Worksheet ActiveSheet()
         {
             if (ActiveWorkbook == null) throw Errors.Failed("No workbook is open.");
@@ -132,6 +140,8 @@ namespace Microsoft.Office.Interop.Excel
             }
             return Opened(book);
         }
+
+        internal void Clear() => books.Clear();
 
         private Workbook Opened(Workbook book)
         {

@@ -66,24 +66,31 @@ Public MustInherit Class HoursReport
             orgCulture = Threading.Thread.CurrentThread.CurrentCulture
             'Always use English loal Culture in excel
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-            ' The first report starts Excel, keeps only Sheet3 of the new workbook and stores the
-            ' instance in the shared field. Later reports reuse that instance and add a new sheet
-            ' to its active workbook, so reports build up as sheets of one workbook. This relies
-            ' on a new workbook having sheets named Sheet1 to Sheet3.
+            ' The first report starts Excel, keeps only the last sheet of the new workbook and
+            ' stores the instance in the shared field. Later reports reuse that instance and add
+            ' a new sheet to its active workbook, so reports build up as sheets of one workbook.
+            If ExcelReference IsNot Nothing Then
+                Try
+                    wb = ExcelReference.ActiveWorkbook
+                Catch ex As Runtime.InteropServices.COMException
+                    ReleaseExcel()
+                End Try
+            End If
             If ExcelReference Is Nothing Then
                 excelApp = New Excel.ApplicationClass
                 wb = excelApp.Workbooks.Add
                 ' Alerts are off only around the deletes, so Excel does not ask to confirm
                 ' removing the sheets.
                 excelApp.DisplayAlerts = False
-                CType(wb.Worksheets("Sheet1"), Excel.Worksheet).Delete()
-                CType(wb.Worksheets("Sheet2"), Excel.Worksheet).Delete()
-                wks = wb.Worksheets("Sheet3")
+                Do While wb.Worksheets.Count > 1
+                    CType(wb.Worksheets(1), Excel.Worksheet).Delete()
+                Loop
+                wks = wb.Worksheets(1)
                 excelApp.DisplayAlerts = True
                 ExcelReference = excelApp
             Else
                 excelApp = ExcelReference
-                wb = excelApp.ActiveWorkbook
+                If wb Is Nothing Then wb = excelApp.Workbooks.Add
                 wks = wb.Sheets.Add
             End If
 
@@ -174,12 +181,12 @@ Public MustInherit Class HoursReport
             ' The two-decimal format covers both the data rows and the total row.
             wks.Range("B6:B" & counter.ToString).NumberFormat = "0.00"
 
-            If reportName.StartsWith("Project") Then
+            If counter > STARTING_ROW AndAlso reportName.StartsWith("Project") Then
                 ' Project reports sort by folder name ascending, then by hours. The ranges use the
                 ' Excel sort defined below.
                 wks.Range("A6:B" & (counter - 1).ToString).Sort(wks.Range("A1"), Excel.XlSortOrder.xlAscending, wks.Range("B1"), , Excel.XlSortOrder.xlAscending, , , Excel.XlYesNoGuess.xlNo, , , Excel.XlSortOrientation.xlSortColumns, Excel.XlSortMethod.xlPinYin)
             End If
-            If reportName.StartsWith("Employee") Then
+            If counter > STARTING_ROW AndAlso reportName.StartsWith("Employee") Then
                 ' Employee reports sort by hours descending, so the largest contributor comes
                 ' first, with name as the tie-breaker.
                 wks.Range("A6:B" & (counter - 1).ToString).Sort(wks.Range("B1"), Excel.XlSortOrder.xlDescending, wks.Range("A1"), , Excel.XlSortOrder.xlAscending, , , Excel.XlYesNoGuess.xlNo, , , Excel.XlSortOrientation.xlSortColumns, Excel.XlSortMethod.xlPinYin)
@@ -188,25 +195,27 @@ Public MustInherit Class HoursReport
 
 
             'Start building excel chart
-            charts = CType(wks.ChartObjects(Type.Missing), Excel.ChartObjects)
-            ' The chart is placed 220 points from the left and 68 from the top, sized 450 by 300
-            ' points, to the right of the table.
-            chartObj = charts.Add(220, 68, 450, 300)
-            chart = chartObj.Chart
+            If counter > STARTING_ROW Then
+                charts = CType(wks.ChartObjects(Type.Missing), Excel.ChartObjects)
+                ' The chart is placed 220 points from the left and 68 from the top, sized 450 by 300
+                ' points, to the right of the table.
+                chartObj = charts.Add(220, 68, 450, 300)
+                chart = chartObj.Chart
 
-            ' The chart uses the same rows as the table, without the total, so the total does not
-            ' show as a bar.
-            chartRange = wks.Range("A6:B" & (counter - 1).ToString)
-            chart.SetSourceData(chartRange, Type.Missing)
-            chart.PlotBy = Excel.XlRowCol.xlColumns
+                ' The chart uses the same rows as the table, without the total, so the total does not
+                ' show as a bar.
+                chartRange = wks.Range("A6:B" & (counter - 1).ToString)
+                chart.SetSourceData(chartRange, Type.Missing)
+                chart.PlotBy = Excel.XlRowCol.xlColumns
 
-            chart.HasTitle = False
+                chart.HasTitle = False
 
-            seriesCollection = CType(chart.SeriesCollection(Type.Missing), Excel.SeriesCollection)
-            ' With plotting by columns, column A gives the categories and column B is the last
-            ' series, which is renamed for the legend.
-            series = seriesCollection.Item(seriesCollection.Count)
-            series.Name = "Hours"
+                seriesCollection = CType(chart.SeriesCollection(Type.Missing), Excel.SeriesCollection)
+                ' With plotting by columns, column A gives the categories and column B is the last
+                ' series, which is renamed for the legend.
+                series = seriesCollection.Item(seriesCollection.Count)
+                series.Name = "Hours"
+            End If
 
             '----- End of manpulating the chart
 
@@ -220,11 +229,21 @@ Public MustInherit Class HoursReport
 
             ProvideFeedbackWithSound(basCYVETOUtils.Sound.WaveSound)
         Finally
+            If orgCulture IsNot Nothing Then
+                Threading.Thread.CurrentThread.CurrentCulture = orgCulture
+            End If
             'Always Release Excel object
             Dim oExcel As New ArrayList
             ' The application object is released here only if the shared reference was never set.
             ' Otherwise it stays alive for later reports until ReleaseExcel is called.
             If ExcelReference Is Nothing Then
+                If excelApp IsNot Nothing Then
+                    Try
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    Catch ex As Runtime.InteropServices.COMException
+                    End Try
+                End If
                 oExcel.Add(excelApp)
             End If
             oExcel.Add(wb)
