@@ -49,10 +49,10 @@ Namespace GalreZa
         Public Shared Function GetIncidentID(ByVal pLength As Integer) As String
             Dim intCounter As Integer = 0
             Dim strResult As String
-            Dim r As New Random
+            Static r As New Random
 
             Do
-                Dim intNumber As Integer = r.Next(49, 90)
+                Dim intNumber As Integer = r.Next(49, 91)
                 Select Case intNumber
                     Case 49 To 57, 65 To 90
                         strResult &= Chr(intNumber)
@@ -87,10 +87,10 @@ Namespace GalreZa
 
 
         ''' <summary>
-        ''' Wraps a newly created mail item in Item and returns that item's SenderEmail.
+        ''' Wraps this incident's mail item in Item and returns that item's SenderEmail.
         ''' </summary>
         Public Function GetEmailOfSender() As String
-            Dim inc As New CYVETO.Framework.VSTO.Outlook.Objects.Item(ThisApplication.CYVETOOutlookInstance.CreateMailItem)
+            Dim inc As New CYVETO.Framework.VSTO.Outlook.Objects.Item(Me.OutlookItem)
             Return inc.SenderEmail
         End Function
 
@@ -154,11 +154,13 @@ Namespace GalreZa
         Public Sub CompleteIncident(ByVal sendReply As Boolean, ByVal isIncidentCancelled As Boolean)
             Dim doCreateDestinationFolder As Boolean = True
             Dim doSendReply As Boolean = True
-            ' Items under the Outbox never get a reply. The dialog result is not read, so
-            ' completion goes on whatever the user picks.
+            ' Items under the Outbox never get a reply. If the user picks Cancel, the incident
+            ' is left as it is.
             If Me.Parent.FullName.ToString.StartsWith(CYVETO.Framework.VSTO.Outlook.Objects.NameSpace.Current.GetDefaultFolder(OlDefaultFolders.olFolderOutbox).FullName) Then
                 doSendReply = False
-                MessageBox.Show("You cannot send a reply to items in the Outbox. Complete the Incident anyway?", strProductName & " " & strVersion, MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+                If MessageBox.Show("You cannot send a reply to items in the Outbox. Complete the Incident anyway?", strProductName & " " & strVersion, MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then
+                    Return
+                End If
             End If
             ' Locate the destination folder
             Dim destFolderPath As String
@@ -454,6 +456,8 @@ Namespace GalreZa
                 logFile.WriteXml(strLogFilePath)
                 MessageBox.Show("Recreated your log file: " & strLogFilePath & "." & Environment.NewLine & "Your current one had a problem and has been renamed to " & Environment.NewLine & strLogFilePath & ".old", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Try
+            Finally
+                xmlValidateReader.Close()
             End Try
 
             logFileRow = logFile.IncidentPROLog.NewIncidentPROLogRow
