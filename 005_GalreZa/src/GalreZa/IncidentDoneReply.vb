@@ -252,7 +252,7 @@ Namespace GalreZa
                 ' original. For "<html><body id='b'>Hi", the insert index is just after the ">",
                 ' before "Hi".
                 Dim iberglobal As Integer = body.ToLower.IndexOf("<body")
-                Dim iberginbody As Integer = (body.ToLower.IndexOf(">", iberglobal)) + 1
+                Dim iberginbody As Integer = If(iberglobal < 0, 0, (body.ToLower.IndexOf(">", iberglobal)) + 1)
 
                 ' An index of 1 or less means no usable body tag was found, so the block is placed
                 ' at the front.
