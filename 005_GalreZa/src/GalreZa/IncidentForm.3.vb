@@ -83,7 +83,7 @@ Partial Friend Class IncidentForm
 
 
         ' With five or more columns the bound table is relabelled; otherwise three named columns
-        ' are added, so the width lines at the end always find their columns by name.
+        ' are added once, so the width lines at the end always find their columns by name.
         If dgvTimeSheet.ColumnCount >= 5 Then
             dgvTimeSheet.Columns( _
                 "IncidentID").Visible = False
@@ -96,7 +96,7 @@ Partial Friend Class IncidentForm
                 "DeveloperName").HeaderText = "Allocated To"
             dgvTimeSheet.Columns( _
                 "TimeTaken").HeaderText = "Time (hh:mm:ss)"
-        Else
+        ElseIf Not dgvTimeSheet.Columns.Contains("LogDate") Then
             dgvTimeSheet.Columns.Add( _
                 "LogDate", "Date")
             dgvTimeSheet.Columns.Add( _
@@ -402,7 +402,8 @@ Partial Friend Class IncidentForm
                         Dim result As Boolean = DialogResult.No = MessageBox.Show("Your Actual time is 00:00 is not realistic. Do you want to send anyway?" & Environment.NewLine & "(Even if this incident was 'done'  in another email, there is usually 5 minutes elapsed in reading and replying to the email.)", "Actual Time Checking", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
 
                         If result Then
-                            TabControl.TabPages("TabPageGeneral").Show()
+                            TabControl.SelectedTab = TabControl.TabPages("TabPageGeneral")
+                            cboActualTime.Focus()
                             cboActualTime.Select(0, cboActualTime.Text.Length)
                             Exit Sub
                         End If
