@@ -80,7 +80,7 @@ Partial Friend Class IncidentForm
                             mAlreadyCompleted = False
                         End If
                     End If
-                    dtpDateCompleted.Format = DateTimePickerFormat.Short
+                    If mAlreadyCompleted Then dtpDateCompleted.Format = DateTimePickerFormat.Short
                 Catch
                     ' Defaults
                     dtpDateCompleted.Format = DateTimePickerFormat.Custom
@@ -109,7 +109,7 @@ Partial Friend Class IncidentForm
                 End If
 
                 ' Set incident status			
-                If .Status = "1_To Do" OrElse .Status = "To Do" Then
+                If .Status = "1_To Do" OrElse .Status = "To Do" OrElse .Status = String.Empty Then
                     cboStatus.Text = "1 To Do"
                 ElseIf .Status = "2_In Progress" OrElse .Status = "In Progress" Then
                     cboStatus.Text = "2 In Progress"
@@ -176,8 +176,8 @@ Partial Friend Class IncidentForm
                     txtDateUpdate.Text = CDate(txtDateUpdate.Tag).ToString(initialCulture.DateTimeFormat)
                 ' When only DateUpdated exists, it is rebuilt without fractional seconds and
                 ' written back to the incident as text through ToString, which uses the current
-                ' culture. It is then parsed back through the same invariant-then-current-culture
-                ' sequence. If the rebuild fails, the parse below works on whatever DateUpdated2
+                ' culture. It is then parsed back in the current culture first, then the invariant
+                ' culture. If the rebuild fails, the parse below works on whatever DateUpdated2
                 ' already held.
                 ElseIf .DateUpdated <> Nothing Then
                     Try
@@ -193,9 +193,9 @@ Partial Friend Class IncidentForm
                     End Try
 
                     Try
-                        txtDateUpdate.Tag = DateTime.Parse(.DateUpdated2, Globalization.CultureInfo.InvariantCulture.DateTimeFormat)
-                    Catch ex As FormatException
                         txtDateUpdate.Tag = DateTime.Parse(.DateUpdated2)
+                    Catch ex As FormatException
+                        txtDateUpdate.Tag = DateTime.Parse(.DateUpdated2, Globalization.CultureInfo.InvariantCulture.DateTimeFormat)
                     End Try
 
                     txtDateUpdate.Text = CDate(txtDateUpdate.Tag).ToString(initialCulture.DateTimeFormat)
