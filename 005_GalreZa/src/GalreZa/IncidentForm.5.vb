@@ -453,18 +453,20 @@ Partial Friend Class IncidentForm
             Else
                 frmQuestion.Close()
             End If
+            frmQuestion.Dispose()
         Else
             ChangeProjectFolderPath()
         End If
     End Sub
 
     ''' <summary>
-    ''' Assigns the picker result straight to objMapiFolder, so a cancelled picker that returns
-    ''' Nothing leaves no folder to move to on save. The text box then keeps its previous path.
+    ''' Assigns the picker result to objMapiFolder. A cancelled picker that returns Nothing keeps
+    ''' the previous folder, matching the path the text box keeps.
     ''' </summary>
     Private Sub ChangeProjectFolderPath()
         'Changes the Project Destination Folder for this incident
-        objMapiFolder = Objects.NameSpace.Current.PickFolder
+        Dim pickedFolder As CYVETO.Framework.VSTO.Outlook.Objects.Folder = Objects.NameSpace.Current.PickFolder
+        If Not pickedFolder Is Nothing Then objMapiFolder = pickedFolder
 
         If Not objMapiFolder Is Nothing Then
             Dim f As OutlookFolder = OutlookFolder.Create(objMapiFolder)
