@@ -160,6 +160,9 @@ Partial Class IncidentForm
                 Catch ex As FileNotFoundException
                     gRetryDialog = MessageBox.Show("The file cannot be found or the file specified by path does not exist.", "Exception Occured", MessageBoxButtons.RetryCancel, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)
                     txtVersionNumber.Text = ""
+                Catch ex As ArgumentException
+                    gRetryDialog = MessageBox.Show(ex.Message, "Exception Occured", MessageBoxButtons.RetryCancel, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)
+                    txtVersionNumber.Text = ""
                 End Try
             End If
         Loop Until gRetryDialog <> DialogResult.Retry
@@ -279,6 +282,7 @@ Partial Class IncidentForm
 
         CheckTFSConfiguration()
         optionsForm.TabPageTeamSystem.Show()
+        optionsForm.Dispose()
 
         If Configuration.UseTeamFoundationServer() Then
             chkUseTeamSystem.Checked = True
@@ -288,23 +292,25 @@ Partial Class IncidentForm
             ToolStripProgressBar1.Visible = True
             pnlTFS.Enabled = False
             ' RunWorkerAsync requires the worker to be idle; calling it while the worker is busy
-            ' throws InvalidOperationException.
-            BackgroundWorker1.RunWorkerAsync()
+            ' throws InvalidOperationException, so a busy worker is left to finish.
+            If Not BackgroundWorker1.IsBusy Then
+                BackgroundWorker1.RunWorkerAsync()
+            End If
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Either checkbox state falls into one of the first two branches, so the configure label and
-    ''' button end up hidden.
+    ''' Either checkbox state falls into one of the first two branches: checked hides the configure
+    ''' label and button, unchecked shows them.
     ''' </summary>
     Private Sub CheckTFSConfiguration()
         If chkUseTeamSystem.Checked Then
             lblConfigureTFS.Visible = False
             btnConfigureTFS.Visible = False
         ElseIf Not chkUseTeamSystem.Checked Then
-            lblConfigureTFS.Visible = False
-            btnConfigureTFS.Visible = False
+            lblConfigureTFS.Visible = True
+            btnConfigureTFS.Visible = True
         ElseIf chkUseTeamSystem.Checked Then
             lblConfigureTFS.Visible = True
             btnConfigureTFS.Visible = True
@@ -381,12 +387,12 @@ Partial Class IncidentForm
     End Sub
 
     ''' <summary>
-    ''' Handles both list selection and typing. It runs only when the incident has a non-zero
+    ''' Handles both list selection and leaving the box. It runs only when the incident has a non-zero
     ''' estimate and the box is not empty. An unparseable entry gets an error plus a balloon tip, or
     ''' a warning box where balloons are unsupported. A valid entry at least 10% above the stored
     ''' estimate offers to draft a reply to the client.
     ''' </summary>
-    Private Sub cboEstimatedTime_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboEstimatedTime.SelectedIndexChanged, cboEstimatedTime.TextUpdate
+    Private Sub cboEstimatedTime_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboEstimatedTime.SelectedIndexChanged, cboEstimatedTime.Leave
 
         ' For a TimeSpan, comparing with Nothing means comparing with zero, so an incident without
         ' an estimate skips the check entirely. With And, all three conditions are evaluated every
@@ -414,7 +420,7 @@ Partial Class IncidentForm
                     mErrorProvider.SetError(cboEstimatedTime, "")
                     mErrorProvider.SetError(btnOK, "")
 
-                    ' Each selection or keystroke that lands at or above the threshold raises this
+                    ' Each selection or exit from the box that lands at or above the threshold raises this
                     ' prompt again.
                     If MessageBox.Show("Would you like to inform the client of this increase in estimated time?", strProductName & " " & strVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                         Dim gIncident As Incident = mIncident
@@ -444,8 +450,8 @@ Partial Class IncidentForm
                             ' "<html><body class=x>Hi", the start is 6, ">" is at 19 and the end
                             ' is 20, giving "<html><body class=x>" + new text + "Hi".
                             Dim intStartPosBody As Integer = gHTMLBody.ToLower.IndexOf("<body")
-                            Dim intEndPosBody As Integer = gHTMLBody.ToLower.IndexOf(">", intStartPosBody) + 1
-                            ' When no ">" follows, IndexOf returns -1 and the end becomes 0, so
+                            Dim intEndPosBody As Integer = If(intStartPosBody < 0, 0, gHTMLBody.ToLower.IndexOf(">", intStartPosBody) + 1)
+                            ' Without a body tag, or when no ">" follows, the end becomes 0, so
                             ' the text is placed before the whole body.
                             If intEndPosBody > 1 Then
                                 gReply.HTMLBody = gHTMLBody.Substring(0, intEndPosBody) & gNewText & gHTMLBody.Substring(intEndPosBody, gHTMLBody.ToString.Length - intEndPosBody)
@@ -467,14 +473,17 @@ Partial Class IncidentForm
     ''' related errors and confirms.
     ''' </summary>
     Private Sub btnRefreshProj_Click(sender As Object, e As EventArgs) Handles btnRefreshProj.Click
-        If TFSConnection Is Nothing And Configuration.UseTeamFoundationServer Then
+        If TFSConnection Is Nothing And Configuration.UseTeamFoundationServer And Not BackgroundWorker1.IsBusy Then
             BackgroundWorker1.RunWorkerAsync()
         End If
         btnRefreshProj.Enabled = False
         cboProjects.Enabled = False
         ' Lets the disabled state of the button and combo repaint before the blocking populate
-        ' call.
+        ' call, and waits for a running connection attempt to end.
         Application.DoEvents()
+        Do While BackgroundWorker1.IsBusy
+            Application.DoEvents()
+        Loop
         basCYVETOUtils.PopulateTeamSystemProjectsCombo(TFSConnection, cboProjects, True)
         ' FindString is a case-insensitive prefix match. When nothing matches it returns -1, and
         ' assigning -1 clears the selection.
