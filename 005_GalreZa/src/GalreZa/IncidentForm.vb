@@ -79,7 +79,7 @@ Partial Friend Class IncidentForm
     ''' colon is required.
     ''' </summary>
     Private Shared timeRE As New System.Text.RegularExpressions.Regex( _
-    "^(?<H>\d+):(?<M>[0-5]*\d)$")
+    "^(?<H>\d+):(?<M>[0-5]\d)$")
 
 #End Region
 
