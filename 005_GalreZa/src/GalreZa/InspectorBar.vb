@@ -134,10 +134,11 @@ Public Class InspectorBar
     ''' </summary>
     Private Sub mcmdDevNotes_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim item As OutlookItem = OutlookItem.Create(ThisApplication.Instance.ActiveInspector.CurrentItem)
-        Dim notesWindow As New DevNotesForm(item)
-        ' ShowDialog keeps the notes window modal, so the toolbar cannot start another action
-        ' until it closes.
-        notesWindow.ShowDialog()
+        Using notesWindow As New DevNotesForm(item)
+            ' ShowDialog keeps the notes window modal, so the toolbar cannot start another action
+            ' until it closes.
+            notesWindow.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
