@@ -1569,7 +1569,7 @@ Partial Public Class OptionsForm
         'btnBooSoundBrowse
         '
         Me.btnBooSoundBrowse.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnBooSoundBrowse.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnBooSoundBrowse.DialogResult = System.Windows.Forms.DialogResult.None
         Me.btnBooSoundBrowse.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnBooSoundBrowse.Location = New System.Drawing.Point(258, 97)
         Me.btnBooSoundBrowse.Name = "btnBooSoundBrowse"
