@@ -137,7 +137,7 @@ Partial Public Class OptionsForm
         '*************************
         'HKEY_LOCAL_MACHINE
         '*************************
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE").OpenSubKey("CYVETO")
+        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\CYVETO")
 
         ' A missing vendor key under the machine hive leaves foundRegistryKey False, so the
         ' per-user hive is tried next.
@@ -145,7 +145,9 @@ Partial Public Class OptionsForm
             foundRegistryKey = False
         Else
             'Retrieve the InstallationLocation value
-            key = key.OpenSubKey("CYVETODiagnostics")
+            Dim parentKey As Microsoft.Win32.RegistryKey = key
+            key = parentKey.OpenSubKey("CYVETODiagnostics")
+            parentKey.Close()
             If key Is Nothing Then
                 foundRegistryKey = False
             Else
@@ -153,6 +155,7 @@ Partial Public Class OptionsForm
                 ' for that Nothing. An empty string stored in the value still counts as found and
                 ' ends the search.
                 installationLocation = CType(key.GetValue("InstallationLocation"), String)
+                key.Close()
                 If Not (installationLocation Is Nothing) Then
                     'path was found in key  
                     foundRegistryKey = True
@@ -169,13 +172,15 @@ Partial Public Class OptionsForm
             'HKEY_CURRENT_USER
             '*************************
             'start from a new top-level key
-            key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("CYVETO")
+            key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\CYVETO")
 
             If key Is Nothing Then
                 foundRegistryKey = False
             Else
                 'Retrieve the InstallationLocation value
-                key = key.OpenSubKey("CYVETODiagnostics")
+                Dim parentKey As Microsoft.Win32.RegistryKey = key
+                key = parentKey.OpenSubKey("CYVETODiagnostics")
+                parentKey.Close()
                 If key Is Nothing Then
                     foundRegistryKey = False
                 Else
@@ -183,6 +188,7 @@ Partial Public Class OptionsForm
                     ' compares the result with String.Empty, and VB string equality treats Nothing
                     ' as empty, so the caller sees it as not installed.
                     installationLocation = CType(key.GetValue("InstallationLocation"), String)
+                    key.Close()
                     If Not (installationLocation Is Nothing) Then
                         'path was found in key  
                         foundRegistryKey = True
@@ -213,7 +219,7 @@ Partial Public Class OptionsForm
                     ' The pattern contains no special regex characters, so a match just means the
                     ' name contains that literal text, compared case-sensitively.
                     Dim reg As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("CYVETO Diagnostics")
-                    If reg.Match(AppPath).Success Then
+                    If reg.Match(AppPath).Success AndAlso AppPath.LastIndexOf("\") >= 0 Then
                         ' Keeps everything before the last backslash, which is the folder part. A
                         ' name ending in "\Tool\Run.exe", for example, gives a candidate ending in
                         ' "\Tool".
@@ -229,6 +235,7 @@ Partial Public Class OptionsForm
 
                     End If
                 Next
+                key.Close()
 
             End If
         End If
