@@ -34,6 +34,7 @@ Public Class OptionsTab
     options.CreateControl()
     ' This blocks until the settings dialog closes, and its result is ignored.
     options.ShowDialog()
+    options.Dispose()
   End Sub
 
   Private Sub OptionsTab_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
