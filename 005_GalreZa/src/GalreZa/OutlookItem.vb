@@ -272,7 +272,7 @@ Public MustInherit Class OutlookItem
             ' deleted, so the item's property set changes on read.
             If Not UserProperties("SendReply") Is Nothing Then
                 If GetUserProperty("ShouldSendReply") Is Nothing Then
-                    toReturn = Convert.ToBoolean(GetUserProperty("SendReply"))
+                    SetUserProperty("ShouldSendReply", Convert.ToBoolean(GetUserProperty("SendReply")), Outlook.OlUserPropertyType.olYesNo)
                 End If
                 UserProperties("SendReply").Delete()
             End If
@@ -496,7 +496,7 @@ Public MustInherit Class OutlookItem
             Dim strURL As String
 
             ' If any step of the lookup throws, strURL keeps no value and the code carries on to
-            ' the server and folder checks below.
+            ' the server and folder checks below; a public-folder item then gets no link.
             Try
                 ' Open the Message Object for the item's EntryID
                 objMessage = mapiSession.GetMessage(EntryID)
@@ -533,12 +533,14 @@ Public MustInherit Class OutlookItem
             End If
 
             ' For a path such as "\\Store\All Public Folders\Team", Split gives "", "", "Store",
-            ' "All Public Folders" and "Team", so tmp(3) is the first folder below the store root.
+            ' "All Public Folders" and "Team", so tmp(3) is the first folder below the store root;
+            ' shorter paths get the mailbox link.
             Dim tmp As System.String() = Parent.FullName.Split("\"c)
             'check if this item is in Public Folders
-            If tmp(3).StartsWith("All Public Folders") Then
+            If tmp.Length >= 4 AndAlso tmp(3).StartsWith("All Public Folders") Then
+                If String.IsNullOrEmpty(strURL) Then Return String.Empty
                 Return "http://" + serverName + "/public" + strURL
-            ElseIf tmp(3).StartsWith("Favorites") Then
+            ElseIf tmp.Length >= 4 AndAlso tmp(3).StartsWith("Favorites") Then
                 'Public Folder can be created under Favourites too -> all public folder
                 Return String.Empty
             Else
