@@ -145,11 +145,10 @@ Public Class ReleaseFoldersSelectionForm
             ' items changed.
             Me.lblAmountSelected.Text = chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         Else
-            ' Leaving the Checked state never clears the items. If every item is still checked,
-            ' the box is forced back to Checked.
-            If chklbxReleaseFolders.CheckedItems.Count = chklbxReleaseFolders.Items.Count Then
-                chkSelectAll.CheckState = CheckState.Checked
-            End If
+            ' Leaving the Checked state clears every item and leaves the box Unchecked.
+            ToggleAllReleases(False)
+            chkSelectAll.CheckState = CheckState.Unchecked
+            Me.lblAmountSelected.Text = chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         End If
         Me._suspendRepeat = False
     End Sub
