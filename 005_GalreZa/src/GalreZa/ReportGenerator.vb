@@ -235,7 +235,7 @@ Namespace GalreZa
                 ' returns a new view of that same table, so the final view holds every row.
                 dvDataView = AddOutlookItemsToDataView(strFolderURL, dtIncidentsSummary, pFolder.Items, totalCount, 10)
 
-                If Not oRootFolder Is Nothing Then
+                If Not oRootFolder Is Nothing AndAlso totalCount > 0 Then
                     ' Progress resumes where the first pass ended. For example, 30 folder items
                     ' and 10 completed items give totalCount 40. The first pass ends at 10 +
                     ' floor(30/40*60) = 55, and the second pass starts at 55 and runs to 70.
@@ -479,8 +479,12 @@ Namespace GalreZa
             Dim sw As New System.IO.StringWriter
 
             ' The intermediate XML is written to the application's base directory and overwritten
-            ' on every run. An IO error here ends the run before the transform.
-            xdIncidentSummary.Save(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Report.xml"))
+            ' on every run. If the file cannot be written, it is skipped and the transform still runs.
+            Try
+                xdIncidentSummary.Save(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Report.xml"))
+            Catch ex As UnauthorizedAccessException
+            Catch ex As System.IO.IOException
+            End Try
             XFileXSLT.Transform(xdIncidentSummary.CreateNavigator, xslTransArgs, sw, Nothing)
 
             Dim strStringOut As String
