@@ -29,10 +29,33 @@ Public Class ReportZeroDataVisualizer
         'initializes user prefference
         InitializeUserZerosChoice()
 
-        'handles changes in user preference
-        AddHandler My.Settings.PropertyChanged, AddressOf ZeroReportSettingChanged
+        'handles changes in user preference; the settings object holds only a weak link to this
+        'instance, so a converter that is no longer used can be collected
+        Dim relay As New WeakSettingRelay(Me)
+        AddHandler My.Settings.PropertyChanged, AddressOf relay.OnChanged
 
     End Sub
+
+    ''' <summary>
+    ''' Passes settings changes on to the converter while it is alive, and unsubscribes once it
+    ''' has been collected.
+    ''' </summary>
+    Private Class WeakSettingRelay
+        Private ReadOnly target As WeakReference
+
+        Sub New(ByVal owner As ReportZeroDataVisualizer)
+            Me.target = New WeakReference(owner)
+        End Sub
+
+        Public Sub OnChanged(ByVal sender As Object, ByVal ea As System.ComponentModel.PropertyChangedEventArgs)
+            Dim owner As ReportZeroDataVisualizer = TryCast(Me.target.Target, ReportZeroDataVisualizer)
+            If owner Is Nothing Then
+                RemoveHandler My.Settings.PropertyChanged, AddressOf Me.OnChanged
+            Else
+                owner.ZeroReportSettingChanged(sender, ea)
+            End If
+        End Sub
+    End Class
 
     ''' <summary>
     ''' handles preference change for zero visual settings
@@ -138,9 +161,11 @@ Public Class ReportZeroDataVisualizer
             ' already parsed the same string. Example: "1.02:30:00" is 1 day, 2 hours and 30
             ' minutes, which gives "26:30"; seconds are dropped.
             Dim t As TimeSpan = TimeSpan.Parse(data)
-            Return String.Format("{0}:{1}",
-                                 (t.Days * 24 + t.Hours).ToString("00"),
-                                 t.Minutes.ToString("00"))
+            Dim a As TimeSpan = t.Duration()
+            Return String.Format("{0}{1}:{2}",
+                                 If(t < TimeSpan.Zero, "-", String.Empty),
+                                 (a.Days * 24 + a.Hours).ToString("00"),
+                                 a.Minutes.ToString("00"))
         End If
 
 
@@ -180,7 +205,8 @@ Public Class ReportZeroDataVisualizer
             End Try
 
             ' Example: "1500" minutes is 1 day and 1 hour, which prints as "25:00".
-            Return String.Format("{0}:{1}", (ts.Days * 24 + ts.Hours).ToString("00"), ts.Minutes.ToString("00"))
+            Dim a As TimeSpan = ts.Duration()
+            Return String.Format("{0}{1}:{2}", If(ts < TimeSpan.Zero, "-", String.Empty), (a.Days * 24 + a.Hours).ToString("00"), a.Minutes.ToString("00"))
 
         End If
     End Function
