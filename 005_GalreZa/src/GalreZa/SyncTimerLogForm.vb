@@ -85,13 +85,14 @@ Public Class SyncTimerLogForm
 
             ' The progress form is given the TimerLog as its work. ShowDialog blocks until it
             ' closes, so Finally runs after the sync ends or fails.
-            Dim progForm As ProgressForm = New ProgressForm(db, True, True)
+            Using progForm As ProgressForm = New ProgressForm(db, True, True)
 
-            progForm.StartPosition = FormStartPosition.CenterParent
-            progForm.AllowBubbleExceptions = True
+                progForm.StartPosition = FormStartPosition.CenterParent
+                progForm.AllowBubbleExceptions = True
 
-            ' Load and display the projects, whilst showing the progress form
-            progForm.ShowDialog(Me)
+                ' Load and display the projects, whilst showing the progress form
+                progForm.ShowDialog(Me)
+            End Using
 
         Catch ex As ApplicationException
             MessageBoxHelper.ShowError(Me, ex.Message)
