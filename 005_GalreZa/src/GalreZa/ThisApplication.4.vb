@@ -34,7 +34,7 @@ Partial Public Class ThisApplication
             placeToAddMenu = menuBar.Controls("&Help").Index
         Catch ex As ArgumentException
             ' The help menu item doesn't exist so use the end of the menu.
-            placeToAddMenu = menuBar.Controls.Count
+            placeToAddMenu = menuBar.Controls.Count + 1
         End Try
 
         ' Create The Main extreme menu navigation bar and insert it just before the help menu.
