@@ -66,7 +66,7 @@ Partial Public Class ThisApplication
             ' Add new menus
             BuildExtremeMenu(bar)
         Catch exx As Exception
-
+            System.Diagnostics.Trace.TraceError("BuildExtremeMenu failed: " & exx.ToString())
         End Try
 
     End Sub
