@@ -21,10 +21,9 @@ Public Class TimeLineReport
     Friend Shared Function Generate(ByVal dateStart As Date)
         Try
             Dim dstTimeline As New TimeLineDataSet
-            ' The first release starts at the current time, and each later release starts where
-            ' the previous one ended, so the whole chain is anchored at the moment the report
-            ' runs.
-            FillTimeLineDataSet(Now, dstTimeline)
+            ' The first release starts at dateStart, and each later release starts where the
+            ' previous one ended, so the whole chain is anchored at the chosen start date.
+            FillTimeLineDataSet(dateStart, dstTimeline)
             Dim app As New Excel.ApplicationClass
             app.Visible = True
             Dim folderApp As String = AppDomain.CurrentDomain.BaseDirectory
@@ -48,7 +47,7 @@ Public Class TimeLineReport
             ' DateDiff by month counts month boundaries crossed. For example, 20 Jan to 5 Mar
             ' gives 2. If start and end fall in the same month it gives 0, so at least one month
             ' is still written.
-            FillDateHeader(projectLimits.StartDate, IIf(monthsToAdd = 0, 1, monthsToAdd), sheet)
+            FillDateHeader(projectLimits.StartDate, monthsToAdd + 1, sheet)
 
             Dim initialColumn As Long = 3
             Dim initialRow As Long = 3
@@ -90,7 +89,6 @@ Public Class TimeLineReport
                 initialRow = 1
             Next
             'Closing time
-            initialColumn += 1
             initialRow = 1
             ' The closing label sits one column past the last release's column.
             ExcelWrapper.GetRange(initialColumn, initialRow, sheet).Value = "Project Close"
@@ -203,8 +201,11 @@ Public Class TimeLineReport
                 End If
             Catch ex As System.ApplicationException
                 'The value cannot be converted to Outlook item type. It's normal in some folders (i.e Task Lists).
-                If ex.Message = "The Outlook item type is not supported by CYVETO ExtremeEmails." Then _
+                If ex.Message = "The Outlook item type is not supported by CYVETO ExtremeEmails." Then
                     item = Nothing
+                Else
+                    Throw ex
+                End If
             End Try
             'Error handling is needed here by-pass the problem listed at http://support.microsoft.com/kb/328469
             If Not item Is Nothing Then
@@ -267,14 +268,16 @@ Public Class TimeLineReport
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Shared Function GetTimeSpan(ByVal amountOfTime As String) As TimeSpan
-        ' "10:30" gives 10 hours 30 minutes. A string without a colon, or with non-numeric hours,
+        ' "10:30" gives 10 hours 30 minutes. A string without a colon, or with non-integer hours or minutes,
         ' raises InvalidStringFormatForTimeSpanException. Parts after the second are ignored, and
         ' hours above 23 roll into days.
         Dim values As String() = amountOfTime.Split(":"c)
-        If UBound(values) = 0 OrElse Not IsNumeric(values(0)) Then
+        Dim hours As Integer
+        Dim minutes As Integer
+        If UBound(values) = 0 OrElse Not Integer.TryParse(values(0), hours) OrElse Not Integer.TryParse(values(1), minutes) Then
             Throw New InvalidStringFormatForTimeSpanException
         Else
-            Return New TimeSpan(Integer.Parse(values(0)), Integer.Parse(values(1)), 0)
+            Return New TimeSpan(hours, minutes, 0)
         End If
     End Function
 
