@@ -1,6 +1,7 @@
 Option Strict On
 Option Explicit On
 
+Imports System.Collections
 Imports System.IO
 Imports System.Xml
 Imports CYVETO.Framework.WindowsUI
@@ -61,10 +62,16 @@ Public Class TimerForm
 		Catch ex As CYVETO.Framework.VSTO.Outlook.Core.Exceptions.COMException
 			' The key is rebuilt from the incident's properties, which can throw. Only the failure
 			' to read EntryID prompts the user, and any other COMException of this type passes
-			' silently. In both cases the entry stays in the table.
+			' silently. In both cases the entry is then found by its form and removed.
 			If ex.Message = "Could not get property ""EntryID""" Then
 				MessageBox.Show("Please restore Network Connection", strProductName & " " & strVersion, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			End If
+			For Each entry As DictionaryEntry In mInstances
+				If entry.Value Is sender Then
+					mInstances.Remove(entry.Key)
+					Exit For
+				End If
+			Next
 		End Try
 
 
@@ -111,9 +118,10 @@ Public Class TimerForm
 			'Load Local Xml Instance and Set up the Text Box
 			txtTimeByDay.Text = Me.IncidentTimer.PrevTimeTaken
 
-			' Saved and then followed by enabling Timer1, so the window starts timing as soon as
+			' Saved, the log started, then Timer1 enabled, so the window starts timing as soon as
 			' it loads, and the start button shows pause to match.
 			Me.IncidentTimer.SaveLocalTimerLog()
+			Me.IncidentTimer.StartTime()
 
 			'Set Timer Start Button
 			btnStart.Image = My.Resources.media_pause
