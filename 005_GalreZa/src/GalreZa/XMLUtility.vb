@@ -35,7 +35,7 @@ Public Class XMLUtility
         xmlDocumentElement.AppendChild(applicationElement)
 
         Dim releaseNotesElement As XmlElement = xmlDataDocument.CreateElement("ReleaseNotes")
-        releaseNotesElement.InnerXml = addReleaseNotes()
+        releaseNotesElement.InnerText = addReleaseNotes()
         xmlDocumentElement.AppendChild(releaseNotesElement)
 
         ' TimeEnd is stamped here, so the reported duration runs from TimeStart up to this point.
