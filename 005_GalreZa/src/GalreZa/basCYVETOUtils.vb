@@ -316,8 +316,8 @@ Module basCYVETOUtils
     ''' <summary>
     ''' Normalises "h:m" into "d.h:m" by carrying minutes into hours and hours into days, with no
     ''' zero padding. For example, "30:75" becomes 31 hours and 15 minutes, then 1 day and 7 hours,
-    ''' giving "1.7:15". Negative parts are clamped to 0. Only a FormatException, from a non-numeric
-    ''' part, is turned into "00:00".
+    ''' giving "1.7:15". Negative parts are clamped to 0. A FormatException, from a non-numeric
+    ''' part, or a missing hours or minutes part is turned into "00:00".
     ''' </summary>
     Public Function FormatTimeSpanString(ByVal pTimeString As String) As String
         Dim pTimeArray As String()
@@ -360,6 +360,8 @@ Module basCYVETOUtils
 
             Return retString
         Catch e As FormatException
+            Return "00:00"
+        Catch e As IndexOutOfRangeException
             Return "00:00"
         End Try
 
@@ -566,6 +568,7 @@ Module basCYVETOUtils
             Dim formOptions As New OptionsForm
             formOptions.TabControl1.SelectTab("TabPageExchange")
             formOptions.ShowDialog()
+            formOptions.Dispose()
         End If
     End Sub
 
