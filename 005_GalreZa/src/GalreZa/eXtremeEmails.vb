@@ -249,9 +249,6 @@ Namespace GalreZa
         End Select
       Catch ex As ApplicationException
         Return False
-      Finally
-        ' Runs on both the return path and the exception path.
-        sGlobalExchServer.Logoff()
       End Try
     End Function
 
