@@ -183,8 +183,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
         /// </summary>
         protected void InitializeBar()
         {
-            foreach (Microsoft.Office.Core.CommandBarControl msoItem in msoBar.Controls)
+            for (int i = msoBar.Controls.Count; i >= 1; i--)
             {
+                Microsoft.Office.Core.CommandBarControl msoItem = msoBar.Controls[i];
                 msoItem.Delete(false);
             }
         }
