@@ -174,7 +174,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 			bool successful = true;
 			try
 			{
-				Bitmap bitmap = m_Icon.ToBitmap();
+				using (Bitmap bitmap = m_Icon.ToBitmap())
+				using (Bitmap picture = m_Icon.ToBitmap())
+				{
 				// The top-left pixel is taken as the background colour. In the mask, matching
 				// pixels become white and all others black, while the picture itself is a fresh
 				// conversion of the unaltered icon.
@@ -199,8 +201,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.AddIns
 				// GetIPictureDispFromPicture converter. It turns a GDI+ image into the OLE picture
 				// type that the button's Picture and Mask accept.
 				MyAxHost ax = new MyAxHost();
-				this.Button.Picture = ax.IPictureDisp(m_Icon.ToBitmap());
+				this.Button.Picture = ax.IPictureDisp(picture);
 				this.Button.Mask = ax.IPictureDisp(bitmap);
+				}
 			}
 			catch (Exception e)
 			{
