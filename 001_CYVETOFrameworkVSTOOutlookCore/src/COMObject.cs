@@ -131,7 +131,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 
 		protected bool BoolProp(string property, bool Default)
 		{
-			return (bool)Prop(property, Default);
+			return (bool)Prop(property, (object)Default);
 		}
 
 		protected DateTime DateTimeProp(string property)
@@ -202,7 +202,8 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 						// really gets released (which would mess with our
 						// Outlook.exe process and Marshaling)
 						// -- see DisposeAll() for how we release these
-						PendingDeadList.Add(_comobj);
+						lock (PendingDeadList.SyncRoot)
+							PendingDeadList.Add(_comobj);
 					}
 					else if (refs < 0)
 					{
@@ -460,6 +461,8 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 				}
 
 				AllCOMObjects.Clear();
+				lock (PendingDeadList.SyncRoot)
+				{
 				foreach (object o in PendingDeadList)
 				{
 					try
@@ -477,6 +480,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core
 					}
 				}
 				PendingDeadList.Clear();
+				}
 						// Forces a collection after all explicit releases.
 						GC.Collect();
 			}
