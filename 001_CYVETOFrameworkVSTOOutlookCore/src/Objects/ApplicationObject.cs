@@ -192,8 +192,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 		{
 			Log.Debug("Received system shutdown event. {0} {1}", new object[]{ e.Cancel, e.Reason });
 			// On session end, closes and releases every open explorer.
-			foreach (Microsoft.Office.Interop.Outlook.Explorer explorer in this.explorers)
+			for (int i = this.explorers.Count; i >= 1; i--)
 			{
+				Microsoft.Office.Interop.Outlook.Explorer explorer = this.explorers[i];
 				explorer.Close();
 				COMObject.ReleaseComObject(explorer);
 			}
