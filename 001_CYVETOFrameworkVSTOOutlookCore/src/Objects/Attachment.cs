@@ -28,24 +28,18 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 			{
 				string body = string.Empty;
 
-				// Any failure while saving or reading leaves body empty, so callers can't tell a
-				// failed read from an empty attachment.
-				try
+				// Any failure while saving or reading is passed on to the caller, so a failed read
+				// is not mistaken for an empty attachment.
+				TempFileCollection tempfiles = new TempFileCollection();
+				string tempfile = tempfiles.Create("olkattachment");
+				OLIS.Attachment attachment = (OLIS.Attachment) comobj;
+				
+				attachment.SaveAsFile(tempfile);
+				using (StreamReader sr = File.OpenText(tempfile))
 				{
-					TempFileCollection tempfiles = new TempFileCollection();
-					string tempfile = tempfiles.Create("olkattachment");
-					OLIS.Attachment attachment = (OLIS.Attachment) comobj;
-					
-					attachment.SaveAsFile(tempfile);
-					using (StreamReader sr = File.OpenText(tempfile))
-					{
-						body = sr.ReadToEnd();
-					}
-					File.Delete(tempfile);
+					body = sr.ReadToEnd();
 				}
-				catch
-				{
-				}
+				File.Delete(tempfile);
 
 				return body;
 			}
