@@ -311,8 +311,8 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 		{
 			get
 			{
-				// olPurpleFlagIcon is passed to Prop as the fallback value.
-				return (OlFlagIcon)Prop("FlagIcon", OlFlagIcon.olPurpleFlagIcon);
+				// olNoFlagIcon is passed to Prop as the fallback value.
+				return (OlFlagIcon)Prop("FlagIcon", OlFlagIcon.olNoFlagIcon);
 			}
 		}
 		public virtual string JobTitle
