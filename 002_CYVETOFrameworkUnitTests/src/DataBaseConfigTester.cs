@@ -34,19 +34,27 @@ namespace CYVETO.Framework.UnitTests
 
 			_deployForm = new DatabaseDeployForm(Config);
 			_deployForm.IsATest = true;
-			if (_deployForm.ShowDialog() != DialogResult.OK)
+			DialogResult deployResult = _deployForm.ShowDialog();
+			_deployForm.Dispose();
+			if (deployResult != DialogResult.OK)
 				return "Failed to create test database";
 
 			// Switches the same config to reconcile mode, so the helper compares against the
 			// database just created.
 			Config.IsReconcile = true;
 			
-			SqlDeployHelper helper = new SqlDeployHelper(Config);
-			DialogResult result = helper.BeginProcess();
-
-			// Runs before the result is checked, so the database is removed even when
-			// reconciliation fails.
-			DropTestDB(Config);
+			DialogResult result;
+			try
+			{
+				SqlDeployHelper helper = new SqlDeployHelper(Config);
+				result = helper.BeginProcess();
+			}
+			finally
+			{
+				// Runs before the result is checked, so the database is removed even when
+				// reconciliation fails.
+				DropTestDB(Config);
+			}
 
 			if (result == DialogResult.OK)
 				return SUCCESS_INFO;
@@ -56,10 +64,11 @@ namespace CYVETO.Framework.UnitTests
 
 		public void DropTestDB(DBConfig Config)
 		{
-			string master_connstring = Config.ConnectionBuilder.ConnectionString;
-			// Swaps the test database name for master in the connection string, because a database
+			SqlConnectionStringBuilder masterBuilder = new SqlConnectionStringBuilder(Config.ConnectionBuilder.ConnectionString);
+			// Sets the catalog of the connection string to master, because a database
 			// cannot be dropped while connected to it.
-			master_connstring = master_connstring.Replace(Config.NewDatabaseName, "master");
+			masterBuilder.InitialCatalog = "master";
+			string master_connstring = masterBuilder.ConnectionString;
 			SqlConnection conn = new SqlConnection(master_connstring);
 			SqlCommand cmd = new SqlCommand();
 			cmd.Connection = conn;
