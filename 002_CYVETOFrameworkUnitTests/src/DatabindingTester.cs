@@ -55,10 +55,10 @@ namespace CYVETO.Framework.UnitTests
 			{
 				if (type.IsSubclassOf(formBaseType))
 				{
-					// Forms without a parameterless constructor, and abstract forms for which this
-					// lookup yields no constructor, are skipped and count as passing.
+					// Forms without a parameterless constructor, and abstract forms, are skipped and
+					// count as passing.
 					ConstructorInfo ci = type.GetConstructor(Type.EmptyTypes);
-					if (ci != null)
+					if (ci != null && !type.IsAbstract)
 					{
 						try 
 						{
@@ -79,6 +79,7 @@ namespace CYVETO.Framework.UnitTests
 									Trace.WriteLine(" ... Failed.");
 								}
 							}
+							form.Dispose();
 						}
 						catch (TargetInvocationException)
 						{
@@ -216,6 +217,11 @@ namespace CYVETO.Framework.UnitTests
 					return true;
 				
 				obj = iList[0];
+
+				// Row views expose their fields as table columns, not as properties.
+				DataRowView rowView = obj as DataRowView;
+				if (rowView != null && rowView.Row.Table.Columns.Contains(b.BindingMemberInfo.BindingField))
+					return true;
 			}
 
 			Type t = obj.GetType();
