@@ -53,6 +53,7 @@ namespace CYVETO.Framework.UnitTests
 			Form baseform = new Form();
 
 			this.timeLimit = timeLimit;
+			this.slowForms = new Hashtable();
 
 			// loop through all types and check for the derivation from Form
 			Type[] Types = asm.GetTypes();
@@ -68,8 +69,8 @@ namespace CYVETO.Framework.UnitTests
 					{
 						// get the constructor for the class, and instatiate an instance of it
 						ConstructorInfo FormConstructor = element.GetConstructor(Type.EmptyTypes);
-						// a form that needs arguments can't be made here; it is skipped, as DataBindingTester does
-						if (FormConstructor == null)
+						// a form that needs arguments, or an abstract one, can't be made here; it is skipped, as DataBindingTester does
+						if (FormConstructor == null || element.IsAbstract)
 							break;
 						Form form = (Form)FormConstructor.Invoke(new object[0]);
 
