@@ -42,8 +42,10 @@ namespace CYVETO.Framework.UnitTests
 
 		private void GetDataSourceFromDBDeployForm(DBConfig dbConfig, RSConfig rsConfig)
 		{
-			DatabaseDeployForm dbForm = new DatabaseDeployForm(dbConfig);
-			dbForm.ShowDialog();
+			using (DatabaseDeployForm dbForm = new DatabaseDeployForm(dbConfig))
+			{
+				dbForm.ShowDialog();
+			}
 
 			rsConfig.DataSourceConnectionString = dbConfig.ConnectionBuilder.ConnectionString;
 			rsConfig.DataSourceName = dbConfig.ConnectionBuilder.DatabaseName;
@@ -52,10 +54,11 @@ namespace CYVETO.Framework.UnitTests
 
 		private void ConfigAndDropAReport(RSConfig rsConfig)
 		{
-			PublishReportsForm form = new PublishReportsForm(new ReportSetupControl(), rsConfig);
-
-			form.IsAUnitTest = true;
-			Assert.AreEqual(form.ShowDialog(), DialogResult.OK, "Failed to create new publication");
+			using (PublishReportsForm form = new PublishReportsForm(new ReportSetupControl(), rsConfig))
+			{
+				form.IsAUnitTest = true;
+				Assert.AreEqual(form.ShowDialog(), DialogResult.OK, "Failed to create new publication");
+			}
 			RemoveReports(rsConfig);
 
 		}
@@ -64,15 +67,17 @@ namespace CYVETO.Framework.UnitTests
 		{
 			ReportRemover remover = new ReportRemover(Configuration);
 
-			ProgressForm progressForm = new ProgressForm("Report Publication");
-			progressForm.CancelEnabled = true;
-			progressForm.ShowExceptionsAndPause = true;
-			progressForm.ThrowExceptions = false;
-			progressForm.AutoClose = true;
-			progressForm.TopLevel = true;
-			// The remover runs with the configuration's ReportPublication and an empty string as
-			// its arguments.
-			progressForm.ShowDialog(remover, new Object[]{Configuration.ReportPublication, ""});
+			using (ProgressForm progressForm = new ProgressForm("Report Publication"))
+			{
+				progressForm.CancelEnabled = true;
+				progressForm.ShowExceptionsAndPause = true;
+				progressForm.ThrowExceptions = false;
+				progressForm.AutoClose = true;
+				progressForm.TopLevel = true;
+				// The remover runs with the configuration's ReportPublication and an empty string as
+				// its arguments.
+				progressForm.ShowDialog(remover, new Object[]{Configuration.ReportPublication, ""});
+			}
 		}
 	}
 }
