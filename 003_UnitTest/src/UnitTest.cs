@@ -66,14 +66,13 @@ namespace UnitTest
 
 		public DLLDependencyTest()
 		{
-			// Resetting first keeps names left by an earlier instance from skipping assemblies.
-			m_LoadedDLLs = new System.Collections.ArrayList();
-			TestLoadReferencedDLLs();
 		}
 
 		[Test]
 		public void TestLoadReferencedDLLs()
 		{
+			// Resetting first keeps names left by an earlier run from skipping assemblies.
+			m_LoadedDLLs = new System.Collections.ArrayList();
 			Assembly ssweXtremeAssembly = AppDomain.CurrentDomain.Load("GalreZa");
 			LoadDLL(ssweXtremeAssembly);
 		}
