@@ -29,6 +29,7 @@ namespace CYVETO.Framework.VSTO.Outlook.AddIns
             // The bar must be stored before InitializeBar and AttachControls run, because both
             // read msoBar.
             msoBar = commandbar;
+            base.msoBar = commandbar;
             InitializeBar();
             AttachControls();
         }
@@ -41,8 +42,8 @@ namespace CYVETO.Framework.VSTO.Outlook.AddIns
 		/// </summary>
 		protected void AttachControls()
 		{
-			foreach (Microsoft.Office.Core.CommandBarControl control in msoBar.Controls)
-				control.Delete(false);
+			for (int i = msoBar.Controls.Count; i >= 1; i--)
+				msoBar.Controls[i].Delete(false);
 		}
 
 		/// <summary>
@@ -51,8 +52,8 @@ namespace CYVETO.Framework.VSTO.Outlook.AddIns
 		/// </summary>
 		protected void InitializeBar()
 		{
-			foreach (Microsoft.Office.Core.CommandBarControl control in msoBar.Controls)
-				control.Delete(false);
+			for (int i = msoBar.Controls.Count; i >= 1; i--)
+				msoBar.Controls[i].Delete(false);
 		}
 		#endregion
     }
