@@ -47,7 +47,10 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 				string sub = (i == -1) ? path : path.Substring(0, i);
 				string rem = (i == -1) ? "" : path.Substring(i + 1);
 
-				foreach (Folder f in Folders)
+				FolderList folders = Folders;
+				if (folders == null)
+					return null;
+				foreach (Folder f in folders)
 				{
 					if (f.Name == sub)
 					{
@@ -63,9 +66,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 				}
 				return null;
 			}
-			catch (System.Exception e)
+			catch (System.Exception)
 			{
-				throw e;
+				throw;
 			}
 		}
 
@@ -80,7 +83,10 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			string sub = (i == -1) ? path : path.Substring(0, i);
 			string rem = (i == -1) ? "" : path.Substring(i + 1);
 
-			foreach (Folder f in Folders)
+			FolderList folders = Folders;
+			if (folders == null)
+				return null;
+			foreach (Folder f in folders)
 			{
 				if (f.Name == sub)
 				{
@@ -100,7 +106,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 				// Once a segment is created, the recursion below finds no children under it and
 				// creates every remaining segment in turn. Any Outlook failure here is rethrown as
 				// CreateFolderException, with the original error as its inner exception.
-				sf = new Folder(MapiFolder.Folders.Add(sub, OlDefaultFolders.olFolderInbox));
+				sf = new Folder(MapiFolder.Folders.Add(sub, System.Type.Missing));
 			}
 			catch (System.Exception e)
 			{
@@ -127,7 +133,10 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			string sub = (i == -1) ? path : path.Substring(0, i);
 			string rem = (i == -1) ? "" : path.Substring(i + 1);
 
-			foreach (Folder f in Folders)
+			FolderList folders = Folders;
+			if (folders == null)
+				return;
+			foreach (Folder f in folders)
 			{
 				if (f.Name == sub)
 				{
