@@ -500,9 +500,8 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			}
 		}
 		/// <summary>
-		/// COM errors are absorbed in both directions: a failed read gives an empty string, and a
-		/// failed write is dropped without notice, so a caller cannot tell a failed set from a
-		/// successful one.
+		/// A COM error on read is absorbed and gives an empty string; a COM error on write is
+		/// passed on to the caller.
 		/// </summary>
 		public virtual string To
 		{
@@ -519,13 +518,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			}
 			set
 			{
-				try
-				{
-					SetProp("To", value);
-				}
-				catch(System.Runtime.InteropServices.COMException)
-				{
-				}
+				SetProp("To", value, true);
 			}
 		}
 	
