@@ -2,7 +2,7 @@
  * Wraps an Outlook Items collection as a .NET ICollection whose entries are Item wrappers. Count,
  * CopyTo, Filter and ToString go to a Core.Objects.ItemList over the same collection. Indexing,
  * Add and enumeration use the raw Items object directly. Enumeration walks every item, or only the
- * matches when Filter is set, asking olItems for each next item.
+ * matches when Filter is set, reading each next item by its own index.
  */
 using System;
 using System.Collections;
@@ -103,6 +103,8 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		{
 			private object current;
 			private ItemList outer;
+			private Microsoft.Office.Interop.Outlook.Items items;
+			private int index;
 
 			public Enumerator(ItemList outer)
 			{
@@ -111,23 +113,23 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
                 
 			#region IEnumerator Members
 			/// <summary>
-			/// current also serves as the started flag. Null means start with GetFirst or Find;
-			/// otherwise continue with GetNext or FindNext. A null result from Outlook ends the
-			/// walk.
+			/// current also serves as the started flag. Null means start over on the items, or
+			/// the items restricted by Filter; otherwise continue with the next index. Running past
+			/// the last item ends the walk.
 			/// </summary>
 			public bool MoveNext()
 			{
-				object obj;
-				if (outer.Filter != null)
-					if (current == null)
-						obj = outer.olItems.Find (outer.Filter);
-					else
-						obj = outer.olItems.FindNext ();
-				else
-					if (current == null)
-					obj = outer.olItems.GetFirst();
-				else
-					obj = outer.olItems.GetNext();
+				object obj = null;
+				if (current == null)
+				{
+					items = outer.Filter != null ? outer.olItems.Restrict (outer.Filter) : outer.olItems;
+					index = 0;
+				}
+				if (index < items.Count)
+				{
+					obj = items[index + 1];
+					index++;
+				}
 
 				if (obj == null)
 					return false;
