@@ -169,13 +169,16 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 
                 // The remaining relative path is passed whole to Folder.CreateSubFolder, or to
                 // Folder.GetSubFolder when not creating.
-                if (create)
+                using (folder)
                 {
-                    return folder.CreateSubFolder(path);
-                }
-                else
-                {
-                    return folder.GetSubFolder(path);
+                    if (create)
+                    {
+                        return folder.CreateSubFolder(path);
+                    }
+                    else
+                    {
+                        return folder.GetSubFolder(path);
+                    }
                 }
             }
             catch (ArgumentOutOfRangeException)
@@ -387,7 +390,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		public override string ToString()
 		{
 			// Reads Mailbox, which opens the Inbox and its parent on every call.
-			return String.Format("NameSpace({0})",Mailbox.ToString());
+			using(Folder mailbox = Mailbox){
+				return String.Format("NameSpace({0})",mailbox.ToString());
+			}
 		}
 
 		#region Properties
