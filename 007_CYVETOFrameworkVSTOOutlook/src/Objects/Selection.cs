@@ -75,6 +75,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
             }
             public void Reset()
             {
+                this.index = 0;
                 this.current = null;
             }
             public object Current
