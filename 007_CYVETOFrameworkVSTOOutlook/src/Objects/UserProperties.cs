@@ -90,7 +90,6 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 						continue;
 					}
 					olProp.Delete();
-					olProps.Remove(i);
 				}
 				finally
 				{
@@ -139,6 +138,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			}
 			public void Reset()
 			{
+				index = 0;
 				current = null;
 			}
 			public object Current
