@@ -200,6 +200,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 			}
 			public void Reset()
 			{
+				index = 0;
 				current = null;
 			}
 			public object Current
