@@ -6,7 +6,7 @@ namespace CYVETO.Framework.Common
     {
         public static string GetIncidentID(int pLenghth)
         {            
-            Random random = new Random();
+            Random random = new Random(Guid.NewGuid().GetHashCode());
             int tmpNumber = 0;
             String incidentID = string.Empty;
 
@@ -16,7 +16,7 @@ namespace CYVETO.Framework.Common
                 {
                     do
                     {
-                        tmpNumber = random.Next(50, 90);
+                        tmpNumber = random.Next(50, 91);
                     } while ((tmpNumber >= 50 && tmpNumber <= 57) == false && (tmpNumber >= 65 && tmpNumber <= 90) == false || tmpNumber == 73 || tmpNumber == 79);
 
                     incidentID = incidentID + Convert.ToChar(tmpNumber);
