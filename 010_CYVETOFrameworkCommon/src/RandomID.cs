@@ -9,15 +9,19 @@ namespace CYVETO.Framework.Common
     public class RandomID
     {
         private static Random _rand;
+        private static readonly object _lock = new object();
 
         public static Int32 GetRandomID()
         {
-            if (_rand == null)
+            lock (_lock)
             {
-                _rand = new Random();
-            }
+                if (_rand == null)
+                {
+                    _rand = new Random();
+                }
 
-            return _rand.Next();            
+                return _rand.Next();
+            }
         }    	
     }
 }
