@@ -87,7 +87,7 @@ Public Class CreatingReleases
 
 #End Region
     ' link to online documentation
-    Private Sub documentation_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub documentation_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         basCYVETOUtils.OpenURL("http://www.vendor.example/help/ManageProjects.aspx")
     End Sub
 
