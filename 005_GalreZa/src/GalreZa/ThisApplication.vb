@@ -160,6 +160,7 @@ Partial Public Class ThisApplication
                     ' The dialog is modal, and whatever the user does there, the method goes on to
                     ' the boo file check.
                     settingsForm.ShowDialog()
+                    settingsForm.Dispose()
                 End If
             Else
                 Configuration.SoundFile = tempFN
@@ -177,6 +178,7 @@ Partial Public Class ThisApplication
                     settingsForm.mErrorProvider.SetIconAlignment(settingsForm.txtBooSoundFile, ErrorIconAlignment.MiddleLeft)
                     settingsForm.mErrorProvider.SetError(settingsForm.txtBooSoundFile, "File doesn't exist!")
                     settingsForm.ShowDialog()
+                    settingsForm.Dispose()
                 End If
             Else
                 Configuration.BooSoundFile = tempFN
