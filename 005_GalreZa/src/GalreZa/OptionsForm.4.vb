@@ -574,7 +574,7 @@ Partial Public Class OptionsForm
     ''' <summary>
     ''' Empties the folder named by the OutlookSecureTempFolder value, deleting files one by one and
     ''' counting the results. The per-file handler counts a file as not deleted only for
-    ''' UnauthorizedAccessException or ApplicationException and then moves on.
+    ''' UnauthorizedAccessException, ApplicationException or IOException and then moves on.
     ''' </summary>
     Private Sub btnClearFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearFiles.Click
 
@@ -603,6 +603,7 @@ Partial Public Class OptionsForm
             ' No key or value means no Outlook 2002 or later, which the message below tells.
             If key Is Nothing OrElse key.GetValue("OutlookSecureTempFolder") Is Nothing Then Throw New ApplicationException(strRegistryKey)
             val = key.GetValue("OutlookSecureTempFolder")
+            key.Close()
             intNum = 0
             intJustLinking = 0
 
@@ -617,6 +618,8 @@ Partial Public Class OptionsForm
                 Catch ex As UnauthorizedAccessException
                     intJustLinking += 1
                 Catch ex As ApplicationException
+                    intJustLinking += 1
+                Catch ex As System.IO.IOException
                     intJustLinking += 1
                 End Try
             Next
@@ -701,7 +704,7 @@ Partial Public Class OptionsForm
         End If
 
         ' check if the file lives in the specified directory
-        If Not OpenFileDialog.CheckPathExists Then
+        If Not System.IO.File.Exists(OpenFileDialog.FileName) Then
             OpenFileDialog.FileName = Nothing
         End If
 
