@@ -70,6 +70,31 @@ Public Class OptionsTests
     End Sub
 
     <Test>
+    Public Sub TheTutorialsManagingProjectsLinkReachesTheSystemsUrlOpener()
+        Dim log As String = Path.Combine(scratch, "xdg-open.log")
+        Dim stubs As String = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "..", "stubs", "xdg-open"))
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", stubs & Path.PathSeparator & oldPath)
+        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", log)
+        Try
+            Start(Of TutorialLink)()
+            Dim deadline As DateTime = DateTime.Now.AddSeconds(10)
+            While Not File.Exists(log) AndAlso DateTime.Now < deadline
+                Threading.Thread.Sleep(100)
+            End While
+            Assert.IsTrue(File.Exists(log), "no URL was opened")
+            Assert.AreEqual(New String() {"http://www.vendor.example/help/ManageProjects.aspx"}, File.ReadAllLines(log))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub BrowseForTheBooSoundKeepsTheModalOptionsFormOpen()
+        Assert.AreEqual("None", Start(Of BrowseBooSound)())
+    End Sub
+
+    <Test>
     Public Sub UnitTestsStartTheRunnerInTheAddInsFolderOnTheTestProject()
         Dim log As String = Path.Combine(scratch, "nunit.log")
         Environment.SetEnvironmentVariable("NUNIT_LOG", log)
@@ -261,6 +286,49 @@ Public Class OptionsTests
             menu.Controls("&About Contoso eXtreme Emails!").Execute()
             Member(Of MenuItem)(OpenOptions(outlook, "Options"), "mnuMakeASuggestion").PerformClick()
             Return Nothing
+        End Function
+    End Class
+
+    ''' <summary>The tutorial from the Options form, Next to its second page, and a click on its
+    ''' "More on Managing Projects" link.</summary>
+    Public Class TutorialLink
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Member(Of Button)(OpenOptions(outlook, "Options"), "btnStartTutorial").PerformClick()
+            Dim wizard As GalreZa.Tutorial = Application.OpenForms.OfType(Of GalreZa.Tutorial)().Single()
+            Member(Of Button)(wizard, "btnNext").PerformClick()
+            Dim link As LinkLabel = Member(Of LinkLabel)(Member(Of Panel)(wizard, "pnlPage").Controls(0), "LinkLabel1")
+            GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+            Member(Of Button)(wizard, "btnCancel").PerformClick()
+            Return Nothing
+        End Function
+    End Class
+
+    ''' <summary>Tools > Options' page opens the Options form modally; Browse for the boo sound, the
+    ''' file dialog cancelled; gives the form's dialog result afterwards.</summary>
+    Public Class BrowseBooSound
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim result As String = Nothing
+            Using New ModalAnswers(Sub(f As Form)
+                                       If TypeOf f Is OptionsForm Then
+                                           Member(Of Button)(f, "btnBooSoundBrowse").PerformClick()
+                                           result = f.DialogResult.ToString()
+                                           Member(Of Button)(f, "btnCancel").PerformClick()
+                                       ElseIf f.Controls.Find("btnOptions", True).Length > 0 Then
+                                           CType(f.Controls.Find("btnOptions", True)(0), Button).PerformClick()
+                                           f.Close()
+                                       Else
+                                           ' The file dialog.
+                                           f.Close()
+                                       End If
+                                   End Sub)
+                Dim tools As CommandBarPopup = CType(outlook.Explorer.CommandBars.ActiveMenuBar.Controls("Tools"), CommandBarPopup)
+                tools.Controls("Options...").Execute()
+            End Using
+            Return result
         End Function
     End Class
 
