@@ -98,6 +98,10 @@ Public Class DevNotesForm
         Return Email
     End Function
 
+    Private Function EncodeHtmlText(ByVal Text As String) As String
+        Return Text.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+    End Function
+
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Play the sound.
         basCYVETOUtils.ProvideFeedbackWithSound(basCYVETOUtils.Sound.ClickSound)
@@ -110,9 +114,9 @@ Public Class DevNotesForm
         Dim MyOutlookItem As OutlookItem
         ' The entities make the DevNotes tag show as visible red text in the mail, rather than
         ' being read as markup.
-        OpeningTag = "<FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;DevNotes Name=""" & txtDeveloperName.Text & """ Date=""" & txtDate.Text & """ Time=""" & Date.Now.ToShortTimeString & """&gt;</FONT>"
+        OpeningTag = "<FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;DevNotes Name=""" & EncodeHtmlText(txtDeveloperName.Text) & """ Date=""" & EncodeHtmlText(txtDate.Text) & """ Time=""" & Date.Now.ToShortTimeString & """&gt;</FONT>"
         ClosingTag = "<FONT color=#ff0000 SIZE=2 FACE=""Arial"">&lt;/DevNotes&gt;</FONT>"
-        ReplaceEnterWithBRTag(txtDeveloperNotes.Text, DevNotesHtmlString)
+        ReplaceEnterWithBRTag(EncodeHtmlText(txtDeveloperNotes.Text), DevNotesHtmlString)
         Dim StringToInsert As String
         StringToInsert = "<table width=""100%""><tr><td colspan=2>" & OpeningTag & "</td></tr><tr><td width=""5%""></td><td><FONT color=#ff0000 SIZE=2 FACE=""Arial"">" & DevNotesHtmlString & "</FONT></td></tr><tr><td colspan=2>" & ClosingTag & "</td></tr></table>&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;"
 
@@ -121,9 +125,12 @@ Public Class DevNotesForm
             ' Selection being the current selection in the application.
             For Each selectedItem In selection
                 MyOutlookItem = OutlookItem.Create(selectedItem)
-                ' Every selected item is wrapped, changed and saved on its own.
-                MyOutlookItem.HTMLBody = InsertTextToEmailBody(MyOutlookItem.HTMLBody, StringToInsert, True)
-                MyOutlookItem.Save()
+                ' Every selected item is wrapped, changed and saved on its own; an item type the
+                ' wrapper does not support is skipped.
+                If MyOutlookItem IsNot Nothing Then
+                    MyOutlookItem.HTMLBody = InsertTextToEmailBody(MyOutlookItem.HTMLBody, StringToInsert, True)
+                    MyOutlookItem.Save()
+                End If
             Next
         Else
             ' Ok. We have a mail item to work with via the oom.
