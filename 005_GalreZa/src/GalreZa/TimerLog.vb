@@ -198,12 +198,12 @@ Namespace GalreZa
             End If
         End Sub
         ''' <summary>
-        ''' IIf evaluates both branches, so both folders need to be set even when only one path is
-        ''' asked for.
+        ''' Only the folder chosen by the flag is read, so it alone needs to be set.
         ''' </summary>
         Default Public ReadOnly Property GetDataFolderLocation(ByVal IsPublicFolder As Boolean) As String
             Get
-                Return IIf(IsPublicFolder = True, _PublicDataFolder.MapiFolder.FolderPath, _DataFolder.MapiFolder.FolderPath).ToString
+                If IsPublicFolder Then Return _PublicDataFolder.MapiFolder.FolderPath
+                Return _DataFolder.MapiFolder.FolderPath
             End Get
         End Property
         Public Property MailItemLookUpSubject() As String
