@@ -344,6 +344,22 @@ Public Class IncidentTests
     End Class
 
     <Test>
+    Public Sub AnOldStyleSendReplyIsKeptOnOpening()
+        Assert.AreEqual(New String() {"False"}, Run(Of OldSendReply)())
+    End Sub
+
+    Public Class OldSendReply
+        Inherits Steps
+        Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
+            Dim mail As Ol.MailItem = MailAt(outlook, 1)
+            mail.UserProperties.Add("IncidentID", Ol.OlUserPropertyType.olText).Value = "ABC-123"
+            mail.UserProperties.Add("SendReply", Ol.OlUserPropertyType.olYesNo).Value = False
+            mail.Save()
+            Return New String() {CType(Ctl(OpenIncident(outlook, mail), "chkSendReply"), CheckBox).Checked.ToString()}
+        End Function
+    End Class
+
+    <Test>
     Public Sub PNoStaysWithin0And100()
         Assert.AreEqual(New String() {"0", "100"}, Run(Of PNoBounds)())
     End Sub

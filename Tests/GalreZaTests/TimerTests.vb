@@ -163,6 +163,25 @@ Public Class TimerTests
         End Sub
     End Class
 
+    <Test>
+    Public Sub NotesWithMarkupCharactersShowAsTyped()
+        StringAssert.Contains(">x &lt; y &amp; z</FONT>", CStr(Start(Of AddNotesWithMarkup)()))
+    End Sub
+
+    Public Class AddNotesWithMarkup
+        Inherits InAddIn
+
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim mail As MailItem = MakeIncident(outlook, Nothing)
+            WhenShown("DevNotesForm", Sub(f)
+                                          f.Controls.Find("txtDeveloperNotes", True)(0).Text = "x < y & z"
+                                          Button(f, "btnOK").PerformClick()
+                                      End Sub)
+            ClickToolbar(outlook, "Add Notes")
+            Return mail.HTMLBody
+        End Function
+    End Class
+
 #Region "Helpers"
     Friend Shared Function Bar(ByVal outlook As OutlookHost.Host) As Microsoft.Office.Core.CommandBar
         Return outlook.Explorer.CommandBars("CYVETO eXtreme Emails!")
