@@ -216,7 +216,7 @@ Partial Friend Class IncidentForm
 
     Private Sub UnCheckDateCompleted()
         dtpDateCompleted.Format = DateTimePickerFormat.Custom
-        dtpDateRequired.CustomFormat = " "
+        dtpDateCompleted.CustomFormat = " "
         dtpDateCompleted.Checked = False
     End Sub
 
