@@ -452,6 +452,7 @@ Partial Public Class IncidentForm
                 ' Close form
                 newForm.Close()
             End If
+            newForm.Dispose()
         Else
             ' Change project path.
             ChangeProjectFolderPath()
@@ -460,12 +461,13 @@ Partial Public Class IncidentForm
 
     ''' <summary>
     ''' The picked folder is stored in objMapiFolder for SaveProperties to move the email to later.
-    ''' When the picker returns Nothing, the field is left Nothing and SaveProperties skips the
-    ''' move.
+    ''' When the picker returns Nothing, the previously picked folder is kept, matching the path
+    ''' the text box keeps.
     ''' </summary>
     Private Sub ChangeProjectFolderPath()
         ' Now launch the folder picker
-        objMapiFolder = [NameSpace].Current.PickFolder()
+        Dim pickedFolder As CYVETO.Framework.VSTO.Outlook.Objects.Folder = [NameSpace].Current.PickFolder()
+        If Not pickedFolder Is Nothing Then objMapiFolder = pickedFolder
         If Not objMapiFolder Is Nothing Then
             ' Update the FolderName Label with the selected folder name
             Dim newDestinationFolder As OutlookFolder = OutlookFolder.Create(objMapiFolder)
