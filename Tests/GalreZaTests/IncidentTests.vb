@@ -164,6 +164,24 @@ Public Class IncidentTests
     End Class
 
     <Test>
+    Public Sub CancellingTheOutboxQuestionLeavesTheMailInTheOutbox()
+        Assert.AreEqual(New String() {"Outbox", "You cannot send a reply to items in the Outbox. Complete the Incident anyway?"}, Run(Of CompleteInOutbox)())
+    End Sub
+
+    Public Class CompleteInOutbox
+        Inherits Steps
+        Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
+            Dim outbox As Ol.MAPIFolder = outlook.App.Session.GetDefaultFolder(Ol.OlDefaultFolders.olFolderOutbox)
+            Dim mail As Ol.MailItem = CType(MailAt(outlook, 1).Move(outbox), Ol.MailItem)
+            Dim form As Form = MakeIncident(outlook, mail, "01:00")
+            Pick(form, "cboStatus", "3 Completed")
+            Ctl(form, "cboActualTime").Text = "01:00"
+            Click(form, "btnOK")
+            Return New String() {mail.Parent.Name, Boxes.LastOrDefault()}
+        End Function
+    End Class
+
+    <Test>
     Public Sub CancelledMovesTheMailToZsCancelled()
         Assert.AreEqual(New String() {"\\Mailbox - Developer\Saved Items\zsCancelled", "6 Cancelled", "Cancelled."}, Run(Of Cancel)())
     End Sub
