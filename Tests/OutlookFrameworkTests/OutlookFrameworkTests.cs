@@ -111,6 +111,49 @@ namespace OutlookFrameworkTests
         }
 
         [Test]
+        public void RemovingAUserPropertyKeepsTheOnesAfterIt()
+        {
+            Item item = ApplicationObject.CreateApplication().OpenNameSpace().GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items.Add(OlItemType.olMailItem);
+            item.UserProperties.Add("PNo", OL.OlUserPropertyType.olNumber, 3);
+            item.UserProperties.Add("Status", OL.OlUserPropertyType.olText, "1 To Do");
+            item.UserProperties.Add("AllocatedTo", OL.OlUserPropertyType.olText, "Ben Jones");
+
+            item.UserProperties.Remove("PNo");
+            item.UserProperties.Remove("AllocatedTo");
+
+            Assert.IsNull(item.UserProperties["PNo"]);
+            Assert.AreEqual("1 To Do", item.UserProperties["Status"].Value);
+        }
+
+        [Test]
+        public void ItemsWalkedInsideAWalkOverTheSameListAreAllSeen()
+        {
+            Folder inbox = ApplicationObject.CreateApplication().OpenNameSpace().GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox);
+            foreach (string subject in new[] { "one", "two", "three" })
+            {
+                Item item = inbox.Items.Add(OlItemType.olMailItem);
+                item.Subject = subject;
+                item.Save();
+            }
+            ItemList items = inbox.Items;
+
+            int pairs = 0;
+            foreach (Item outer in items)
+                foreach (Item inner in items)
+                    pairs++;
+
+            Assert.AreEqual(9, pairs);
+        }
+
+        [Test]
+        public void SettingToOnAnItemWithoutRecipientsFails()
+        {
+            Item post = ApplicationObject.CreateApplication().OpenNameSpace().GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items.Add(OlItemType.olPostItem);
+
+            Assert.Catch(() => post.To = "Ben Jones");
+        }
+
+        [Test]
         public void AnAddInBarOnANewExplorerHearsItsButtonClicked()
         {
             ApplicationObject app = ApplicationObject.CreateApplication();
