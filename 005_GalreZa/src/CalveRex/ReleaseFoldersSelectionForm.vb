@@ -134,11 +134,9 @@ Public Class ReleaseFoldersSelectionForm
             Me.ToggleAllReleases(True)
             Me.lblAmountSelected.Text = Me.chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         Else
-            ' Unchecking the box while every entry is checked sets it back to Checked, and no
-            ' entry is unchecked.
-            If Me.chklbxReleaseFolders.CheckedItems.Count = Me.chklbxReleaseFolders.Items.Count Then
-                Me.chkSelectAll.CheckState = CheckState.Checked
-            End If
+            ' Unchecking the box unchecks every entry.
+            Me.ToggleAllReleases(False)
+            Me.lblAmountSelected.Text = Me.chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         End If
         _suspendRepeat = False ' reset flag
     End Sub
