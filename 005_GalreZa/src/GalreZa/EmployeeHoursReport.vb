@@ -77,6 +77,8 @@ Public Class EmployeeHoursReport
                 End If
             End If
         Next
+        If System.Runtime.InteropServices.Marshal.IsComObject(lFolders) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lFolders)
+        lFolders = Nothing
 
         If lHours.TotalHours >= 1 Then
             IsZeroCompletedTask = False
@@ -180,6 +182,7 @@ Public Class EmployeeHoursReport
                     End If
                     lHours = lHours.Add(lSubFolderTotal)
                 Next
+                If System.Runtime.InteropServices.Marshal.IsComObject(lNewFolders) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lNewFolders)
             End If
 
             Return lHours
@@ -214,10 +217,15 @@ Public Class EmployeeHoursReport
             'Check if Initials/Name/Email is already stored in Dictionary
             If Not mFullNames.Contains(lName) Then
                 'Retrieve Full Name from Outlook using Name Resolution
-                Dim lMailItem As New MailItem(gOutlookApp.CreateItem(Outlook.OlItemType.olMailItem))
+                Dim lRawItem As Outlook.MailItem = gOutlookApp.CreateItem(Outlook.OlItemType.olMailItem)
+                Dim lMailItem As New MailItem(lRawItem)
                 Dim lRecipient As Outlook.Recipient = lMailItem.Recipients.Add(lName)
                 lRecipient.Resolve()
                 mFullNames(lName) = lRecipient.Name
+                ' The throwaway item is discarded and both references are released.
+                If System.Runtime.InteropServices.Marshal.IsComObject(lRecipient) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lRecipient)
+                lRawItem.Close(Outlook.OlInspectorClose.olDiscard)
+                If System.Runtime.InteropServices.Marshal.IsComObject(lRawItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lRawItem)
             End If
             lFullNames.Add(mFullNames(lName))
         Next lName
