@@ -88,6 +88,7 @@ Public Class ProjectHoursReport
     ''' </summary>
     Function GetTotalActualHoursInFolder(ByVal folder As Outlook.MAPIFolder, ByVal recursive As Boolean) As TimeSpan
         Dim lItems As Outlook.Items
+        Dim lRawItem As Object = Nothing
         Dim lHours As TimeSpan = New TimeSpan(0)
 
         Try
@@ -98,7 +99,8 @@ Public Class ProjectHoursReport
             lItems = folder.Items
 
             For lItemIndex As Integer = 1 To lItems.Count
-                lItem = OutlookItem.Create(lItems.Item(lItemIndex))
+                lRawItem = lItems.Item(lItemIndex)
+                lItem = OutlookItem.Create(lRawItem)
 
                 If Not lItem Is Nothing Then
                     ' A new folder wrapper is created and initialised for every item, not once per
@@ -141,7 +143,8 @@ Public Class ProjectHoursReport
 
                 End If
 
-                If System.Runtime.InteropServices.Marshal.IsComObject(lItems.Item(lItemIndex)) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems.Item(lItemIndex))
+                If System.Runtime.InteropServices.Marshal.IsComObject(lRawItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lRawItem)
+                lRawItem = Nothing
 
             Next 'Item
 
@@ -158,12 +161,19 @@ Public Class ProjectHoursReport
 
                     lHours = lHours.Add(lSubFolderTotal)
                 Next
+                If System.Runtime.InteropServices.Marshal.IsComObject(lNewFolders) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lNewFolders)
 
             End If
 
             Return lHours
 
         Finally
+
+            ' An item fetched when an exception ended the scan is released too.
+            If Not lRawItem Is Nothing Then
+                If System.Runtime.InteropServices.Marshal.IsComObject(lRawItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lRawItem)
+                lRawItem = Nothing
+            End If
 
             If Not lItems Is Nothing Then
                 If System.Runtime.InteropServices.Marshal.IsComObject(lItems) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lItems)
