@@ -28,6 +28,13 @@ Public Class ReportTests
         StringAssert.Contains("<th>Total</th><th>07:30</th>", r(4))
     End Sub
 
+    ' The folder's "Release Summary" post is the New Version report's release notes, as plain text.
+    <Test>
+    Public Sub NewVersionShowsReleaseNotesWithAmpersandAndBracketsAsText()
+        Dim r As String() = CType(StartOnSample(Of NewVersion)(), String())
+        StringAssert.Contains("R&amp;D fixes &lt;beta&gt;", r(0))
+    End Sub
+
     ' Actual hours count for completed and in-progress items; the remainder is the estimate of open
     ' items plus what in-progress items have left.
     <Test>
@@ -79,6 +86,18 @@ Public Class ReportTests
             Dim names As String = String.Join("|", CType(Ctl(form, "cboReportList"), ComboBox).Items.Cast(Of DataRowView)().Select(Function(v) v("DisplayName")))
             Dim mail As Ol.MailItem = MailReport(outlook, form, "1_Pre-Release")
             Return New String() {names, mail.Subject, mail.Importance.ToString(), mail.HTMLBody, Squeezed(mail.HTMLBody)}
+        End Function
+    End Class
+
+    Public Class NewVersion
+        Inherits Steps
+        Protected Overrides Function Steps(ByVal outlook As OutlookHost.Host) As Object
+            Dim form As Form = Reports(outlook)
+            Dim notes As Ol.PostItem = CType(outlook.Explorer.CurrentFolder.Items.Add(Ol.OlItemType.olPostItem), Ol.PostItem)
+            notes.Subject = "Release Summary"
+            notes.Body = "R&D fixes <beta>"
+            notes.Save()
+            Return New String() {MailReport(outlook, form, "5_New Version").HTMLBody}
         End Function
     End Class
 
