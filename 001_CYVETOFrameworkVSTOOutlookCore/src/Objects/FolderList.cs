@@ -1,7 +1,7 @@
 /*
  * Presents an Outlook Folders collection as an ICollection of Folder wrappers. Count reads the
- * live COM count. Enumeration walks the collection with GetFirst and GetNext and wraps each
- * returned folder in a new Folder.
+ * live COM count. Enumeration reads the collection by index and wraps each folder in a new
+ * Folder.
  */
 using System;
 using System.Collections;
@@ -49,6 +49,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
         {
             private object current;
             private FolderList outer;
+            private int index;
 
             public Enumerator(FolderList outer)
             {
@@ -59,27 +60,23 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
             public object Current => current;
 
             /// <summary>
-            /// A null current means the walk has not started, so GetFirst is called; later calls
-            /// use GetNext until it returns null. The position lives on the shared Folders object,
-            /// so two enumerations of one list move the same cursor.
+            /// A null current means the walk has not started; each enumerator reads the folders by
+            /// its own index, so two enumerations of one list keep their own places.
             /// </summary>
             public bool MoveNext()
             {
-                object olfolder;
                 if (current == null)
-                    olfolder = ((OLIS._Folders)outer.olFolders).GetFirst();
-                else
-                    olfolder = ((OLIS._Folders)outer.olFolders).GetNext();
+                    index = 0;
 
-                if (olfolder == null)
+                if (index >= outer.olFolders.Count)
                     return false;
 
-                current = new Folder((OLIS.MAPIFolder)olfolder);
+                current = new Folder(outer.olFolders[++index]);
                 return true;
             }
 
             /// <summary>
-            /// Clearing current makes the next MoveNext start again from GetFirst.
+            /// Clearing current makes the next MoveNext start again from the first folder.
             /// </summary>
             public void Reset()
             {

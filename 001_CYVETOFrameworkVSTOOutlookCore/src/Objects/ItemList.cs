@@ -1,8 +1,7 @@
 /*
  * Wraps an Outlook Items collection as a read-only ICollection that hands each enumerated element
  * out as a new Item wrapper. Enumeration walks either every element or only those matching the
- * Filter string. The walk position lives in the wrapped collection's own cursor, not in this
- * class.
+ * Filter string. Each enumerator keeps its own position.
  */
 using System;
 using System.Collections;
@@ -18,13 +17,15 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 
 		private string filter;
 		/// <summary>
-		/// Relies on the collection's cursor (GetFirst/GetNext, or Find/FindNext with a filter);
+		/// Reads the items, or the items Restrict gives for the filter, by its own index;
 		/// current only records whether the walk has started, and Reset sets it back to null.
 		/// </summary>
 		private class Enumerator: IEnumerator 
 		{
 		    private object     current;
 		    private ItemList	outer;
+		    private Outlook.Items items;
+		    private int index;
 
 		    public Enumerator(ItemList outer) 
 			{
@@ -38,24 +39,19 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 		    
 		    public bool MoveNext() 
 			{
-				bool filtered = (outer.filter != null);
-				bool haveMoved = (current != null);
-				
-				// Get either a filtered or unfiltered item
-				object next = !haveMoved ?
-					(filtered ?
-						outer.olItems.Find(outer.filter) :
-						outer.olItems.GetFirst()) :
-					(filtered ?
-						outer.olItems.FindNext() :
-						outer.olItems.GetNext());
+				// Start on either the filtered or unfiltered items
+				if (current == null)
+				{
+					items = outer.filter != null ? outer.olItems.Restrict(outer.filter) : outer.olItems;
+					index = 0;
+				}
 				
 				// Exit if we've enumerated the contents.
-				if (next == null)
+				if (index >= items.Count)
 					return false;
 				
 				// Encapsulate the enumerated Object
-				current = new Item(next);
+				current = new Item(items[++index]);
 
 		        return true;
 		    }
@@ -74,7 +70,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.Objects
 			}
 			set {
 				// An empty string is stored as null, so setting Filter to "" turns filtering off
-				// and enumeration falls back to GetFirst/GetNext.
+				// and enumeration walks every item.
 				filter = value != string.Empty ? value : null;
 			}
 		}

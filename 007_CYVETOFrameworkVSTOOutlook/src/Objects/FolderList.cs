@@ -27,27 +27,24 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
 		{
 			object current;
 			FolderList outer;
+			int index;
 			public Enumerator(FolderList outer)
 			{
 				this.outer = outer;
 			}
 			/// <summary>
-			/// Uses GetFirst and GetNext, whose position is kept by the Outlook Folders object
-			/// itself rather than by this enumerator. The walk ends when Outlook returns null after
-			/// the last folder.
+			/// Reads the folders by this enumerator's own index, so two walks of one list keep
+			/// their own places. The walk ends after the last folder.
 			/// </summary>
 			public bool MoveNext()
 			{
-				object item;
 				if (current == null)
-					item = outer.olFolders.GetFirst();
-				else
-					item = outer.olFolders.GetNext();
-				if (item == null)
+					index = 0;
+				if (index >= outer.olFolders.Count)
 				{
 					return false;
 				}
-                current = new Folder((MAPIFolder)item);
+                current = new Folder(outer.olFolders[++index]);
 				return true;
 			}
 			public void Reset()
