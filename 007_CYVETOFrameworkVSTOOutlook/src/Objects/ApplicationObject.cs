@@ -475,8 +475,9 @@ namespace CYVETO.Framework.VSTO.Outlook.Objects
         {
             // Closes and releases every explorer in the cached collection when Windows signals
             // logoff or shutdown; inspectors are left as they are.
-            foreach (Microsoft.Office.Interop.Outlook.Explorer explorer in explorers)
+            for (int i = explorers.Count; i >= 1; i--)
             {
+                Microsoft.Office.Interop.Outlook.Explorer explorer = explorers[i];
                 explorer.Close();
                 COMObject.ReleaseComObject(explorer);
             }
