@@ -849,6 +849,7 @@ Public Class ReportForm
         Dim frm As New OptionsForm
         frm.CreateControl()
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 

@@ -642,6 +642,7 @@ Public Class MorningGoalsForm
         ' Creates the handle and child controls before showing the dialog.
         frmOptions.CreateControl()
         frmOptions.ShowDialog()
+        frmOptions.Dispose()
     End Sub
 
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

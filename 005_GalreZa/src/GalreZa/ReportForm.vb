@@ -829,6 +829,7 @@ Public Class ReportForm
         Dim optionsForm As New OptionsForm()
         optionsForm.CreateControl()
         optionsForm.ShowDialog()
+        optionsForm.Dispose()
     End Sub
 
     Private Sub mnuKB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
