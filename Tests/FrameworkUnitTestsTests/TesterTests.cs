@@ -9,7 +9,7 @@ using NUnit.Framework;
 
 namespace FrameworkUnitTestsTests
 {
-    /// <summary>002's testers over GalreZa's forms and references, in the add-in started on the host.</summary>
+    /// <summary>CYVETO.Framework.UnitTests' testers over GalreZa's forms and references, in the add-in started on the host.</summary>
     [TestFixture]
     public class GalreZaTest : AddInFixture
     {

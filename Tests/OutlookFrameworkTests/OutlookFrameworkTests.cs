@@ -1,5 +1,5 @@
 /*
- * The Outlook frameworks (001 and 007) driven on the Outlook stand-in over a mailbox file.
+ * The Outlook frameworks (CYVETO.Framework.VSTO.Outlook.Core and .Outlook) driven on the Outlook stand-in over a mailbox file.
  */
 using System;
 using System.IO;

@@ -2,7 +2,7 @@
  * Stand-in for the vendor's registration web service (a licence server), on this machine at
  * http://localhost:<port>/RegistrationWebService/Registration_v2.asmx, where the setting
  * "CYVETO.Framework.UnitTests.CYVETOWebService.Registration" of the calling program points the
- * SOAP client of 002. It knows no product and refuses everything: SelectProducts (SOAP 1.1,
+ * SOAP client of CYVETO.Framework.UnitTests. It knows no product and refuses everything: SelectProducts (SOAP 1.1,
  * document/literal, namespace http://tempuri.org/) answers an empty product list, and every other
  * operation a SOAP fault. Each operation asked is written to the console and kept in Requests.
  *   RegistrationService.exe [port]     (port 8090 by default)
