@@ -127,12 +127,12 @@ Public Class Sample
             MessageBoxHelper.ShowInformation(Nothing, msg)
 
             ' Return whether we just created in the Inbox (so we can enable the Next tutorial step)
-            Dim sdosRegex As New Text.RegularExpressions.Regex("\\Inbox\\")
+            Dim inboxRegex As New Text.RegularExpressions.Regex("\\Inbox\\")
             ' The pattern matches a literal \Inbox\ anywhere in the path and is case sensitive, so
             ' Mailbox\Inbox\P\T and Mailbox\Inbox\Sub\P\T both match, but Mailbox\inbox\P\T does
             ' not.
-            Dim sdosMatch As System.Text.RegularExpressions.Match = sdosRegex.Match(currentFolder.FullName)
-            If sdosMatch.Success = True Then
+            Dim inboxMatch As System.Text.RegularExpressions.Match = inboxRegex.Match(currentFolder.FullName)
+            If inboxMatch.Success = True Then
                 Return "Inbox Selected"
             Else
                 Return String.Empty

@@ -247,9 +247,9 @@ Namespace CalveRex
                 If oFolder IsNot Nothing Then
                     For Each oFromFolder As CYVETO.Framework.VSTO.Outlook.Objects.Item In oFolder.Items
                         Try
-                            Dim mooiItem As OutlookItem = CalveRex.OutlookItem.Create(oFromFolder)
-                            If mooiItem.IncidentID = IncidentID Then
-                                mDoneIncidentURL = mooiItem.URL
+                            Dim folderItem As OutlookItem = CalveRex.OutlookItem.Create(oFromFolder)
+                            If folderItem.IncidentID = IncidentID Then
+                                mDoneIncidentURL = folderItem.URL
                             End If
                         Catch ex As Exception
                         End Try

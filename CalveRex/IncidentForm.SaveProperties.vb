@@ -417,11 +417,11 @@ Partial Public Class IncidentForm
 
 
         ' check if sure
-        Dim qmemoved As DialogResult = MessageBox.Show _
+        Dim continueAnswer As DialogResult = MessageBox.Show _
             ("Any changes will be lost. Do you want to continue?", strProductName + " " + strVersion, _
             MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
 
-        If Not qmemoved = System.Windows.Forms.DialogResult.Yes Then
+        If Not continueAnswer = System.Windows.Forms.DialogResult.Yes Then
             Exit Sub 'abort
         End If
 

@@ -181,8 +181,8 @@ Public Class ReportForm
                     ' For Excel rows, FileName holds the enum member name, for example
                     ' Excel_GraphEmployeeHours_Report, which Enum.Parse turns back into the enum
                     ' value.
-                    Dim ercel_name As ExcelReportName = [Enum].Parse(GetType(ExcelReportName), rowreport.FileName)
-                    GenerateExcelReport(ercel_name)
+                    Dim excelName As ExcelReportName = [Enum].Parse(GetType(ExcelReportName), rowreport.FileName)
+                    GenerateExcelReport(excelName)
                     ' In single-folder mode Excel is released right after the one chart; the
                     ' multi-folder path releases it once after the loop instead.
                     HoursReport.ReleaseExcel()
@@ -248,8 +248,8 @@ Public Class ReportForm
                     If rowreport.ReportType.CompareTo(ReportType.XSL_EMAIL.ToString) = 0 Then
                         GenerateReportEmail()
                     ElseIf rowreport.ReportType.CompareTo(ReportType.EXCEL.ToString) = 0 Then
-                        Dim ercel_name As ExcelReportName = [Enum].Parse(GetType(ExcelReportName), rowreport.FileName)
-                        GenerateExcelReport(ercel_name)
+                        Dim excelName As ExcelReportName = [Enum].Parse(GetType(ExcelReportName), rowreport.FileName)
+                        GenerateExcelReport(excelName)
                     End If
 
                 Catch ex As ApplicationException

@@ -395,7 +395,7 @@ Public Class eXtremeEmails
 
             ' Wraps the active explorer's current folder, so the view goes to whichever folder the
             ' user is viewing.
-            Dim inected As OutlookFolder = OutlookFolder.Create(ThisAddIn.CYVETOOutlookInstance.ActiveExplorer.CurrentFolder.MapiFolder)
+            Dim currentFolder As OutlookFolder = OutlookFolder.Create(ThisAddIn.CYVETOOutlookInstance.ActiveExplorer.CurrentFolder.MapiFolder)
 
             'first grab the view in the int data folder
             Dim pSourceCodePath As String = System.AppDomain.CurrentDomain.BaseDirectory
@@ -431,7 +431,7 @@ Public Class eXtremeEmails
             objReader.Close()
 
             'Apply the view to specific folder
-            inected.CreateGalreZaView(strXML, pViewName)
+            currentFolder.CreateGalreZaView(strXML, pViewName)
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try

@@ -251,13 +251,13 @@ Namespace GalreZa
                 ' The block goes right after the opening body tag so it sits above the quoted
                 ' original. For "<html><body id='b'>Hi", the insert index is just after the ">",
                 ' before "Hi".
-                Dim iberglobal As Integer = body.ToLower.IndexOf("<body")
-                Dim iberginbody As Integer = If(iberglobal < 0, 0, (body.ToLower.IndexOf(">", iberglobal)) + 1)
+                Dim bodyTagPosition As Integer = body.ToLower.IndexOf("<body")
+                Dim bodyContentPosition As Integer = If(bodyTagPosition < 0, 0, (body.ToLower.IndexOf(">", bodyTagPosition)) + 1)
 
                 ' An index of 1 or less means no usable body tag was found, so the block is placed
                 ' at the front.
-                If iberginbody > 1 Then
-                    Me.HTMLBody = body.Substring(0, iberginbody) + strBody + body.Substring(iberginbody, body.ToString().Length - iberginbody)
+                If bodyContentPosition > 1 Then
+                    Me.HTMLBody = body.Substring(0, bodyContentPosition) + strBody + body.Substring(bodyContentPosition, body.ToString().Length - bodyContentPosition)
                 Else
                     Me.HTMLBody = strBody + body
                 End If

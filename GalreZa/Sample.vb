@@ -92,8 +92,8 @@ Module Sample
             ' The pattern matches the literal text \Inbox\ anywhere in the path, so a folder at
             ' any depth below Inbox matches. The last created folder always sits below the
             ' starting one, so this tests where the sample was placed.
-            Dim reguex As New System.Text.RegularExpressions.Regex("\\Inbox\\")
-            If reguex.Match(exampleFolder.FullName).Success Then
+            Dim inboxRegex As New System.Text.RegularExpressions.Regex("\\Inbox\\")
+            If inboxRegex.Match(exampleFolder.FullName).Success Then
                 Return "Inbox Selected"
             Else
                 Return String.Empty

@@ -324,16 +324,16 @@ Module basCYVETOUtils
         Dim DaysTotal As Integer
         Dim HoursTotal As Integer
         Dim MinutesTotal As Integer
-        Dim eliteTimeChar As String = ":"
+        Dim timeSeparator As String = ":"
 
-        Dim eliteTimeSpan() As Char
-        eliteTimeSpan = eliteTimeChar.ToCharArray
+        Dim timeSeparators() As Char
+        timeSeparators = timeSeparator.ToCharArray
 
         pTimeArray = Nothing
 
         Try
             ' RemoveEmptyEntries drops empty parts, so "::5:7" reads as hours 5 and minutes 7.
-            pTimeArray = pTimeString.Split(eliteTimeSpan, StringSplitOptions.RemoveEmptyEntries)
+            pTimeArray = pTimeString.Split(timeSeparators, StringSplitOptions.RemoveEmptyEntries)
 
             Dim strHours As String = pTimeArray(0)
             HoursTotal = Convert.ToInt32(strHours)

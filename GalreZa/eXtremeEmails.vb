@@ -275,7 +275,7 @@ Namespace GalreZa
 
         ' Wraps the active explorer's current folder, so the view goes to whichever folder the
         ' user is viewing.
-        Dim inected As OutlookFolder = OutlookFolder.Create(ThisApplication.CYVETOOutlookInstance.ActiveExplorer.CurrentFolder.MapiFolder)
+        Dim currentFolder As OutlookFolder = OutlookFolder.Create(ThisApplication.CYVETOOutlookInstance.ActiveExplorer.CurrentFolder.MapiFolder)
 
         'first grab the view in the int data folder
         Dim pSourceCodePath As String = System.AppDomain.CurrentDomain.BaseDirectory
@@ -311,7 +311,7 @@ Namespace GalreZa
         objReader.Close()
 
         'Apply the view to specific folder
-        inected.CreateGalreZaView(strXML, pViewName)
+        currentFolder.CreateGalreZaView(strXML, pViewName)
       Finally
         System.Windows.Forms.Cursor.Current = Cursors.Default
       End Try
