@@ -160,15 +160,19 @@ Public Class ReportZeroDataVisualizer
             ' This parse cannot throw for input that CheckDateForZero accepted, because that check
             ' already parsed the same string. Example: "1.02:30:00" is 1 day, 2 hours and 30
             ' minutes, which gives "26:30"; seconds are dropped.
-            Dim t As TimeSpan = TimeSpan.Parse(data)
-            Dim a As TimeSpan = t.Duration()
-            Return String.Format("{0}{1}:{2}",
-                                 If(t < TimeSpan.Zero, "-", String.Empty),
-                                 (a.Days * 24 + a.Hours).ToString("00"),
-                                 a.Minutes.ToString("00"))
+            Return FormatHoursMinutes(TimeSpan.Parse(data))
         End If
 
 
+    End Function
+
+    ''' <summary>
+    ''' Writes a duration as hours:minutes, days counted as hours, with one leading minus sign for
+    ''' a negative duration. Example: minus 90 minutes gives "-01:30".
+    ''' </summary>
+    Private Shared Function FormatHoursMinutes(ByVal ts As TimeSpan) As String
+        Dim a As TimeSpan = ts.Duration()
+        Return String.Format("{0}{1}:{2}", If(ts < TimeSpan.Zero, "-", String.Empty), (a.Days * 24 + a.Hours).ToString("00"), a.Minutes.ToString("00"))
     End Function
 
     ''' <summary>
@@ -205,8 +209,7 @@ Public Class ReportZeroDataVisualizer
             End Try
 
             ' Example: "1500" minutes is 1 day and 1 hour, which prints as "25:00".
-            Dim a As TimeSpan = ts.Duration()
-            Return String.Format("{0}{1}:{2}", If(ts < TimeSpan.Zero, "-", String.Empty), (a.Days * 24 + a.Hours).ToString("00"), a.Minutes.ToString("00"))
+            Return FormatHoursMinutes(ts)
 
         End If
     End Function
