@@ -141,15 +141,14 @@ Public Class ReleaseFoldersSelectionForm
         Me._suspendRepeat = True
         If chkSelectAll.CheckState = CheckState.Checked Then
             ToggleAllReleases(True)
-            ' The label is set directly because the ItemCheck handler was suppressed while the
-            ' items changed.
-            Me.lblAmountSelected.Text = chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         Else
             ' Leaving the Checked state clears every item and leaves the box Unchecked.
             ToggleAllReleases(False)
             chkSelectAll.CheckState = CheckState.Unchecked
-            Me.lblAmountSelected.Text = chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         End If
+        ' The label is set directly because the ItemCheck handler was suppressed while the
+        ' items changed.
+        Me.lblAmountSelected.Text = chklbxReleaseFolders.CheckedItems.Count.ToString & " Folder(s) Currently Selected."
         Me._suspendRepeat = False
     End Sub
 
