@@ -51,43 +51,36 @@ Public Class OptionsTests
 
     <Test>
     Public Sub TheHomePageAndTheLinksReachTheSystemsUrlOpener()
-        Dim log As String = Path.Combine(scratch, "xdg-open.log")
-        Dim stubs As String = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "..", "stubs", "xdg-open"))
-        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", stubs & Path.PathSeparator & oldPath)
-        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", log)
-        Try
-            Start(Of Links)()
-            Dim expected As String() = {"http://www.contoso.example/eXtremeEmails/", "mailto:info@vendor.example?Subject=CYVETO eXtreme Emails! 1.0: Suggestion..."}
-            Dim deadline As DateTime = DateTime.Now.AddSeconds(10)
-            While (Not File.Exists(log) OrElse File.ReadAllLines(log).Length < 2) AndAlso DateTime.Now < deadline
-                Threading.Thread.Sleep(100)
-            End While
-            Assert.AreEqual(expected, File.ReadAllLines(log))
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-        End Try
+        Dim expected As String() = {"http://www.contoso.example/eXtremeEmails/", "mailto:info@vendor.example?Subject=CYVETO eXtreme Emails! 1.0: Suggestion..."}
+        Assert.AreEqual(expected, OpenedUrls(Of Links)(2))
     End Sub
 
     <Test>
     Public Sub TheTutorialsManagingProjectsLinkReachesTheSystemsUrlOpener()
+        Assert.AreEqual(New String() {"http://www.vendor.example/help/ManageProjects.aspx"}, OpenedUrls(Of TutorialLink)(1))
+    End Sub
+
+    ''' <summary>Runs the steps with the xdg-open stand-in first on the PATH and gives the URLs it
+    ''' logged, once it has logged the given number (or after 10 seconds); none when no log was
+    ''' written.</summary>
+    Private Function OpenedUrls(Of T As InAddIn)(ByVal count As Integer) As String()
         Dim log As String = Path.Combine(scratch, "xdg-open.log")
         Dim stubs As String = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "..", "stubs", "xdg-open"))
         Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", stubs & Path.PathSeparator & oldPath)
         Environment.SetEnvironmentVariable("XDG_OPEN_LOG", log)
         Try
-            Start(Of TutorialLink)()
+            Start(Of T)()
             Dim deadline As DateTime = DateTime.Now.AddSeconds(10)
-            While Not File.Exists(log) AndAlso DateTime.Now < deadline
+            While (Not File.Exists(log) OrElse File.ReadAllLines(log).Length < count) AndAlso DateTime.Now < deadline
                 Threading.Thread.Sleep(100)
             End While
-            Assert.IsTrue(File.Exists(log), "no URL was opened")
-            Assert.AreEqual(New String() {"http://www.vendor.example/help/ManageProjects.aspx"}, File.ReadAllLines(log))
+            If Not File.Exists(log) Then Return New String() {}
+            Return File.ReadAllLines(log)
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
         End Try
-    End Sub
+    End Function
 
     <Test>
     Public Sub BrowseForTheBooSoundKeepsTheModalOptionsFormOpen()
