@@ -146,6 +146,17 @@ namespace OutlookFrameworkTests
         }
 
         [Test]
+        public void AnItemReadFromATableRowShowsTheRowsFlag()
+        {
+            var props = new Core.MAPI.Properties("store", "entry");
+            props.Add("subject");
+            props.Add("flagIcon");
+
+            Assert.AreEqual(OL.OlFlagIcon.olNoFlagIcon, new Core.MAPI.MAPIItem(null, new object[] { "Orders", 0 }, props, "Inbox").FlagIcon);
+            Assert.AreEqual(OL.OlFlagIcon.olRedFlagIcon, new Core.MAPI.MAPIItem(null, new object[] { "Orders", 6 }, props, "Inbox").FlagIcon);
+        }
+
+        [Test]
         public void SettingToOnAnItemWithoutRecipientsFails()
         {
             Item post = ApplicationObject.CreateApplication().OpenNameSpace().GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items.Add(OlItemType.olPostItem);

@@ -272,24 +272,25 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.MAPI
         {
             get
             {
-                // Maps the raw values 0 through 6 onto the flag icons listed; any value outside
-                // that range gives no flag.
+                // Maps the raw values 0 through 6 of the row's flag icon (0 none, 1 purple,
+                // 2 orange, 3 green, 4 yellow, 5 blue, 6 red) onto the flag icons listed; any value
+                // outside that range gives no flag.
                 switch (_flagIcon)
                 {
                     case 0:
-                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olBlueFlagIcon;
-                    case 1:
-                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olGreenFlagIcon;
-                    case 2:
                         return Microsoft.Office.Interop.Outlook.OlFlagIcon.olNoFlagIcon;
-                    case 3:
-                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olOrangeFlagIcon;
-                    case 4:
+                    case 1:
                         return Microsoft.Office.Interop.Outlook.OlFlagIcon.olPurpleFlagIcon;
-                    case 5:
-                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olRedFlagIcon;
-                    case 6:
+                    case 2:
+                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olOrangeFlagIcon;
+                    case 3:
+                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olGreenFlagIcon;
+                    case 4:
                         return Microsoft.Office.Interop.Outlook.OlFlagIcon.olYellowFlagIcon;
+                    case 5:
+                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olBlueFlagIcon;
+                    case 6:
+                        return Microsoft.Office.Interop.Outlook.OlFlagIcon.olRedFlagIcon;
                     default:
                         return Microsoft.Office.Interop.Outlook.OlFlagIcon.olNoFlagIcon;
                 }
@@ -479,6 +480,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.MAPI
                 _displayName = props.ExtractStringFromTable("displayName", ref row);
                 _companyName = props.ExtractStringFromTable("companyName", ref row);
                 _importance = props.ExtractIntFromTable("importance", ref row);
+                _flagIcon = props.ExtractIntFromTable("flagIcon", ref row);
                 _size = props.ExtractIntFromTable("size", ref row);
                 _categories = props.ExtractStringArrayFromTable("categories", ref row);
                 // Left null so that Body fetches it from the store later.

@@ -60,6 +60,7 @@ namespace CYVETO.Framework.VSTO.Outlook.Core.MAPI
 			AllProperties.Add("normalizedSubject",	(uint)MapiPropTags.PR_NORMALIZED_SUBJECT);
             AllProperties.Add("body",               (uint)MapiPropTags.PR_BODY);
             AllProperties.Add("importance",         (uint)MapiPropTags.PR_IMPORTANCE);
+            AllProperties.Add("flagIcon",           0x10950003u); // PR_FLAG_ICON
             AllProperties.Add("displayName",        (uint)MapiPropTags.PR_DISPLAY_NAME);
             AllProperties.Add("companyName",        (uint)MapiPropTags.PR_COMPANY_NAME);
             AllProperties.Add("title",              (uint)MapiPropTags.PR_TITLE);
