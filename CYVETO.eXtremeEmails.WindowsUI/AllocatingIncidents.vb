@@ -1,10 +1,9 @@
 Public Class AllocatingIncidents
 
     ''' <summary>
-    ''' Handles both Click and Enter, so a new non-modal window opens each time the button is
-    ''' clicked or receives focus.
+    ''' A new non-modal window opens each time the button is clicked.
     ''' </summary>
-    Private Sub btnEstimatingShow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEstimatingShow.Click, btnEstimatingShow.Enter
+    Private Sub btnEstimatingShow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEstimatingShow.Click
         Dim tsei As New TutorialShowEsimateIncident
         tsei.Show()
     End Sub
