@@ -695,6 +695,16 @@ Namespace GalreZa
         End If
       Next
 
+      ' The first name is the store's, the rest the folders under it; a missing one leaves Nothing.
+      Try
+        objDestinationFolder = gOutlookApp.Session.Folders.Item(paDestinationFolder(0))
+        For ctr = 1 To paDestinationFolder.Length - 1
+          objDestinationFolder = objDestinationFolder.Folders.Item(paDestinationFolder(ctr))
+        Next
+      Catch ex As Exception
+        objDestinationFolder = Nothing
+      End Try
+
       If objDestinationFolder Is Nothing Then
         MessageBox.Show("The folder path is invalid.  " & _
                         "Please make sure the path starts with '\\Public Folders' OR 'Mailbox - <your name>'", _

@@ -394,6 +394,20 @@ Public Class IncidentTests
         End Function
     End Class
 
+    <Test>
+    Public Sub AFolderPathIsValidWhenItsFoldersExist()
+        Assert.AreEqual(New String() {"True", "0"}, Run(Of FolderPath)())
+    End Sub
+
+    Public Class FolderPath
+        Inherits Steps
+        Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
+            Dim names As String() = Nothing
+            Dim valid As Boolean = GalreZa.OutlookFolder.ValidateFolderPath(names, Inbox(outlook).FolderPath)
+            Return New String() {valid.ToString(), Boxes.Count.ToString()}
+        End Function
+    End Class
+
     ''' <summary>Helpers of the steps: the sample mails, the add-in's buttons and forms, and the
     ''' modal dialogs the job's path shows (answered from a timer, which ticks in their loop).</summary>
     Public MustInherit Class Steps
