@@ -367,16 +367,15 @@ Public Class ReportForm
         Dim ReportFilterRet As String = String.Empty
 
         ' Doubles single quotes so the value stays one literal, for example O'Brien becomes
-        ' O''Brien. It rewrites the text box itself, so a second call re-escapes the already
-        ' escaped text.
-        txtFilterValue.Text = txtFilterValue.Text.Replace("'", "''")
-        If TypeOf cboFilterBy.SelectedItem Is String Then
-            ' When the selected item is a String, the value is wrapped in single quotes to make it
-            ' a string literal in the expression.
-            txtFilterValue.Text = "'" & txtFilterValue.Text & "'"
+        ' O''Brien. The text box keeps what was typed, so the next folder's call starts from it.
+        Dim filterValue As String = txtFilterValue.Text.Replace("'", "''")
+        If cboFilterBy.SelectedItem.DataType Is GetType(String) Then
+            ' The items are DataColumns: for a String column the value is wrapped in single quotes
+            ' to make it a string literal in the expression.
+            filterValue = "'" & filterValue & "'"
         End If
 
-        If Not IsFilterValid(txtFilterValue.Text, cboFilterBy.SelectedItem.GetType) Then
+        If Not IsFilterValid(filterValue, cboFilterBy.SelectedItem.DataType) Then
             ' Puts an error icon beside the value box; the empty return means the report runs
             ' unfiltered.
             FormErrorProvider.SetError(txtFilterValue, "The filter value is invalid.")
@@ -387,16 +386,16 @@ Public Class ReportForm
 
             'handle strings that contain wildcards
             If cboComparisonOperator.SelectedItem.ToString = "=" And _
-                TypeOf cboFilterBy.SelectedItem Is String And _
-                (txtFilterValue.Text.IndexOf("*") = 1 Or txtFilterValue.Text.LastIndexOf("*") = txtFilterValue.Text.Length - 2) Then
+                cboFilterBy.SelectedItem.DataType Is GetType(String) And _
+                (filterValue.IndexOf("*") = 1 Or filterValue.LastIndexOf("*") = filterValue.Length - 2) Then
 
                 ' The value is already wrapped in quotes, so a leading asterisk sits at index 1
                 ' and a trailing one at Length - 2. For example, 'abc*' has length 6 with its
                 ' asterisk at 4, giving "Column LIKE 'abc*'".
-                ReportFilterRet = String.Format("{0} LIKE {1}", cboFilterBy.SelectedItem.ToString, txtFilterValue.Text)
+                ReportFilterRet = String.Format("{0} LIKE {1}", cboFilterBy.SelectedItem.ToString, filterValue)
             Else
                 ' For example, column PNo, operator "=" and value 12 give "PNo = 12".
-                ReportFilterRet = String.Format("{0} {1} {2}", cboFilterBy.SelectedItem.ToString, cboComparisonOperator.SelectedItem.ToString, txtFilterValue.Text)
+                ReportFilterRet = String.Format("{0} {1} {2}", cboFilterBy.SelectedItem.ToString, cboComparisonOperator.SelectedItem.ToString, filterValue)
             End If
         End If
 
