@@ -352,6 +352,8 @@ Public Class ReportForm
                     End If
                 End If
                 Dim ProjectReport As New ProjectHoursReport
+                ' The folder of this pass, so each of several folders gets its own sheet.
+                ProjectReport.FolderBeingProcessed = olfBeingProcessed
                 ProjectReport.GenerateGraphSummary("Project Hours Report")
 
         End Select
