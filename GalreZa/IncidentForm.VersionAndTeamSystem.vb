@@ -470,7 +470,7 @@ Partial Class IncidentForm
     ''' <summary>
     ''' Refreshes the team project list. It starts the background connection if there is none and
     ''' the server is enabled, fills the combo, selects the configured default project, clears the
-    ''' related errors and confirms.
+    ''' related errors and confirms when connected.
     ''' </summary>
     Private Sub btnRefreshProj_Click(sender As Object, e As EventArgs) Handles btnRefreshProj.Click
         If TFSConnection Is Nothing And Configuration.UseTeamFoundationServer And Not BackgroundWorker1.IsBusy Then
@@ -494,8 +494,8 @@ Partial Class IncidentForm
         mErrorProvider.SetError(cboProjects, "")
         mErrorProvider.SetError(btnOK, "")
 
-        ' Shown whenever the populate call returns without an exception.
-        MessageBoxHelper.ShowInformation(Me, "Team projects list is successfully refreshed.")
+        ' Shown only when the list came from a live connection, not when the server is unavailable.
+        If TFSConnection IsNot Nothing AndAlso TFSConnection.IsConnected Then MessageBoxHelper.ShowInformation(Me, "Team projects list is successfully refreshed.")
 
     End Sub
 

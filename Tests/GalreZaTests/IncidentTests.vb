@@ -300,6 +300,27 @@ Public Class IncidentTests
     End Class
 
     <Test>
+    Public Sub RefreshOnATeamSystemServerThatDoesNotAnswerReportsNoSuccess()
+        Assert.AreEqual(New String() {"Test Project", "0"}, Run(Of TeamSystemAway)())
+    End Sub
+
+    Public Class TeamSystemAway
+        Inherits Steps
+        Protected Overrides Function Job(ByVal outlook As OutlookHost.Host) As Object
+            GalreZa.Configuration.UseTeamFoundationServer = True
+            GalreZa.Configuration.TeamFoundationServer = "localhost"
+            Dim form As Form = OpenIncident(outlook, MailAt(outlook, 1))
+            Dim useTeamSystem As CheckBox = Ctl(form, "chkUseTeamSystem")
+            Do Until useTeamSystem.Enabled
+                Application.DoEvents()
+            Loop
+            useTeamSystem.Checked = True
+            Click(form, "btnRefreshProj")
+            Return New String() {String.Join("|", CType(Ctl(form, "cboProjects"), ComboBox).Items.Cast(Of Object)()), Boxes.Count.ToString()}
+        End Function
+    End Class
+
+    <Test>
     Public Sub TheInspectorBarsIncidentWorksOnTheOpenMail()
         Assert.AreEqual(New String() {"Orders report: please add a CSV export", "03:00"}, Run(Of InspectorIncident)())
     End Sub
