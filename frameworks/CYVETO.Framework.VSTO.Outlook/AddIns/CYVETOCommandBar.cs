@@ -71,6 +71,7 @@ namespace CYVETO.Framework.VSTO.Outlook.AddIns
         // new button with caption
         public CYVETOCommandBarButton(string caption)
         {
+            msoControl = new Microsoft.VisualStudio.CommandBars.CommandBarButtonClass();
             msoControl.Caption = caption;
         }
     }
