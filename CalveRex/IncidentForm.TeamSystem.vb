@@ -301,7 +301,8 @@ Partial Public Class IncidentForm
 
         mErrorProvider.SetError(cboProjects, "")
         mErrorProvider.SetError(btnOK, "")
-        CYVETO.Framework.WindowsUI.MessageBoxHelper.ShowInformation(Me, "Team projects list is successfully refreshed.")
+        ' Shown only when the list came from a live connection, not when the server is unavailable.
+        If TFSConnection IsNot Nothing AndAlso TFSConnection.IsConnected Then CYVETO.Framework.WindowsUI.MessageBoxHelper.ShowInformation(Me, "Team projects list is successfully refreshed.")
     End Sub
 
 #End Region
